@@ -1,0 +1,5 @@
+Partial Public Class frmMain
+
+    Inherits System.Windows.Forms.Form
+
+End Class
