@@ -676,13 +676,13 @@ Partial Module modMain
             If intId < 0 Then Return ndxForest
 
             Select Case GlobalVariables.intProjType
-                Case modCsDefinitions.ProjType.tbau
+                Case modCsDefinitions.ProjType.psdx
                     Return ndxForest.SelectSingleNode(".//eTree[@Id=" & intId & "]")
                 Case modCsDefinitions.ProjType.psd
                     ' PSD files only have one tree in the corpus
                     Return Nothing
-                Case modCsDefinitions.ProjType.psdx
-                    ' psdx ids are the forest id, a dot and the number, so forest "12" with
+                Case modCsDefinitions.ProjType.negra
+                    ' Negra ids are the forest id, a dot and the number, so forest "12" with
                     ' intId 3 looks for "12.3". Ids below 500 are searched among t elements,
                     ' and 500 and up among nt elements.
                     strId = ndxForest.Attributes("id").Value & "." & intId
@@ -749,7 +749,7 @@ Partial Module modMain
 
     ''' <summary>
     ''' Returns the tree number of occurrence intInstance of TreeId in strOutXml, or -1 when it
-    ''' is missing or cannot be read. Only tbau and psdx can give another value.
+    ''' is missing or cannot be read. Only psdx and negra can give another value.
     ''' </summary>
     Public Function GetEtreeId(ByVal strOutXml As String, ByVal intInstance As Integer) As Integer
         Dim strTreeId As String = "TreeId="
@@ -761,11 +761,11 @@ Partial Module modMain
             If strOutXml = "" Then Return -1
             'Find the correct match...
             Select Case GlobalVariables.intProjType
-                Case modCsDefinitions.ProjType.tbau
+                Case modCsDefinitions.ProjType.psdx
                     strTreeId = GetEtreeAttribute(strOutXml, "TreeId", intInstance)
                     ' A non-numeric value makes CInt throw, and the Catch turns that into -1.
                     If strTreeId <> "" Then iResult = CInt(strTreeId)
-                Case modCsDefinitions.ProjType.psdx
+                Case modCsDefinitions.ProjType.negra
                     strTreeId = GetEtreeAttribute(strOutXml, "TreeId", intInstance)
                     If strTreeId <> "" Then
                         'Need to find the starting position of the result-number
