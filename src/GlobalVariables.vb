@@ -10,7 +10,7 @@ Module GlobalVariables
   ''' <summary>Schema file (in the program's folder) that the project dataset tdlCrp is made from.</summary>
   Public strSchemaFile As String = "CorpusResearchProject.xsd"
   ''' <summary>Schema file (in the program's folder) that the period dataset tdlPer is made from.</summary>
-  Public strSchemaPer As String = "PeriodSettings.xsd"
+  Public strSchemaPer As String = "CorpusPeriods.xsd"
   ''' <summary>Project type: one of the values of modCsDefinitions.ProjType; 0 while none is known.</summary>
   Public intProjType As Integer = 0
   ''' <summary>Name of the project type (the Name column of the settings' ProjectType table).</summary>
