@@ -1,5 +1,4 @@
 Imports VB = Microsoft.VisualBasic
-Imports saxon = Saxon.Api
 Imports System.Xml.XPath
 Imports System.IO
 Imports System.Data

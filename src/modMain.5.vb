@@ -1,6 +1,5 @@
 Option Strict On
 Option Explicit On
-Imports saxon = net.sf.saxon
 Imports net.sf.saxon.s9api
 Imports net.sf.saxon.lib
 Imports javax.xml.transform

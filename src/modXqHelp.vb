@@ -1,5 +1,4 @@
 Imports System.Data
-Imports saxon = net.sf.saxon.s9api
 
 ''' <summary>
 ''' Helpers for the query editor: they put fixed XQuery snippets on a free line and read declared
