@@ -285,7 +285,7 @@ Public Class XmlForest
       'Get preceding and following forests (also get the current one...)
       For i = 0 To intFollNum
         'Find the next forest/forgrp/subforgrp
-        If Not loc_xrdFile.ReadToFollowing("forest") Then
+        If Not (loc_xrdFile.IsStartElement("forest") OrElse loc_xrdFile.ReadToFollowing("forest")) Then
           'Has no <forest> yet -- possibly beyond end of file or something is wrong
           frmMain.LogOutput("PsdxPerForest_FirstForest error: cannot find <forest> in file [" & strFile & "]", False)
           ' Any forest that cannot be found fails the whole call, including one meant only for
@@ -333,7 +333,7 @@ Public Class XmlForest
   Private Function PsdxPerForest_IsEnd() As Boolean
     Try
       'The last forest is arrived at, when the file is at its end and there are no other forests
-      Return loc_xrdFile.EOF AndAlso (intFollNum = 0 OrElse loc_arFoll(0) Is Nothing)
+      Return (loc_xrdFile Is Nothing OrElse loc_xrdFile.EOF) AndAlso (intFollNum = 0 OrElse loc_arFoll(0) Is Nothing)
     Catch ex As Exception
       'Some kind of error occurred
       HandleErr("XmlForest/PsdxPerForest_IsEnd error: ", ex)
@@ -357,7 +357,7 @@ Public Class XmlForest
       End If
 
       'Try to get the following forest
-      If Not loc_xrdFile.EOF Then
+      If loc_xrdFile IsNot Nothing AndAlso Not loc_xrdFile.EOF Then
         ' ReadOuterXml leaves the reader on the node after the element it read, and that node
         ' may already be the next <forest>. Calling ReadToFollowing there would skip that
         ' forest, so it is only called when the reader is not on a <forest> start tag.
@@ -365,14 +365,14 @@ Public Class XmlForest
         'Load the XML reading starting at the forest
         If Not loc_xrdFile.EOF Then strNext = loc_xrdFile.ReadOuterXml
       End If
-      If loc_xrdFile.EOF Then
+      If loc_xrdFile IsNot Nothing AndAlso loc_xrdFile.EOF Then
         'Make sure to close the current stream
         loc_xrdFile.Close()
         loc_xrdFile = Nothing
       End If
-      ' An empty reading means no further <forest> was found. It is reported like the end of the
-      ' file.
-      If strNext = "" Then
+      ' An empty reading means no further <forest> was found. Once the following forests have all
+      ' been the current one, it is reported like the end of the file.
+      If strNext = "" AndAlso (intFollNum = 0 OrElse loc_arFoll(0) Is Nothing) Then
         ndxForest = Nothing
         Return True
       End If
@@ -412,6 +412,11 @@ Public Class XmlForest
           loc_arFollCnt(i - 1).Seg = loc_arFollCnt(i).Seg
           loc_arFollCnt(i - 1).TxtId = loc_arFollCnt(i).TxtId
         Next
+        If strNext = "" Then
+          ' Nothing more was read: the last slot stays empty
+          loc_arFoll(intFollNum - 1) = Nothing
+          loc_arFollCnt(intFollNum - 1) = New Context
+        Else
         'Add the one forest to the list of following forests
         loc_arFoll(intFollNum - 1) = New XmlDocument()
         ' A new document is needed for the last slot because after the shift its old document is
@@ -425,6 +430,7 @@ Public Class XmlForest
           .Loc = ndxNew.Attributes("Location").Value
           .TxtId = ndxNew.Attributes("TextId").Value
         End With
+        End If
       Else
         'Set the current forest via the [loc_strNext] reading
         loc_pdxThis.LoadXml(strNext)
@@ -619,7 +625,7 @@ Public Class XmlForest
   Private Function PsdxPerFile_IsEnd() As Boolean
     Try
       'The last forest is arrived at, when the file is at its end and there are no other forests
-      Return loc_xrdFile.EOF AndAlso (intFollNum = 0 OrElse loc_arFoll(0) Is Nothing)
+      Return (loc_xrdFile Is Nothing OrElse loc_xrdFile.EOF) AndAlso (intFollNum = 0 OrElse loc_arFoll(0) Is Nothing)
     Catch ex As Exception
       'Some kind of error occurred
       HandleErr("XmlForest/PsdxPerFile_IsEnd error: ", ex)

@@ -52,7 +52,7 @@ Module modConv
             If bDone Then
                 ' Step past the "Lexicon:" line before parsing entries.
                 bnf_GetLine()
-                Do While bnf_ItemL(strItem) AndAlso Not filThis.EndOfStream
+                Do While bnf_ItemL(strItem)
                     colOut.Add(strItem, "")
                 Loop
             End If
@@ -100,7 +100,7 @@ Module modConv
             strXmlItem = "<ItemL lex=""" & modXML.XmlString(strThisDoc) & """ freq=""" & iOpen & """>" & vbCrLf
             ' Model the start of each position, number+dash, withing brackets
             '   If in this line I don't find where the next lexeme starts
-            While bnf_ReadUntil("[", 0, strBrackets) AndAlso InStr(strMyLine, strLexicon) > 0 AndAlso Not filThis.EndOfStream
+            While bnf_ReadUntil("[", 0, strBrackets) AndAlso InStr(strMyLine, strLexicon) > 0
                 ' Find the end of the bracket
                 iClose = intMyPos
                 If Not bnf_SkipUntil("]", bLexicon) Then Return False
@@ -115,6 +115,8 @@ Module modConv
                 ' Prepare for the next position
                 intMyPos += 1
             End While
+            ' On the next entry's line, its search starts at the beginning of that line
+            If InStr(strMyLine, strLexicon) = 0 Then intMyPos = 1
             ' Close the XML
             strXmlItem &= "</ItemL>" & vbCrLf
             ' Show the result
@@ -223,9 +225,9 @@ Module modConv
 
     Public Function StringGtLt(ByVal strIn As String) As String
         Try
+            strIn = strIn.Replace("&", "&amp;")
             strIn = strIn.Replace("<", "&lt;")
             strIn = strIn.Replace(">", "&gt;")
-            strIn = strIn.Replace("&", "&amp;")
             Return strIn
         Catch ex As Exception
             HandleErr("modConv/StringGtLt error: ", ex)

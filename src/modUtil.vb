@@ -166,7 +166,7 @@ Module modUtil
         strFileName = .FileName
       End With
       ' Return positively
-      GetFileName = (strFileName <> "")
+      GetFileName = GetFileName AndAlso (strFileName <> "")
     Catch ex As Exception
       ' Warn user
       HandleErr("GetFileName error: " & ex.Message)
@@ -205,7 +205,6 @@ Module modUtil
         ' Process strDir
         strDir = .SelectedPath
       End With
-      GetDirName = True
     Catch ex As Exception
       ' Warn user
       HandleErr("GetDirName error: " & ex.Message)
@@ -241,7 +240,7 @@ Module modUtil
         End Select
         strFileName = .FileName
       End With
-      Return True
+      Return FileSaveAs
     Catch ex As Exception
       ' Warn user
       HandleErr("FileSaveAs error: " & ex.Message)

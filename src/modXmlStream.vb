@@ -40,7 +40,7 @@ Module modXmlStream
       ' Reads 1 + intFollNum forests: the first becomes current, the rest fill loc_arFoll(0 ..
       ' intFollNum-1). If the file holds fewer forests, this logs an error and returns False.
       For intI = 0 To GlobalVariables.intFollNum
-        If Not loc_xrdFile.ReadToFollowing("forest") Then
+        If Not (loc_xrdFile.IsStartElement("forest") OrElse loc_xrdFile.ReadToFollowing("forest")) Then
           ' Failure in reading the first forest
           frmMain.LogOutput("StreamFirstForest error: cannot find <forest> in file [" & strFile & "]", False)
           Return False
@@ -102,9 +102,9 @@ Module modXmlStream
           strElem = loc_xrdFile.ReadOuterXml()
         End If
       End If
-      ' No further <forest> in the file: return True with ndxForest Nothing and leave the window
-      ' unshifted.
-      If strElem = "" Then
+      ' No further <forest> in the file: once the following forests have all been the current one,
+      ' return True with ndxForest Nothing and leave the window unshifted.
+      If strElem = "" AndAlso (GlobalVariables.intFollNum = 0 OrElse loc_arFoll(0) Is Nothing) Then
         ndxForest = Nothing
         Return True
       End If
@@ -151,6 +151,11 @@ Module modXmlStream
             .TxtId = loc_arFollCnt(intI).TxtId
           End With
         Next intI
+        If strElem = "" Then
+          ' Nothing more was read: the last slot stays empty
+          loc_arFoll(GlobalVariables.intFollNum - 1) = Nothing
+          loc_arFollCnt(GlobalVariables.intFollNum - 1) = New Context
+        Else
         ' Add the [current] forest to foll
         loc_arFoll(GlobalVariables.intFollNum - 1) = New XmlDocument
         ' The slot was given a new document just above because after the shift it still points at
@@ -164,6 +169,7 @@ Module modXmlStream
           .Loc = ndxTmp.Attributes("Location").Value
           .TxtId = ndxTmp.Attributes("TextId").Value
         End With
+        End If
       Else
         ' Otherwise, simply take the constructed forest as the [current] pointer
         loc_pdxThis.LoadXml(strElem)
