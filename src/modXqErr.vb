@@ -88,7 +88,7 @@ Module modXqErr
           intJ = 0
           For intJ = 0 To arQinfo(intI).arQel.Length - 1
             intLineCnt += arQinfo(intI).arQel(intJ).Lines
-            If (intLine < intLineCnt) Then Exit For
+            If (intLine <= intLineCnt) Then Exit For
           Next intJ
           ' A For loop that runs to its end leaves intJ equal to the length. So this means intLine
           ' lies beyond the last element, or there are no elements.
