@@ -256,9 +256,12 @@ Module modOview
           tdlPer.Tables("PeriodInfo").Rows(0).Item("File") = strPeriodFile
           tdlPer.WriteXml(strPeriodFile)
           Status("Periods have been saved to: " & strPeriodFile, -1)
+        Else
+          Return False
         End If
       End Try
       Status("", -1)
+      Return True
 
     Catch ex As Exception
       HandleErr("WritePeriods error: " & ex.Message)
@@ -1479,7 +1482,8 @@ Module modOview
       '-- Initialise
       strOutHeader = ""
       ' When bIsDbase is True, the directory from DbaseQuerySrcDir overrides the one in the
-      ' database document.
+      ' database document. Each run starts from a new tdlResult.
+      NeedOviewInit()
       If Not InitOview(pdxDbase, bIsDbase, DbaseQuerySrcDir()) Then
         MsgBox("modOview/InitOviewOutHeader: Unable to initialize the overview")
         bInterrupt = True
@@ -1500,7 +1504,7 @@ Module modOview
       ' - the number of IP for each file
       Dim ardPeriod() As DataRow
       Status("Initializing counting...", -1)
-      ' Counting rows are added on every call, whether or not InitOview rebuilt tdlResult.
+      ' Counting rows are added once to the tdlResult that InitOview has just rebuilt.
       InitOviewCounting()
       If bInterrupt Then Return False
 
@@ -3048,8 +3052,8 @@ Module modOview
       v = GetDelim(strLine, New String() {vbCrLf, vbCr, vbLf})
 
       '-- get preceding context
-      intJ = 1 : While intJ <= intPrec AndAlso intJ > 0 AndAlso intI - intJ > 0
-        ' Stops before index 0, so the first element of arLine is never used as preceding context.
+      intJ = 1 : While intJ <= intPrec AndAlso intJ > 0 AndAlso intI - intJ >= 0
+        ' Stops at index 0, the first element of arLine.
         strLine = arLine(intI - intJ) & v & strLine
         intJ += 1
       End While

@@ -150,7 +150,7 @@ Partial Module modRu
               'Need a child
               If arArg.Length = 0 Then
                 ' Without conditions, the first edge is resolved through its idref. With
-                ' conditions, the first edge in document order whose target passes RuCond is
+                ' conditions, the first daughter in edge order that passes RuCond is
                 ' returned.
                 Return NegraNode(loNode1.FirstChild.Attributes("idref").Value)
               End If
@@ -158,7 +158,7 @@ Partial Module modRu
               loNodes = loNode1.SelectNodes("./child::edge")
               For i = 0 To loNodes.Count - 1
                 loNode2 = NegraNode(loNodes(i).Attributes("idref").Value)
-                If RuCond(loNode2, arArg) Then Return loNodes(i)
+                If RuCond(loNode2, arArg) Then Return loNode2
               Next i
               'Not found
               Return Nothing
@@ -172,15 +172,15 @@ Partial Module modRu
               ' Scanning backwards makes the last matching child win.
               For i = loNodes.Count - 1 To 0 Step -1
                 loNode2 = NegraNode(loNodes(i).Attributes("idref").Value)
-                If RuCond(loNode2, arArg) Then Return loNodes(i)
+                If RuCond(loNode2, arArg) Then Return loNode2
               Next i
               'Not found
               Return Nothing
             Case "Parent", "parent"
-              ' The parent is checked with RuCond even when arArg is empty.
+              ' Without conditions the parent is taken as it is; with them it must pass RuCond.
               loNode2 = NegraParent(loNode1)
               'Evaluate the parent node
-              If RuCond(loNode2, arArg) Then
+              If arArg.Length = 0 OrElse RuCond(loNode2, arArg) Then
                 Return loNode2
               Else
                 'The parent does not apply
@@ -330,9 +330,9 @@ Partial Module modRu
               'Take the parent, no need to check the parent node
               sQuery = "./parent::eTree"
             Case "FirstTerm", "firstterm", "terminal", "Leftmost", "LeftMost", "leftmost" 'November 16, 2017 - added "leftmost"
-              sQuery = "./descendant-or-self::eLeaf/parent"
+              sQuery = "./descendant-or-self::eLeaf/parent::eTree"
             Case "LastTerm", "lastterm", "RightMost", "Rightmost", "rightmost"
-              sQuery = "./descendant-or-self::eLeaf/parent"
+              sQuery = "(./descendant-or-self::eLeaf/parent::eTree)[last()]"
               bSingle = False 'look at the last possible node
             Case "Descendant", "descendant" 'November 24, 2017
               sQuery = "./descendant::eTree"

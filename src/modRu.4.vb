@@ -15,11 +15,11 @@ Partial Module modRu
 
 			Select Case ndxThis.Name
 				Case "nt"
-					strId = ndxThis.Attributes.Item("id").Value
+					strId = ndxThis.Attributes("id").Value
 				Case "t"
-					strId = ndxThis.Attributes.Item("id").Value
+					strId = ndxThis.Attributes("id").Value
 				Case "edge"
-					strId = ndxThis.Attributes.Item("idref").Value
+					strId = ndxThis.Attributes("idref").Value
 			End Select
 
 			' For a node name other than nt, t or edge, strId stays empty and the query looks for
@@ -54,7 +54,7 @@ Partial Module modRu
 				Case 2
 					If arArg.Length = 1 Then
 						If ndxThis.Name = "eTree" Then
-							Return (DoLike((ndxThis.Attributes.Item("Label").Value), strCond))
+							Return (DoLike((ndxThis.Attributes("Label").Value), strCond))
 						Else
 							Return (False)
 						End If
@@ -62,7 +62,7 @@ Partial Module modRu
 					For intStart = 0 To arArg.Length - 1 Step 2
 						Select Case arArg(intStart)
 							Case "Label"
-								If DoLike((ndxThis.Attributes.Item("Label").Value), arArg(intStart + 1)) Then
+								If DoLike((ndxThis.Attributes("Label").Value), arArg(intStart + 1)) Then
 									Return (True)
 								Else
 									Continue For
@@ -76,7 +76,7 @@ Partial Module modRu
 					If arArg.Length = 1 Then
 						Select Case ndxThis.Name
 							Case "nt"
-								If DoLike(ndxThis.Attributes.Item("cat").Value, strCond) Then
+								If DoLike(ndxThis.Attributes("cat").Value, strCond) Then
 									Return (True)
 								Else
 									' If cat or pos does not match, the label of the edge pointing
@@ -84,21 +84,21 @@ Partial Module modRu
 									If CheckEdge(ndxThis, strCond) Then
 										Return (True)
 									Else
-										GoTo hell
+										Return (False)
 									End If
 								End If
 							Case "t"
-								If DoLike(ndxThis.Attributes.Item("pos").Value, strCond) Then
+								If DoLike(ndxThis.Attributes("pos").Value, strCond) Then
 									Return (True)
 								Else
 									If CheckEdge(ndxThis, strCond) Then
 										Return (True)
 									Else
-										GoTo hell
+										Return (False)
 									End If
 								End If
 							Case "edge"
-								Return (DoLike((ndxThis.Attributes.Item("label").Value), strCond))
+								Return (DoLike((ndxThis.Attributes("label").Value), strCond))
 							Case Else
 								Return (False)
 						End Select
@@ -113,7 +113,7 @@ hell:
 							Case "nt"
 								Select Case strAttrib
 									Case "cat"
-										If Not (DoLike((ndxThis.Attributes.Item("cat").Value), strCond)) Then Return (False)
+										If Not (DoLike((ndxThis.Attributes("cat").Value), strCond)) Then Return (False)
 
 									Case "label"
 										If Not (CheckEdge(ndxThis, strCond)) Then Return (False)
@@ -125,13 +125,13 @@ hell:
 							Case "t"
 								Select Case strAttrib
 									Case "word"
-										If Not (DoLike((ndxThis.Attributes.Item("word").Value), strCond)) Then Return (False)
+										If Not (DoLike((ndxThis.Attributes("word").Value), strCond)) Then Return (False)
 									Case "morph"
-										If Not (DoLike((ndxThis.Attributes.Item("morph").Value), strCond)) Then Return (False)
+										If Not (DoLike((ndxThis.Attributes("morph").Value), strCond)) Then Return (False)
 									Case "label"
 										If Not (CheckEdge(ndxThis, strCond)) Then Return (False)
 									Case "pos"
-										If Not (DoLike((ndxThis.Attributes.Item("pos").Value), strCond)) Then Return (False)
+										If Not (DoLike((ndxThis.Attributes("pos").Value), strCond)) Then Return (False)
 									Case Else
 										Return (False)
 								End Select
@@ -139,7 +139,7 @@ hell:
 							Case "edge"
 								Select Case strAttrib
 									Case "label"
-										If Not (DoLike((ndxThis.Attributes.Item("label").Value), strCond)) Then Return (False)
+										If Not (DoLike((ndxThis.Attributes("label").Value), strCond)) Then Return (False)
 									Case Else
 										Return (False)
 								End Select
@@ -166,9 +166,9 @@ hell:
 		Try
 			If ndxThis Is Nothing Then Return (False)
 			If ndxThis.Name <> "nt" AndAlso ndxThis.Name <> "t" Then Return (False)
-			ndxEdge = ndxCurrentForest.SelectSingleNode(".//edge[@idref='" & ndxThis.Attributes.Item("id").Value & "']")
+			ndxEdge = ndxCurrentForest.SelectSingleNode(".//edge[@idref='" & ndxThis.Attributes("id").Value & "']")
 			If ndxEdge Is Nothing Then Return (False)
-			Return (DoLike((ndxEdge.Attributes.Item("label").Value), strCond))
+			Return (DoLike((ndxEdge.Attributes("label").Value), strCond))
 
 		Catch ex As Exception
 			HandleErr("modRu/CheckEdge error: ", ex)
@@ -209,7 +209,7 @@ hell:
 							strId1 = NegraTerminal(strId1, "Leftmost")
 							If Not (DoOneRef(strId1, dbRef1)) Then Return (Nothing)
 							For I = 0 To ndxOthers.Count - 1
-								strId2 = ndxOthers.Item(I).Attributes.Item("id").Value
+								strId2 = ndxOthers.Item(I).Attributes("id").Value
 								' A single id that DoOneRef cannot convert stops the whole search
 								' with Nothing.
 								If Not (DoOneRef(strId2, dbRef2)) Then Return (Nothing)
@@ -220,7 +220,7 @@ hell:
 								End If
 							Next
 							For I = 0 To ndxList.Count - 1
-								strId2 = NegraTerminal(ndxList.Item(I).Attributes.Item("id").Value, "Rightmost")
+								strId2 = NegraTerminal(ndxList.Item(I).Attributes("id").Value, "Rightmost")
 								If Not (DoOneRef(strId2, dbRef2)) Then Return (Nothing)
 								If dbRef2 < dbRef1 Then
 									ReDim Preserve arReturn(intCount)
@@ -235,7 +235,7 @@ hell:
 							strId1 = NegraTerminal(strId1, "Rightmost")
 							If Not (DoOneRef(strId1, dbRef1)) Then Return (Nothing)
 							For I = 0 To ndxOthers.Count - 1
-								strId2 = ndxOthers.Item(I).Attributes.Item("id").Value
+								strId2 = ndxOthers.Item(I).Attributes("id").Value
 								If Not (DoOneRef(strId2, dbRef2)) Then Return (Nothing)
 								If dbRef2 > dbRef1 Then
 									ReDim Preserve arReturn(intCount)
@@ -244,7 +244,7 @@ hell:
 								End If
 							Next
 							For I = 0 To ndxList.Count - 1
-								strId2 = NegraTerminal(ndxList.Item(I).Attributes.Item("id").Value, "Leftmost")
+								strId2 = NegraTerminal(ndxList.Item(I).Attributes("id").Value, "Leftmost")
 								If Not (DoOneRef(strId2, dbRef2)) Then Return (Nothing)
 								If dbRef2 > dbRef1 Then
 									ReDim Preserve arReturn(intCount)
@@ -336,7 +336,7 @@ hell:
 						ndxListArray(I) = ndxList(I)
 					Case 3
 						If ndxList(I).Name = "edge" Then
-							ndxListArray(I) = NegraNode(ndxList(I).Attributes.Item("idref").Value)
+							ndxListArray(I) = NegraNode(ndxList(I).Attributes("idref").Value)
 						Else
 							ndxListArray(I) = ndxList(I)
 						End If

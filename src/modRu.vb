@@ -165,8 +165,8 @@ Partial Module modRu
                 .Item("Period") = strCurrentPeriod
                 .Item("Type") = strType
                 'The colRuDistriType is a specific collection for the Distri table that ties IDs with names
-                ' Add the new type to this collection if it isn't already there
-                colRuDistriType.AddUnique(strType, "")
+                ' Add the new type to this collection if it isn't already there, with its TypeId as Exmp
+                colRuDistriType.AddUnique(strType, colRuDistriType.Count)
                 'Get the type ID number
                 .Item("TypeId") = colRuDistriType.Find(strType)
                 .Item("Number") = intNumber
@@ -311,7 +311,7 @@ Partial Module modRu
                 ' type of a pass is always printed.
                 strPeriod = ""
                 'Add a table frame for title and other information
-                Reply.Add("<table><tr><td><b>Type<b></td>", "")
+                Reply.Add("<table><tr><td><b>Type</b></td>", "")
                 'Compile the titles for the table
                 If intPer = 0 Then
                     'The four period names
@@ -403,8 +403,8 @@ Partial Module modRu
                         Next intEnd
                     End If
                 Next intStart
+                Reply.Add("</table>", "")
             Next intPer
-            Reply.Add("</table>", "")
             'Completed
             RuArdHtml = Reply.Text
 
@@ -482,11 +482,11 @@ Partial Module modRu
                             End If
                             ' Total counts every row of this type and period whatever its Number,
                             ' so the percentages in a column can add up to less than 100.
-                            intTotal = Linq.Enumerable.Count _
+                            intTotal = System.Linq.Enumerable.Count _
                                (tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod & "'"))
                             ndxSelect2 = tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod _
                                                                            & "' AND Number >= " & intLeft & " AND Number <= " & intRight)
-                            intCount = Linq.Enumerable.Count(ndxSelect2)
+                            intCount = System.Linq.Enumerable.Count(ndxSelect2)
                             ' The "/" works on Doubles, so a period with no rows gives 0/0 and a
                             ' NaN percentage instead of an exception.
                             Reply.Add("<td>" & intCount & "</td><td>" & intTotal & "</td><td>" & Format((100 * intCount / intTotal), "0.00") & "</td>", "")
