@@ -166,6 +166,9 @@ Public Class frmDirHelp
         ' Combine basedir with new name
         GlobalVariables.strOutputDir = loc_strDirBase & "\" & strName
         tbDirOutput.Text = GlobalVariables.strOutputDir
+        ' DoInit shows the stored fields, which are returned as DirQuery and DirOutput
+        loc_strDirQuery = GlobalVariables.strQueryDir
+        loc_strDirOutput = GlobalVariables.strOutputDir
         ' Initialise
         DoInit()
       End If

@@ -49,7 +49,7 @@ Public Class frmLex
                 .SelectedIndex = 0
             End With
             loc_strPerDiv = arPerDiv(0)
-            loc_intQid = 0
+            loc_intQid = lboQCline.SelectedIndex + 1
             rbPDone.Checked = True
             rbQcOne.Checked = True
         Catch ex As Exception

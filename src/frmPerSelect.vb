@@ -48,17 +48,22 @@ Public Class frmPerSelect
     End Sub
 
     Private Sub frmPerSelect_VisibleChanged(sender As System.Object, e As System.EventArgs) Handles Me.VisibleChanged
+        ' A modal Close only hides this form: the next show starts afresh
+        If Not Me.Visible Then bInit = False
         DoInit()
     End Sub
 
     Private Sub DoInit()
         Try
             ' Both the timer and VisibleChanged call this, and the flag makes the list build only
-            ' once per dialog instance.
+            ' once per show.
             If bInit Then Exit Sub
             ' Is the window visible?
             If Me.Visible Then
                 bInit = False
+                bChanged = False
+                ' Status lets events through: the timer must not start this again meanwhile
+                Me.Timer1.Enabled = False
                 Status("Initializing...")
                 ' Make one-time preparations
                 DgvClear(loc_objPerList)

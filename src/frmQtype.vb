@@ -5,6 +5,7 @@
 Public Class frmQtype
     Private strQtypeName As String = ""                            'string identifying the corpus project type
     Private bInit As Boolean = False                               'flag indicating whether control change is triggered by init
+    Private objPTed As DgvHandle = Nothing                         'list of the settings' project types (tdlSettings.ProjectType)
     'READ-ONLY PROPERTIES====================================================START
     Public ReadOnly Property TypeName() As String
         Get
@@ -57,6 +58,8 @@ Public Class frmQtype
             End With
             '#2: Start at the name box
             Me.tbCrpName.Focus()
+            '#3: show the project types of the settings in the dgv, with the chosen name in tbProjType
+            If Not InitProjTypeEditor() Then Exit Sub
             '#3: re-select row 2 of project type dgv, just in case
             Call objPTed.SelectDgvId(2)
         Catch ex As Exception
@@ -65,6 +68,30 @@ Public Class frmQtype
         End Try
     End Sub
 
+    Private Function InitProjTypeEditor() As Boolean
+        Try
+            '#1: Clear a list that might already have been made
+            DgvClear(objPTed)
+            '#2: Define the list of project types = objPTed
+            objPTed = New DgvHandle()
+            With objPTed
+                ' Initialise over the ProjectType table of the settings
+                If Not .Init(Me, tdlSettings, "ProjectType", "ProjectTypeID", "ProjectTypeID", "Name", _
+                      "", "", "", dgvProjectType, Nothing) Then Return False
+                ' The read-only box shows the name of the selected type
+                .BindControl(tbProjType, "Name", "textbox")
+                ' Make multiselect impossible
+                dgvProjectType.MultiSelect = False
+                ' Load the values into the grid
+                .Refresh()
+            End With
+            Return True
+        Catch ex As Exception
+            '#3: report any error
+            Call HandleErr("frmQtype/InitProjTypeEditor error: ", ex)
+            Return False
+        End Try
+    End Function
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) Handles cmdCancel.Click

@@ -1103,7 +1103,7 @@ Partial Class frmSetting
         Me.Label22.Name = "Label22"
         Me.Label22.Size = New System.Drawing.Size(64, 13)
         Me.Label22.TabIndex = 6
-        Me.Label22.Text = "Ethnologue:"
+        Me.Label22.Text = "Type:"
         '
         'tbLngEthno
         '

@@ -651,8 +651,8 @@ Public Class frmSetting
   End Sub
 
   ''' <summary>
-  ''' Saving to a new location goes through SaveSettings, which writes only when bDirty is set. An
-  ''' unchanged settings set is therefore not written by this call.
+  ''' Saving to a new location goes through SaveSettings, which writes only when bDirty is set, so
+  ''' the settings are marked dirty first: the new file is written even when nothing changed.
   ''' </summary>
   Private Sub cmdSetSaveAs_Click(sender As System.Object, e As System.EventArgs) _
         Handles cmdSetSaveAs.Click
@@ -665,6 +665,9 @@ Public Class frmSetting
       End If
       ' Store the location
       SaveSetting(THIS_APPLICATION, "Settings", "Location", strSetFile)
+      ' Show it, and mark the settings dirty so that they are written even when unchanged
+      Me.tbSettingsFile.Text = strSetFile
+      MakeDirty()
       ' Save settings to this location
       SaveSettings(strSetFile, False)
     Catch ex As Exception

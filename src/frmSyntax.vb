@@ -22,6 +22,8 @@ Public Class frmSyntax
   End Sub
 
   Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+    ' Do not fire again
+    Timer1.Enabled = False
     DoInit()
   End Sub
   Private Sub DoInit()
