@@ -194,8 +194,9 @@ Partial Module modUtil
     Dim strFile As String                   ' Full name of the schema file
 
     Try
-      ' The schemas are in the program folder
+      ' The schemas are in the program folder (beside this assembly when another program hosts it)
       strFile = Path.Combine(Application.StartupPath, strSchema)
+      If (Not File.Exists(strFile)) Then strFile = Path.Combine(Path.GetDirectoryName(GetType(modUtil).Assembly.Location), strSchema)
       If (Not File.Exists(strFile)) Then
         Status("Cannot find schema " & strFile, -1)
         Return False
