@@ -162,6 +162,8 @@ Public Class DgvHandle
       loc_dvwThis = New DataView(loc_tdlThis.Tables(loc_strTable), loc_strFilter, loc_strSort, _
                                  DataViewRowState.CurrentRows)
       loc_bsThis.DataSource = loc_dvwThis
+      ' Mono's BindingSource clears the row filter of the view it gets: set it again
+      loc_dvwThis.RowFilter = loc_strFilter
       If loc_dgvThis IsNot Nothing Then
         loc_dgvThis.DataSource = loc_bsThis
         ' Columns that exist already can be set now; otherwise DgvBindingComplete does it

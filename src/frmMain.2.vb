@@ -128,7 +128,7 @@ Partial Public Class frmMain
                                     ' Read into the definition editor
                                     ReadIntoDefEditor(strMyDefFile)
                                     ' Possibly add the definition to [dgvDefList]
-                                    Dim strDefName As String = Strings.Left(strMyDefFile, InStrRev(strMyDefFile, ".") - 1)
+                                    Dim strDefName As String = Path.GetFileNameWithoutExtension(strMyDefFile)
                                     ' But select it (which will remember it as well)
                                     objDed.SelectName(strDefName)
                                     ' SetDirty
@@ -178,7 +178,7 @@ Partial Public Class frmMain
                 Dim sProjType As String = ""
                 ' First try to read from the "recent" value
                 If intProjType > 0 Then sProjType = GetProjTypeName(intProjType) Else sProjType = GetProjTypeName(2)
-                cboProjType.SelectedValue = cboProjType.FindString(sProjType)
+                cboProjType.SelectedIndex = cboProjType.FindString(sProjType)
             End If
 
             ' Add recent stuff, in case this is a new project
@@ -541,11 +541,11 @@ Partial Public Class frmMain
     Private Function SaveOne(ByVal bDoAsk As Boolean, ByVal bSaveAs As Boolean, ByVal bOverWrite As Boolean) As Boolean
         Dim sMsg As String = ""         ' Possible processing error message
         ' Possibly save current
-        Dim iQedId As Integer           ' ID selected in QueryEditor
-        Dim iCedId As Integer           ' ID selected in ConstructorEditor
-        Dim iDedId As Integer           ' ID selected in DefEditor
-        Dim iPedId As Integer           ' ID selected in PeriodEditor
-        Dim iPFedId As Integer          ' ID selected in PeriodFormatEditor
+        Dim iQedId As Integer = -1        ' ID selected in QueryEditor
+        Dim iCedId As Integer = -1        ' ID selected in ConstructorEditor
+        Dim iDedId As Integer = -1        ' ID selected in DefEditor
+        Dim iPedId As Integer = -1        ' ID selected in PeriodEditor
+        Dim iPFedId As Integer = -1       ' ID selected in PeriodFormatEditor
 
         ' Do we need to save?
         If bDirty OrElse bSaveAs Then

@@ -524,7 +524,7 @@ Partial Module modMain
     Try
       If dtrOrg Is Nothing Then Return Nothing
       If strField = "" Then Return dtrOrg
-      ReDim drNew(0)
+      ReDim drNew(-1)
       For i = 0 To dtrOrg.Length - 1
         ' Values already seen are kept as a semicolon-separated string.
         If Not IsInSemiStack(strTest, dtrOrg(i).Item(strField).ToString(), ";") Then

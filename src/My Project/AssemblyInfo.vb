@@ -5,3 +5,4 @@ Imports System.Reflection
 <Assembly: AssemblyProduct("CorpusStudio")>
 <Assembly: AssemblyVersion("1.0.0.0")>
 <Assembly: AssemblyFileVersion("1.0.0.0")>
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("CorpusStudio.Tests")>

@@ -2,8 +2,8 @@
 ' query text (scQtext) and the definition text (scDefText). ScintillaNET cannot be had here, and its
 ' native editor part does not run under Mono, so this is a plain RichTextBox that offers only the
 ' members the program calls: Text and TextChanged (inherited), Selection (Start, Length, Text,
-' BackColor) and Lines (Item, Count), whose Line has Goto, EnsureVisible and Select.
-' It does no syntax colouring and no folding.
+' BackColor) and Lines (Item, Count), whose Line has Goto, EnsureVisible and Select, and Lexing
+' (LexerName, Keywords, Colorize; Lexing.vb), which colours XQuery. It does no folding.
 
 ''' <summary>
 ''' Text editor control: a RichTextBox without word wrap, so that each line of the text is one line
@@ -14,6 +14,7 @@ Public Class Scintilla
 
     Private loc_objSelection As Selection
     Private loc_objLines As LineCollection
+    Private loc_objLexing As Lexing
 
     Public Sub New()
         MyBase.New()
@@ -23,7 +24,17 @@ Public Class Scintilla
         Me.Font = New Font(FontFamily.GenericMonospace, 9.0!)
         loc_objSelection = New Selection(Me)
         loc_objLines = New LineCollection(Me)
+        loc_objLexing = New Lexing(Me)
     End Sub
+
+    ''' <summary>
+    ''' The lexer that colours the text, with its keyword lists.
+    ''' </summary>
+    Public ReadOnly Property Lexing() As Lexing
+        Get
+            Return loc_objLexing
+        End Get
+    End Property
 
     ''' <summary>
     ''' The current selection (or the caret, when its length is 0).
