@@ -6,16 +6,24 @@ Imports CorpusStudio
 ''' The main form's start-up and the modMain parts that run the CorpusSearch query program.
 ''' </summary>
 Public Class MainTests
+  Implements IDisposable
+
+  Private ReadOnly strDir As String = Path.Combine(Path.GetTempPath(), "mn_" & Guid.NewGuid.ToString("N"))
+  Private ReadOnly objGuard As New ErrorDialogGuard
   Private Const PSD As String =
     "( (IP-MAT (NP-SBJ (PRO he)) (VBD came))" & vbCrLf & "  (ID t1,1))" & vbCrLf & vbCrLf &
     "( (IP-MAT (VBD came) (ADVP (ADV home)))" & vbCrLf & "  (ID t1,2))" & vbCrLf & vbCrLf &
     "( (IP-MAT (NP-SBJ (N John)) (VBD left))" & vbCrLf & "  (ID t1,3))" & vbCrLf
 
-  Private Function NewDir() As String
-    Dim strDir As String = Path.Combine(Path.GetTempPath(), "mn_" & Guid.NewGuid.ToString("N"))
+  Public Sub New()
     Directory.CreateDirectory(strDir)
-    Return strDir
-  End Function
+  End Sub
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    objGuard.Dispose()
+    Directory.SetCurrentDirectory(Path.GetTempPath())
+    Directory.Delete(strDir, True)
+  End Sub
 
   ' The arguments as ExecuteQueriesCsearchFast builds them for one line and one file; the build
   ' compiles the query program's stand-in beside the program (src/bin/Debug/net48/CorpusSearch)
@@ -27,7 +35,6 @@ Public Class MainTests
 
   <Fact>
   Public Sub StartUpRunsToTheStatusLine()
-    Dim strDir As String = NewDir()
     Dim strOldLoc As String = GetSetting("CorpusStudio", "Settings", "Location", "")
     Dim strOldXdg As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
     Dim frmThis As frmMain = CorpusStudio.My.MyProject.Forms.frmMain
@@ -65,7 +72,6 @@ Public Class MainTests
 
   <Fact>
   Public Sub QueryLineRunsOverPsdFileWithComplement()
-    Dim strDir As String = NewDir()
     Dim strQuery As String = Path.Combine(strDir, "subj.q")
     Dim strInput As String = Path.Combine(strDir, "t1.psd")
     Dim dtlPsd As New XmlDocument
@@ -87,7 +93,6 @@ Public Class MainTests
 
   <Fact>
   Public Sub QueryProgramErrorIsReported()
-    Dim strDir As String = NewDir()
     Dim strQuery As String = Path.Combine(strDir, "bad.q")
     Dim strInput As String = Path.Combine(strDir, "t1.psd")
     Dim dtlPsd As New XmlDocument
