@@ -17,6 +17,18 @@ Partial Public Class frmMain
     Private Const RECENT_MAX As Integer = 5         ' Number of recent projects kept
 
     ''' <summary>
+    ''' The start-up (Timer1_Tick) runs once the main window is loaded, so a form that is only made
+    ''' (and never shown) does not start it.
+    ''' </summary>
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+            Timer1.Enabled = True
+        Catch ex As Exception
+            HandleErr("frmMain/Load error: ", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Shows the construction line that is now executed on the monitor tab, and writes its command
     ''' (or, for line 0, the closing message) to the log.
     ''' </summary>

@@ -3465,7 +3465,7 @@ Partial Class frmMain
         '
         'Timer1
         '
-        Me.Timer1.Enabled = True
+        Me.Timer1.Enabled = False
         Me.Timer1.Interval = 100
         '
         'ToolTip1
