@@ -286,10 +286,13 @@ Public Class XmlForest
       For i = 0 To intFollNum
         'Find the next forest/forgrp/subforgrp
         If Not (loc_xrdFile.IsStartElement("forest") OrElse loc_xrdFile.ReadToFollowing("forest")) Then
+          ' A file with fewer forests than the following window leaves the rest of it empty
+          If i > 0 Then
+            Array.Clear(loc_arFoll, i - 1, intFollNum - i + 1)
+            Exit For
+          End If
           'Has no <forest> yet -- possibly beyond end of file or something is wrong
           frmMain.LogOutput("PsdxPerForest_FirstForest error: cannot find <forest> in file [" & strFile & "]", False)
-          ' Any forest that cannot be found fails the whole call, including one meant only for
-          ' the following window. A file therefore needs at least intFollNum + 1 forests.
           Return False
         Else
           'Fill the array for the first time

@@ -40,9 +40,9 @@ Partial Public Class frmMain
             tbMonQueryFile.Text = strQueryFile
             tbMonInputFiles.Text = strInput
             tbMonOutputFile.Text = strOutput
-            ' Line 0 carries a message instead of arguments
+            ' Line 0 carries a message instead of arguments; the query program is started by java
             If intLine > 0 Then
-                LogOutput("java " & strArgs, False)
+                LogOutput(IIf(intProjType = ProjType.psd, "java ", "") & strArgs, False)
             Else
                 LogOutput(strArgs, False)
             End If
@@ -895,7 +895,7 @@ Partial Public Class frmMain
     End Function
 
     ' Column strField of project type intType in the settings, or ""
-    Private Function GetProjTypeValue(ByVal intType As Integer, ByVal strField As String) As String
+    Friend Function GetProjTypeValue(ByVal intType As Integer, ByVal strField As String) As String
         Dim dtrType() As DataRow    ' The type
 
         Try

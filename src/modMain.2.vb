@@ -267,7 +267,7 @@ noexmp:
 
       'Init file name
       strFname = CatFilename(arQueryLine.HtmlFile, intCatLine)
-      strRes = "<html><body>Subcategory=" & intCatLine + 1 & "<br>" & vbCrLf
+      strRes = "<html><body>Subcategory=" & intCatLine & "<br>" & vbCrLf
 
       ' WriteAllText replaces any earlier file of the same name, so every run starts the category
       ' file fresh.
