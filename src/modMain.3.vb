@@ -316,7 +316,7 @@ Partial Module modMain
                                         ' speech, period and source file. The same key from
                                         ' different files is summed after the dictionary file
                                         ' is read back.
-                                        myLexList.Add(" <Lex Period=" & Chr(34) & strPeriod & Chr(34) & " Word=" & Chr(34) & XmlString(strWord) & Chr(34) & " Pos = " & Chr(34) & strPos & Chr(34) & " Freq=" & Chr(34) & iFreq & Chr(34) & "/>", "")
+                                        myLexList.Add(" <Lex Period=" & Chr(34) & strPeriod & Chr(34) & " Word=" & Chr(34) & XmlString(strWord) & Chr(34) & " Pos = " & Chr(34) & strPos & Chr(34) & " Freq=" & Chr(34) & iFreq & Chr(34) & " QCline=" & Chr(34) & iQuery + 1 & Chr(34) & "/>", "")
                                         ndItems = ndItems.NextSibling
                                     Loop
                                 Next
@@ -549,7 +549,7 @@ Partial Module modMain
                 ' Read LexList
                 If Not ReadFileXml(strDictFile, dsLex) Then Return False
                 ' Determine the lexicon list: periods / lex / pos / freq
-                arRows = dsLex.Tables("Lex").Select("", "Period ASC, Word ASC, Pos ASC")
+                arRows = dsLex.Tables("Lex").Select("", "QCline ASC, Period ASC, Word ASC, Pos ASC")
                 strPeriod = ""
                 strWord = ""
                 strPos = ""
@@ -560,9 +560,9 @@ Partial Module modMain
                     ' The sort on Period, Word and Pos puts equal keys next to each other, so
                     ' one pass can sum them. Two rows (P1, w, N, 3) and (P1, w, N, 2) give one
                     ' Lex row with Freq 5. The sort and this comparison must use the same
-                    ' three columns. Freq comes back from the XML as text, hence the CInt
+                    ' columns (and the line). Freq comes back from the XML as text, hence the CInt
                     ' conversions and the string stored back.
-                    If strPeriod = drHelp.Item("Period").ToString AndAlso strWord = drHelp.Item("Word").ToString AndAlso strPos = drHelp.Item("Pos").ToString Then
+                    If drNewSort IsNot Nothing AndAlso drNewSort.Item("QCline").ToString = drHelp.Item("QCline").ToString AndAlso strPeriod = drHelp.Item("Period").ToString AndAlso strWord = drHelp.Item("Word").ToString AndAlso strPos = drHelp.Item("Pos").ToString Then
                         'Increment the frequency
                         drNewSort("Freq") = CStr(CInt(drNewSort("Freq")) + CInt(drHelp.Item("Freq").ToString))
                     Else
@@ -575,6 +575,7 @@ Partial Module modMain
                             .Item("Word") = strWord
                             .Item("Pos") = strPos
                             .Item("Freq") = arRows(iLoop).Item("Freq").ToString
+                            .Item("QCline") = drHelp.Item("QCline")
                         End With
                     End If
                 Next

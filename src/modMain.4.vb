@@ -11,6 +11,20 @@ Partial Module modMain
   Private intLevel As Integer
   Private objOutNames As StringColl
 
+  ''' <summary>
+  ''' The hierarchy of the construction lines (tdlCrp.QC) as an HTML page of nested tables.
+  ''' </summary>
+  Public Function TreeHierarchy() As String
+    Try
+      intLevel = 0
+      objOutNames = New StringColl
+      Return "<html><body>" & OneTreeH(DatasetVariables.tdlCrp.Tables("QC"), "Source") & "</body></html>"
+    Catch ex As Exception
+      HandleErr("modMain/TreeHierarchy error: ", ex)
+      Return ""
+    End Try
+  End Function
+
   Private Function OneTreeH(ByRef tblThis As DataTable, ByVal strInput As String) As String
     ' ========================================================
     '   Purpose:    Show tree structure as hierarchical table
@@ -313,7 +327,7 @@ Partial Module modMain
         ' ends in the handler and the function returns False.
         drRes = tdlResult.Tables("General").Rows(0)
         strPath = "<p><table><tr><td>Project:</td><td>" & drRes("ProjectName").ToString() & "</td></tr>" & vbCrLf & _
-                  "<tr><td>Date:</td><td>" & Format(DateValue(drRes("Created").ToString()), "f") & "</td></tr>" & vbCrLf & _
+                  "<tr><td>Date:</td><td>" & Format(CDate(drRes("Created").ToString()), "f") & "</td></tr>" & vbCrLf & _
                   "<tr><td>Source:</td><td>" & drRes("SrcDir").ToString() & "</td></tr>" & vbCrLf & _
                   "<tr><td>Output:</td><td>" & drRes("DstDir").ToString() & "</td></tr>" & vbCrLf & _
                   "<tr><td>Query Line:</td><td><font color='red'>" & strQueryLine & "</font></td></tr>" & vbCrLf & _
@@ -391,6 +405,7 @@ Partial Module modMain
         For j = 0 To objCatOut.Count() - 1
           strCat = objCatOut.Item(j)
           intOverallCount = 0
+          strFileName = ""
           objSubCats.Add("<h2>Subcat " & strCat & "</h2><p>", "")
           objSubCats.Add("<table><tr><td><b>Number:</b></td><td><b>Period:</b></td><td><b>File name:</b></td><td><b>Count:</b></td></tr>", "")
 
@@ -615,6 +630,7 @@ Partial Module modMain
             Call Status("Period group " & k + 1, n)
             intSum = 0
             intGroupSum = 0
+            strFile = ""
             strGroup = drGroups(k)("Group").ToString()
             strGroupSel = GetGroupSelect(intDivId, strGroup, False)
             ' The group clause is wrapped in parentheses because its ORs would otherwise bind

@@ -3319,6 +3319,7 @@ Module modOview
       End If
       ' Applied again after loading, so Select filters stay case-sensitive as in InitOview.
       tdlResult.CaseSensitive = True      '-- Make this a case-sensitive dataset
+      strCurrentResFile = strFile
 
       '-- Read has been done
       Status("Results have been loaded from " & strFile, -1)

@@ -101,6 +101,7 @@ Partial Module modRu
                 strGroupMembersSql(i0) = strMemberValues
             Next
             ' aanroep
+            If colRuDistriType Is Nothing Then colRuDistriType = New StringColl
             If colRuDistriType.Count() = 0 Then
                 xDistri = tdlResult.Tables("Distri").Select("")
                 For i0 = 0 To xDistri.Length - 1
