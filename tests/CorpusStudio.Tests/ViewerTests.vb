@@ -39,6 +39,8 @@ Public Class ViewerTests
     RemoveHandler frmThis.ToolStripStatusLabel1.TextChanged, AddressOf StatusShown
     ViewerSetInit()
     frmThis.TabControl1.SelectedTab = frmThis.tpGeneral
+    strPrjSrcExt = ".psdx"
+    intProjType = 0
     Directory.Delete(strDir, True)
   End Sub
 
