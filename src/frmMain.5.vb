@@ -21,7 +21,10 @@ Partial Public Class frmMain
     ''' (and never shown) does not start it.
     ''' </summary>
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Static bLoaded As Boolean   ' Mono may raise Load again when the window handle is made anew
         Try
+            If bLoaded Then Exit Sub
+            bLoaded = True
             Timer1.Enabled = True
         Catch ex As Exception
             HandleErr("frmMain/Load error: ", ex)
