@@ -218,7 +218,7 @@ Partial Class frmDirHelp
         'cmdSuggest
         '
         Me.cmdSuggest.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.cmdSuggest.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.cmdSuggest.DialogResult = System.Windows.Forms.DialogResult.None
         Me.cmdSuggest.Location = New System.Drawing.Point(18, 211)
         Me.cmdSuggest.Name = "cmdSuggest"
         Me.cmdSuggest.Size = New System.Drawing.Size(242, 23)

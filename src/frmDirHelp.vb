@@ -224,8 +224,7 @@ Public Class frmDirHelp
   End Sub
 
   ''' <summary>
-  ''' The designer sets this button's DialogResult to Cancel, so when shown with ShowDialog the
-  ''' dialog closes with Cancel once this handler returns.
+  ''' The dialog stays open with the suggested directories, and OK takes them over.
   ''' </summary>
   Private Sub cmdSuggest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSuggest.Click
     Dim strName As String = "" ' Local name

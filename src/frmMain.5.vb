@@ -407,7 +407,7 @@ Partial Public Class frmMain
             lstRecent.RemoveAll(Function(strThis) String.Equals(strThis, strFile, StringComparison.OrdinalIgnoreCase))
             lstRecent.Insert(0, strFile)
             For intI = 1 To RECENT_MAX
-                SetTableSetting(tdlSettings, "Recent" & intI, IIf(intI <= lstRecent.Count, lstRecent(intI - 1), ""))
+                SetTableSetting(tdlSettings, "Recent" & intI, If(intI <= lstRecent.Count, lstRecent(intI - 1), ""))
             Next intI
             ' Keep them for a next session
             If strSetFile <> "" Then XmlSaveSettings(strSetFile)
@@ -832,11 +832,11 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Registers in the user's corpus languages (tdlCrpLng) the languages of the program's own
-    ''' CorpusLang.xml that are not there yet, with their period and definition files, and saves them.
+    ''' CorpusLang.xml (or of file strOwn) that are not there yet, with their period and definition
+    ''' files, and saves them.
     ''' </summary>
-    Sub CheckCrpLng()
+    Sub CheckCrpLng(Optional ByVal strOwn As String = "")
         Dim tdlOwn As DataSet = Nothing     ' The program's own languages
-        Dim strOwn As String                ' Its file
         Dim dtrNew As DataRow               ' A registered language
         Dim dtrChild As DataRow             ' One of its files
         Dim bChanged As Boolean = False     ' Something was added
@@ -847,7 +847,7 @@ Partial Public Class frmMain
             With tdlCrpLng.Tables("LangList")
                 If .Rows.Count = 0 Then .Rows.Add(.NewRow) : bChanged = True
             End With
-            strOwn = IO.Path.Combine(Application.StartupPath, "CorpusLang.xml")
+            If strOwn = "" Then strOwn = IO.Path.Combine(Application.StartupPath, "CorpusLang.xml")
             If IO.File.Exists(strOwn) AndAlso ReadDataset("CorpusLangSettings.xsd", strOwn, tdlOwn) Then
                 For Each dtrLng As DataRow In tdlOwn.Tables("Lang").Rows
                     If tdlCrpLng.Tables("Lang").Select("Name='" & dtrLng.Item("Name").ToString.Replace("'", "''") & "'").Length > 0 Then Continue For

@@ -57,6 +57,8 @@ Partial Module modUtil
       If (tdlSettings Is Nothing) Then Return False
       ' Directories and numbers
       strWorkDir = GetTableSetting(tdlSettings, "WorkDir", "")
+      ' Without a work directory of the user's, the program's folder in the documents is taken
+      If (strWorkDir = "") Then strWorkDir = GetDocDir()
       intMaxExamples = GetNumber(GetTableSetting(tdlSettings, "MaxExamples", "0"))
       intNormSize = GetNumber(GetTableSetting(tdlSettings, "NormSize", "1000"))
       bSyncExit = (GetTableSetting(tdlSettings, "SyncExit", "False") = "True")

@@ -8,7 +8,7 @@ Imports CorpusStudio
 Public Class DialogTests
 
   ' Let the dialog's timer and events run for a while
-  Private Sub Pump(ByVal intMs As Integer)
+  Friend Shared Sub Pump(ByVal intMs As Integer)
     Dim dtEnd As Date = Now.AddMilliseconds(intMs)
     While Now < dtEnd
       Application.DoEvents()

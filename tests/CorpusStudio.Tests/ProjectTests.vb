@@ -1,0 +1,160 @@
+Imports System.Reflection
+Imports CorpusStudio
+
+''' <summary>
+''' The project file jobs of the main form (save, open, recent projects, summary), its General tab
+''' and the settings that Tools > Settings changes.
+''' </summary>
+Public Class ProjectTests
+  Implements IDisposable
+
+  Private ReadOnly strDir As String = Path.Combine(Path.GetTempPath(), "pj_" & Guid.NewGuid.ToString("N"))
+  Private ReadOnly objGuard As New ErrorDialogGuard
+  Private ReadOnly frmThis As frmMain = CorpusStudio.My.MyProject.Forms.frmMain
+
+  Public Sub New()
+    Directory.CreateDirectory(strDir)
+    ' The shipped settings, in a settings file of this test
+    strSetFile = Path.Combine(strDir, "CorpusStudioSettings.xml")
+    File.Copy(BinFile("CorpusStudioSettings.xml.txt"), strSetFile)
+    tdlSettings = Nothing
+    Assert.True(ReadSettingsXML(strSetFile))
+  End Sub
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    objGuard.Dispose()
+    Directory.Delete(strDir, True)
+  End Sub
+
+  Private Function BinFile(strName As String) As String
+    Return Path.Combine(Path.GetDirectoryName(GetType(ProjectTests).Assembly.Location), strName)
+  End Function
+
+  ' Calls the private member strName of the main form
+  Private Function Run(strName As String, ParamArray arArg() As Object) As Object
+    Return GetType(frmMain).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frmThis, arArg)
+  End Function
+
+  ' A new project, made as File > New makes it after its dialog (frmProjType)
+  Private Sub NewProject()
+    strCRPfile = ""
+    Assert.True(CreateDataSet(strSchemaFile, tdlCrp))
+    Run("InitCrpSettings")
+    Assert.True(Run("InitEditors", False))
+    GetType(frmMain).GetField("bCrpInit", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frmThis, True)
+    Run("SetNewCrpInformation")
+    Run("SaveCrpInfo")
+  End Sub
+
+  <Fact>
+  Public Sub ProjectSavedAndOpenedAgainKeepsItsFields()
+    NewProject()
+    frmThis.tbName.Text = "demo"
+    frmThis.cboProjType.SelectedIndex = frmThis.cboProjType.FindStringExact("Penn-psd")
+    frmThis.tbGenPrec.Text = "3"
+    frmThis.chbLocked.Checked = False
+    frmThis.tbSource.Text = "a.psd" & vbCrLf & "b.psd"
+    Run("SetCrpDir", frmThis.tbSrcDir, strDir)
+    strCRPfile = Path.Combine(strDir, "demo.crpx")
+    Run("mnuFileSave_Click", frmThis, EventArgs.Empty)
+    Assert.True(File.Exists(strCRPfile))
+    frmThis.AdaptRecent(strCRPfile)
+    ' Another project, left without saving; the first comes back through File > Recent projects
+    NewProject()
+    frmThis.tbName.Text = "other"
+    Run("SetCrpDir", frmThis.tbSrcDir, "")
+    frmThis.SetDirty(False)
+    Run("mnuFileRecent_Click", frmThis.mnuFileRecent1, EventArgs.Empty)
+    Assert.Equal(Path.Combine(strDir, "demo.crpx"), strCRPfile)
+    Assert.Equal("demo", frmThis.tbName.Text)
+    Assert.Equal("Penn-psd", frmThis.cboProjType.Text)
+    Assert.Equal(ProjType.psd, intProjType)
+    Assert.Equal("3", frmThis.tbGenPrec.Text)
+    Assert.Equal(3, intPrecNum)
+    Assert.False(frmThis.chbLocked.Checked)
+    Assert.False(bLocked)
+    Assert.Contains("b.psd", frmThis.tbSource.Text)
+    Assert.Equal(strDir, frmThis.tbSrcDir.Text)
+    Assert.Equal(strDir, strInputDir)
+    ' Showing the project is no change to it
+    Assert.False(frmThis.Text.EndsWith("*"))
+    ' The settings file keeps the recent project
+    Assert.Contains("demo.crpx", File.ReadAllText(strSetFile))
+  End Sub
+
+  <Fact>
+  Public Sub OpeningAMissingFileKeepsTheProject()
+    NewProject()
+    Dim tdlOld As DataSet = tdlCrp
+    Assert.False(frmThis.OpenCrpFile(Path.Combine(strDir, "none.crpx")))
+    Assert.Same(tdlOld, tdlCrp)
+    Assert.Equal("", strCRPfile)
+  End Sub
+
+  <Fact>
+  Public Sub SummaryWrittenInTheOutputDirectory()
+    NewProject()
+    frmThis.tbName.Text = "demo"
+    frmThis.tbGoal.Text = "Count subjects"
+    Run("SetCrpDir", frmThis.tbDstDir, strDir)
+    strCRPfile = Path.Combine(strDir, "demo.crpx")
+    Run("mnuFilePrjSum_Click", frmThis, EventArgs.Empty)
+    Dim strText As String = File.ReadAllText(Path.Combine(strDir, "demo-summary.htm"))
+    Assert.Contains("Corpus research project demo", strText)
+    Assert.Contains("Count subjects", strText)
+  End Sub
+
+  <Fact>
+  Public Sub GeneralTabFieldIsStoredAndMarksTheProjectChanged()
+    NewProject()
+    frmThis.SetDirty(False)
+    frmThis.tbGoal.Text = "Count subjects"
+    Assert.Equal("Count subjects", GetTableSetting(tdlCrp, "Goal"))
+    Assert.EndsWith(" *", frmThis.Text)
+    frmThis.tbGenFol.Text = "4"
+    Assert.Equal(4, intFollNum)
+    Assert.Equal("4", GetTableSetting(tdlCrp, "FollNum"))
+    frmThis.chbLocked.Checked = True
+    frmThis.chbLocked.Checked = False
+    Assert.False(bLocked)
+    Assert.Equal("Unlocked", frmThis.tsLock.Text)
+    Assert.Equal("False", GetTableSetting(tdlCrp, "Locked"))
+    ' The project type brings its engine and its menus
+    frmThis.cboProjType.SelectedIndex = frmThis.cboProjType.FindStringExact("Penn-psd")
+    Assert.Equal(ProjType.psd, intProjType)
+    Assert.EndsWith("CorpusSearch", strQueryExe)
+    Assert.False(frmThis.XqueryToolStripMenuItem.Available)
+    frmThis.cboProjType.SelectedIndex = frmThis.cboProjType.FindStringExact("Xquery-psdx")
+    Assert.Equal(ProjType.psdx, intProjType)
+    Assert.Equal("", strQueryExe)
+    Assert.True(frmThis.XqueryToolStripMenuItem.Available)
+    Assert.Equal("Xquery-psdx", GetTableSetting(tdlCrp, "ProjectType"))
+  End Sub
+
+  <Fact>
+  Public Sub SettingsAppliedAreReadBack()
+    tdlCrpLng = Nothing
+    Assert.True(ReadDataset("CorpusLangSettings.xsd", BinFile("CorpusLang.xml"), tdlCrpLng))
+    strCrpLngFile = Path.Combine(strDir, "CorpusLang.xml")
+    bSyncExit = False
+    Using frm As New frmSetting
+      frm.Show()
+      DialogTests.Pump(400)
+      frm.chbSyncExit.Checked = True
+      frm.tbMaxExamples.Text = "12"
+      frm.TabControl1.SelectedTab = frm.tpLang
+      frm.tbLngDescr.Text = "Old English"
+      frm.cmdOk.PerformClick()
+    End Using
+    ' The program takes the settings over at once, and they are in the files
+    Assert.True(bSyncExit)
+    Assert.Equal(12, intMaxExamples)
+    intMaxExamples = 0
+    tdlSettings = Nothing
+    Assert.True(ReadSettingsXML(strSetFile) AndAlso ReadSettings())
+    Assert.Equal(12, intMaxExamples)
+    Dim tdlLng As DataSet = Nothing
+    Assert.True(ReadDataset("CorpusLangSettings.xsd", strCrpLngFile, tdlLng))
+    Assert.Equal("Old English", tdlLng.Tables("Lang").Rows(0).Item("Descr"))
+  End Sub
+End Class
