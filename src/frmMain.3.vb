@@ -52,8 +52,7 @@ Partial Public Class frmMain
                                 ' untouched.
                                 If .Changed Then
                                     iPer = .Period
-                                    drsPF(0).Item("PeriodId") = iPer
-                                    SetDirty(True)
+                                    PerFileToPeriod(iSel, iPer)
                                 End If
                         End Select
                     End With

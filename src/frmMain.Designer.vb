@@ -2951,7 +2951,7 @@ Partial Class frmMain
         'cboPerGroup
         '
         Me.cboPerGroup.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cboPerGroup.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboPerGroup.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDown
         Me.cboPerGroup.FormattingEnabled = True
         Me.cboPerGroup.Location = New System.Drawing.Point(360, 100)
         Me.cboPerGroup.Name = "cboPerGroup"

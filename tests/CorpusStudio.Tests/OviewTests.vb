@@ -5,7 +5,7 @@ Imports CorpusStudio
 ''' The results overview and period jobs of modOview.
 ''' </summary>
 Public Class OviewTests
-  Private Const PERIODS As String =
+  Friend Const PERIODS As String =
     "<?xml version='1.0' standalone='yes'?><CorpusPeriods><PeriodInfo>" &
     "<File>x</File><Goal>test</Goal><Comment>two periods</Comment>" &
     "<Created>2020-01-01T00:00:00</Created><Changed>2020-01-02T00:00:00</Changed>" &
