@@ -127,6 +127,19 @@ Public Class DgvHandle
   End Property
 
   ''' <summary>
+  ''' While True, the handle writes no changes of the bound controls into the table: for instance
+  ''' while the choices of a bound combo box are made again.
+  ''' </summary>
+  Public Property Busy() As Boolean
+    Get
+      Return loc_bBusy
+    End Get
+    Set(ByVal bValue As Boolean)
+      loc_bBusy = bValue
+    End Set
+  End Property
+
+  ''' <summary>
   ''' Row filter of the list, such as "LangId = 3" ("" for all rows). The bound controls then show
   ''' the current row of the filtered list.
   ''' </summary>

@@ -230,7 +230,7 @@ Partial Public Class frmMain
             DgvClear(objQed)
             objQed = New DgvHandle
             With objQed
-                .Init(Me, tdlCrp, "Query", "QueryId", "Name ASC", "Name", "", "", "", dgvQueryList, Nothing)
+                .Init(Me, tdlCrp, "Query", "QueryId", "QueryId ASC", "Name", "", "", "", dgvQueryList, Nothing)
                 .BindControl(tbQname, "Name", "textbox")
                 .BindControl(tbQfile, "File", "textbox")
                 .BindControl(tbQgoal, "Goal", "textbox")
@@ -246,7 +246,7 @@ Partial Public Class frmMain
             DgvClear(objDed)
             objDed = New DgvHandle
             With objDed
-                .Init(Me, tdlCrp, "Definition", "DefId", "Name ASC", "Name", "", "", "", dgvDefList, Nothing)
+                .Init(Me, tdlCrp, "Definition", "DefId", "DefId ASC", "Name", "", "", "", dgvDefList, Nothing)
                 .BindControl(tbDefName, "Name", "textbox")
                 .BindControl(tbDefFile, "File", "textbox")
                 .BindControl(tbDefGoal, "Goal", "textbox")
@@ -270,6 +270,7 @@ Partial Public Class frmMain
                 .BindControl(tbQcResult, "Result", "textbox")
                 .BindControl(tbQcGoal, "Goal", "textbox")
                 .BindControl(tbQcComment, "Comment", "richtext")
+                .BindControl(tbQcOutFeat, "OutFeat", "textbox")
                 .BindControl(chbQcCmp, "Cmp", "checkbox")
                 .BindControl(chbQcMother, "Mother", "checkbox")
                 .BindControl(chbQcNoExmp, "NoExmp", "checkbox")
@@ -310,8 +311,8 @@ Partial Public Class frmMain
     End Function
 
     ' The choices of the construction line combos: the queries, and the source or the output or
-    ' complement of each line
-    Private Sub FillQcCombos()
+    ' complement of each line (of each line before line intBefore, when that is given)
+    Private Sub FillQcCombos(Optional ByVal intBefore As Integer = 0)
         Try
             cboQcQuery.Items.Clear()
             For Each dtrThis As DataRow In tdlCrp.Tables("Query").Select("", "Name ASC")
@@ -319,7 +320,7 @@ Partial Public Class frmMain
             Next
             cboQcInput.Items.Clear()
             cboQcInput.Items.Add("Source")
-            For Each dtrThis As DataRow In tdlCrp.Tables("QC").Select("", "QCid ASC")
+            For Each dtrThis As DataRow In tdlCrp.Tables("QC").Select(IIf(intBefore > 0, "QCid<" & intBefore, ""), "QCid ASC")
                 cboQcInput.Items.Add(dtrThis.Item("QCid").ToString & "/out")
                 cboQcInput.Items.Add(dtrThis.Item("QCid").ToString & "/cmp")
             Next
@@ -637,25 +638,39 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Reads definition file strFile into the Definition table: the row named after the file
-    ''' (without extension), which is made when there is none. A header comment with goal and
-    ''' comment, as SynchExit writes it, fills those fields; the rest is the text.
+    ''' Reads definition file strFile into the Definition table (see ReadIntoEditor).
     ''' </summary>
     Function ReadIntoDefEditor(ByVal strFile As String) As Boolean
+        Try
+            Return ReadIntoEditor(objDed, "Definition", "DefId", strFile)
+        Catch ex As Exception
+            HandleErr("frmMain/ReadIntoDefEditor error: ", ex)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Reads definition or query file strFile into table strTable (Definition or Query) of editor
+    ''' objEd, whose id column is strIdField: the row named after the file (without extension),
+    ''' which is made when there is none. A header comment with goal and comment, as SynchExit
+    ''' writes it, fills those fields; the rest is the text.
+    ''' </summary>
+    Function ReadIntoEditor(ByVal objEd As DgvHandle, ByVal strTable As String, ByVal strIdField As String, _
+                            ByVal strFile As String) As Boolean
         Dim strText As String               ' Text of the file
         Dim strName As String               ' Name of the definition
         Dim dtrDef() As DataRow             ' Its row
         Dim mtHead As System.Text.RegularExpressions.Match   ' The header comment
 
         Try
-            If tdlCrp Is Nothing OrElse objDed Is Nothing OrElse Not IO.File.Exists(strFile) Then Return False
+            If tdlCrp Is Nothing OrElse objEd Is Nothing OrElse Not IO.File.Exists(strFile) Then Return False
             strText = IO.File.ReadAllText(strFile)
             strName = IO.Path.GetFileNameWithoutExtension(strFile)
             ' Find or make the row
-            dtrDef = tdlCrp.Tables("Definition").Select("Name='" & strName.Replace("'", "''") & "'")
+            dtrDef = tdlCrp.Tables(strTable).Select("Name='" & strName.Replace("'", "''") & "'")
             If dtrDef.Length = 0 Then
-                If Not objDed.AddNew("Name", strName) Then Return False
-                dtrDef = tdlCrp.Tables("Definition").Select("DefId=" & objDed.SelectedId())
+                If Not objEd.AddNew("Name", strName) Then Return False
+                dtrDef = tdlCrp.Tables(strTable).Select(strIdField & "=" & objEd.SelectedId())
                 If dtrDef.Length = 0 Then Return False
                 dtrDef(0).Item("Created") = IO.File.GetCreationTime(strFile)
             End If
@@ -672,10 +687,10 @@ Partial Public Class frmMain
                 .Item("Changed") = IO.File.GetLastWriteTime(strFile)
             End With
             ' Show what was read
-            objDed.DoEditDirty(True)
+            objEd.DoEditDirty(True)
             Return True
         Catch ex As Exception
-            HandleErr("frmMain/ReadIntoDefEditor error: ", ex)
+            HandleErr("frmMain/ReadIntoEditor error: ", ex)
             Return False
         End Try
     End Function

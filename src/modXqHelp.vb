@@ -126,19 +126,20 @@ Module modXqHelp
     Dim intPosEnd As Integer = 0
     Dim strLine As String = ""
 
-    ' InStr, InStrRev and Mid count from 1, while SelectionStart counts from 0, so the positions
-    ' below mix both bases.
+    ' InStr, InStrRev and Mid count from 1, while SelectionStart counts from 0: the caret at 0-based
+    ' position p stands before the 1-based character p + 1, and intPosEnd is the 1-based position
+    ' of the line end (or just after the text).
     Try
       ' Get the current position
       intPosCurr = rtb.SelectionStart
       ' Get the start of the current line
-      intPosBegin = InStrRev(rtb.Text, vbLf, intPosCurr - 1) + 1
+      intPosBegin = If(intPosCurr = 0, 0, InStrRev(rtb.Text, vbLf, intPosCurr)) + 1
       ' Get the end of the current line
-      intPosEnd = InStr(intPosCurr, rtb.Text, vbLf)
+      intPosEnd = InStr(intPosCurr + 1, rtb.Text, vbLf)
       If intPosEnd = 0 Then
         ' On last line of the text
-        intPosEnd = rtb.Text.Length
-      ElseIf Mid(rtb.Text, intPosEnd - 1, 1) = vbCr Then
+        intPosEnd = rtb.Text.Length + 1
+      ElseIf intPosEnd > 1 AndAlso Mid(rtb.Text, intPosEnd - 1, 1) = vbCr Then
         ' Accept a LF end 
         intPosEnd -= 1
       End If
@@ -151,14 +152,13 @@ Module modXqHelp
       Else
         ' the line already has some text
         ' Move to the end of the line
-        rtb.SelectionStart = intPosEnd
+        rtb.SelectionStart = intPosEnd - 1
         ' Create an empty line
         rtb.SelectionLength = 0
         ' Only a line that is exactly empty gets reused. A line holding just spaces or tabs counts
         ' as text, so a new line is added after it.
+        ' The caret then stands after the new line end, at the beginning of the empty line
         rtb.SelectedText = vbCrLf
-        ' Step to the beginning of the line
-        rtb.SelectionStart += 2
       End If
       ' True means the caret now sits on an empty line.
       Return True
@@ -180,13 +180,13 @@ Module modXqHelp
       ' Get the current position
       intPosCurr = scThis.Selection.Start
       ' Get the start of the current line
-      intPosBegin = InStrRev(scThis.Text, vbLf, intPosCurr - 1) + 1
+      intPosBegin = If(intPosCurr = 0, 0, InStrRev(scThis.Text, vbLf, intPosCurr)) + 1
       ' Get the end of the current line
-      intPosEnd = InStr(intPosCurr, scThis.Text, vbLf)
+      intPosEnd = InStr(intPosCurr + 1, scThis.Text, vbLf)
       If intPosEnd = 0 Then
         ' On last line of the text
-        intPosEnd = scThis.Text.Length
-      ElseIf Mid(scThis.Text, intPosEnd - 1, 1) = vbCr Then
+        intPosEnd = scThis.Text.Length + 1
+      ElseIf intPosEnd > 1 AndAlso Mid(scThis.Text, intPosEnd - 1, 1) = vbCr Then
         ' Accept a LF end 
         intPosEnd -= 1
       End If
@@ -199,13 +199,11 @@ Module modXqHelp
       Else
         ' the line already has some text
         ' Move to the end of the line
-        scThis.Selection.Start = intPosEnd
+        scThis.Selection.Start = intPosEnd - 1
         ' Create an empty line
         scThis.Selection.Length = 0
-        ' The two characters of vbCrLf are what the following += 2 steps over.
+        ' The caret then stands after the new line end, at the beginning of the empty line
         scThis.Selection.Text = vbCrLf
-        ' Step to the beginning of the line
-        scThis.Selection.Start += 2
       End If
       Return True
     Catch ex As Exception

@@ -12,6 +12,7 @@
  *   define: <file>                 definitions, "name: pattern" a line, used as labels
  *   ignore_nodes: <label pattern>  nodes and words left out of the search
  *                                  (default ID|CODE|COMMENT|\**)
+ *   add_to_ignore: <label pattern> more nodes and words left out, besides those of ignore_nodes
  *   print_complement: t|f          also write <output without .out>.cmp with the trees that miss
  *   print_indices: t|f             print the node numbers in the output trees
  *   remove_nodes: t|f              accepted; the output trees are always printed whole
@@ -147,6 +148,7 @@ public final class CorpusSearch {
                 case "node":
                 case "query":
                 case "ignore_nodes":
+                case "add_to_ignore":
                 case "print_complement":
                 case "print_indices":
                 case "remove_nodes":
@@ -158,7 +160,8 @@ public final class CorpusSearch {
         if (!opts.containsKey("node")) throw new IllegalArgumentException("the query file has no node: line");
         if (!opts.containsKey("query")) throw new IllegalArgumentException("the query file has no query: line");
         lblNode = new Query.Label(opts.get("node"), defs);
-        lblIgnore = new Query.Label(opts.getOrDefault("ignore_nodes", "ID|CODE|COMMENT|\\**"), defs);
+        lblIgnore = new Query.Label(opts.getOrDefault("ignore_nodes", "ID|CODE|COMMENT|\\**")
+                + (opts.containsKey("add_to_ignore") ? "|" + opts.get("add_to_ignore") : ""), defs);
         query = new Query(opts.get("query"), defs);
         bIndices = flag("print_indices");
         bComplement = flag("print_complement");
