@@ -28,7 +28,7 @@ Partial Public Class frmMain
             SaveCrpInfo()
             SetTab(tpOutMon)
             LogOutput("Executing the queries of project " & tbName.Text, False)
-            If ExecuteQueries(bErrors, mnuToolsStat.Checked) Then
+            If ExecuteQueries(bErrors, True) Then
                 strResult = strOutputDir & "\" & GetTableSetting(tdlCrp, "Name", "") & "-results.html"
                 LogOutput("Ready; the results are in " & strResult, True)
                 If GetSettingValue("SwitchOutput") = "True" Then
@@ -99,22 +99,6 @@ Partial Public Class frmMain
             Status("Ready", -1)
         Catch ex As Exception
             HandleErr("frmMain/mnuToolsPreCore error: ", ex)
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' The subcategories shown below the results overview are those of its selected line.
-    ''' </summary>
-    Private Sub dgvMonOview_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvMonOview.SelectionChanged
-        Dim drvThis As DataRowView  ' The selected line
-
-        Try
-            If objOviewCatEd Is Nothing OrElse dgvMonOview.CurrentRow Is Nothing Then Exit Sub
-            drvThis = TryCast(dgvMonOview.CurrentRow.DataBoundItem, DataRowView)
-            If drvThis Is Nothing Then Exit Sub
-            objOviewCatEd.Filter = "OviewId=" & drvThis.Item("OviewId").ToString
-        Catch ex As Exception
-            HandleErr("frmMain/dgvMonOview error: ", ex)
         End Try
     End Sub
 End Class

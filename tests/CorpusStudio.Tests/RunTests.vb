@@ -85,11 +85,12 @@ Public Class RunTests
       String.Format(CLAUSE, "(NP-SBJ (PRO he))", 1) & String.Format(CLAUSE, "(ADVP (ADV home))", 2) & String.Format(CLAUSE, "(NP-SBJ (N John))", 3),
       String.Format(CLAUSE, "(NP-SBJ (PRO she))", 1) & String.Format(CLAUSE, "(ADVP (ADV then))", 2),
       "node: IP*" & vbCrLf & "query: (IP* iDominates NP-SBJ)" & vbCrLf)
-    Assert.True(ExecuteQueries(bErrors, False))
+    Assert.True(ExecuteQueries(bErrors, True))
     Assert.Equal(2, Count("O1"))
     Assert.Equal(1, Count("M1"))
     Assert.Equal(3, tdlResult.Tables("Result").Rows.Count)
     Assert.Contains("John", File.ReadAllText(Path.Combine(strDir, "proj-results.html")))
+    Assert.Contains("Normalized_Mean", File.ReadAllText(Path.Combine(strDir, "proj-results.html")))
     Assert.True(File.Exists(Path.Combine(strDir, "proj-results.xml")))
     ' The query file made for the run is gone
     Assert.False(File.Exists(Path.Combine(strDir, "temp_hits.q")))
@@ -102,7 +103,7 @@ Public Class RunTests
     MakeProject(ProjType.psdx, ".psdx", Psdx("the king", "he"), Psdx("the old man", "a dog", "she"),
       "for $t in .//eTree[@Label='NP-SBJ']" & vbCrLf & "where ru:words($t/@Id) > $min" & vbCrLf & "return ru:back($t, 'long')",
       "declare variable $min := 1;")
-    Assert.True(ExecuteQueries(bErrors, False))
+    Assert.True(ExecuteQueries(bErrors, True))
     Assert.Equal(1, Count("O1"))
     Assert.Equal(2, Count("M1"))
     Assert.Equal(New Object() {"2", "12"}, tdlResult.Tables("Result").Select("TextID='textB'", "ResId ASC").Select(Function(r) r.Item("eTreeId").ToString).ToArray())
@@ -118,7 +119,7 @@ Public Class RunTests
     MakeProject(ProjType.psdx, ".psdx", Psdx("he"), Psdx("she"),
       "for $t in .//eTree" & vbCrLf & "where ru:words($t/@Id) > (1" & vbCrLf & "return $t",
       "declare variable $min := 1;" & vbCrLf & "(: two lines :)")
-    Assert.False(ExecuteQueries(bErrors, False))
+    Assert.False(ExecuteQueries(bErrors, True))
     Assert.True(bErrors)
     Dim dtrErr As DataRow = tdlQerr.Tables("entry").Rows(0)
     Assert.Equal("query", dtrErr.Item("Type"))
