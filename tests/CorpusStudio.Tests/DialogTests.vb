@@ -202,8 +202,7 @@ Public Class DialogTests
   <Fact>
   Public Sub Setting_ApplyWritesTheSettingsFile()
     Dim strDir As String = TempDir()
-    Dim strExeDir As String = Path.GetDirectoryName(GetType(frmSetting).Assembly.Location)
-    Dim strDefaults As String = Path.Combine(strExeDir, "CorpusStudioSettings.xml.txt")
+    Dim strDefaults As String = BinFile("CorpusStudioSettings.xml.txt")
     Dim strText As String
 
     ' The shipped default settings, with one project type of the user
@@ -214,8 +213,8 @@ Public Class DialogTests
     tdlSettings.Tables("ProjectType").Rows.Add(6, "My-type")
     tdlSettings.Tables("ProjectType").Rows(5).SetParentRow(tdlSettings.Tables("ProjectTypeList").Rows(0))
     tdlCrpLng = New DataSet
-    tdlCrpLng.ReadXmlSchema(Path.Combine(strExeDir, "CorpusLangSettings.xsd"))
-    tdlCrpLng.ReadXml(Path.Combine(strExeDir, "CorpusLang.xml"))
+    tdlCrpLng.ReadXmlSchema(BinFile("CorpusLangSettings.xsd"))
+    tdlCrpLng.ReadXml(BinFile("CorpusLang.xml"))
     strCrpLngFile = Path.Combine(strDir, "CorpusLang.xml")
     Using frm As New frmSetting
       frm.Show()

@@ -25,11 +25,9 @@ Public Class MainTests
     Directory.Delete(strDir, True)
   End Sub
 
-  ' The arguments as ExecuteQueriesCsearchFast builds them for one line and one file; the build
-  ' compiles the query program's stand-in beside the program (src/bin/Debug/net48/CorpusSearch)
+  ' The arguments as ExecuteQueriesCsearchFast builds them for one line and one file
   Private Function CsArgs(strQuery As String, strInput As String, strOut As String) As String
-    Dim strExe As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(MainTests).Assembly.Location),
-                                                         "..", "..", "..", "..", "..", "src", "bin", "Debug", "net48", "CorpusSearch"))
+    Dim strExe As String = QueryProgramDir()
     Return "-classpath """ & strExe & """ csearch/CorpusSearch """ & strQuery & """ """ & strInput & """ -out """ & strOut & ".out"" "
   End Function
 
@@ -45,7 +43,7 @@ Public Class MainTests
       For Each strName As String In New String() {"CorpusStudioSettings.xml.txt", "CorpusLang.xml", "CorpusLangSettings.xsd", "Qerror.xsd"}
         Dim strTo As String = Path.Combine(System.Windows.Forms.Application.StartupPath, strName)
         If Not File.Exists(strTo) Then
-          File.Copy(Path.Combine(Path.GetDirectoryName(GetType(MainTests).Assembly.Location), strName), strTo)
+          File.Copy(BinFile(strName), strTo)
           lstCopied.Add(strTo)
         End If
       Next
@@ -111,7 +109,7 @@ Public Class MainTests
     Dim frmThis As frmMain = CorpusStudio.My.MyProject.Forms.frmMain
     Dim strMsg As String = ""
     tdlCrp = New DataSet
-    tdlCrp.ReadXmlSchema(Path.Combine(Path.GetDirectoryName(GetType(MainTests).Assembly.Location), "CorpusResearchProject.xsd"))
+    tdlCrp.ReadXmlSchema(BinFile("CorpusResearchProject.xsd"))
     tdlCrp.Tables("Query").Rows.Add(1, "subj")
     tdlCrp.Tables("QC").Rows.Add(1, "Source", "subj", "out1")
     tdlCrp.Tables("QC").Rows.Add(2, "1/out", "subj", "out2")

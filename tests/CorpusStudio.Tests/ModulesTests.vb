@@ -95,7 +95,7 @@ Public Class ModulesTests
 
   <Fact>
   Public Sub Settings_DefaultsFillTheGlobals()
-    Dim strDefaults As String = Path.Combine(Path.GetDirectoryName(GetType(DgvHandle).Assembly.Location), "CorpusStudioSettings.xml.txt")
+    Dim strDefaults As String = BinFile("CorpusStudioSettings.xml.txt")
 
     DatasetVariables.tdlSettings = Nothing
     GlobalVariables.intProjType = ProjType.psd
@@ -111,7 +111,7 @@ Public Class ModulesTests
 
   <Fact>
   Public Sub Settings_SavedAndReadBackKeepValuesAndTypes()
-    Dim strDefaults As String = Path.Combine(Path.GetDirectoryName(GetType(DgvHandle).Assembly.Location), "CorpusStudioSettings.xml.txt")
+    Dim strDefaults As String = BinFile("CorpusStudioSettings.xml.txt")
     Dim strFile As String = Path.Combine(strDir, "CorpusStudioSettings.xml")
 
     DatasetVariables.tdlSettings = Nothing

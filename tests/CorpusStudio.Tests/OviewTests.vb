@@ -19,10 +19,6 @@ Public Class OviewTests
     "<Member><MemberId>2</MemberId><DivisionId>1</DivisionId><PeriodId>2</PeriodId><Period>M1</Period><Group>early</Group><Order>2</Order></Member>" &
     "</Division></PeriodInfo></CorpusPeriods>"
 
-  Private Function BinFile(strName As String) As String
-    Return Path.Combine(Path.GetDirectoryName(GetType(OviewTests).Assembly.Location), strName)
-  End Function
-
   Private Function NewDir() As String
     Dim strDir As String = Path.Combine(Path.GetTempPath(), "ov_" & Guid.NewGuid.ToString("N"))
     Directory.CreateDirectory(strDir)

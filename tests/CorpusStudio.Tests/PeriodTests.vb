@@ -41,10 +41,6 @@ Public Class PeriodTests
     Directory.Delete(strDir, True)
   End Sub
 
-  Private Function BinFile(strName As String) As String
-    Return Path.Combine(Path.GetDirectoryName(GetType(PeriodTests).Assembly.Location), strName)
-  End Function
-
   Private Function FileRow(intFileId As Integer) As DataRow
     Return tdlCrp.Tables("PeriodFile").Select("FileId=" & intFileId)(0)
   End Function

@@ -26,10 +26,6 @@ Public Class ProjectTests
     Directory.Delete(strDir, True)
   End Sub
 
-  Private Function BinFile(strName As String) As String
-    Return Path.Combine(Path.GetDirectoryName(GetType(ProjectTests).Assembly.Location), strName)
-  End Function
-
   ' Calls the private member strName of the main form
   Private Function Run(strName As String, ParamArray arArg() As Object) As Object
     Return GetType(frmMain).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frmThis, arArg)

@@ -158,7 +158,7 @@ Public Class RuTests
   Public Sub PeriodGroupOfCurrentPeriod()
     LoadForest(PSDX, "//forest[1]", ProjType.psdx)
     tdlCrp = New DataSet
-    tdlCrp.ReadXmlSchema(Path.Combine(Path.GetDirectoryName(GetType(RuTests).Assembly.Location), "CorpusResearchProject.xsd"))
+    tdlCrp.ReadXmlSchema(BinFile("CorpusResearchProject.xsd"))
     Dim dtrDiv As DataRow = tdlCrp.Tables("Division").NewRow
     dtrDiv.Item("Name") = "rough"
     tdlCrp.Tables("Division").Rows.Add(dtrDiv)

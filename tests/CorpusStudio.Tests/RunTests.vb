@@ -25,10 +25,6 @@ Public Class RunTests
     Directory.Delete(strDir, True)
   End Sub
 
-  Private Function BinFile(strName As String) As String
-    Return Path.Combine(Path.GetDirectoryName(GetType(RunTests).Assembly.Location), strName)
-  End Function
-
   ' A project of type intType over the files textA and textB (strExt) with one line: query strQuery
   ' on the source, its hits tagged "Hits"; the definition (when given) goes before the query
   Private Sub MakeProject(intType As Integer, strExt As String, strA As String, strB As String, strQuery As String, Optional strDef As String = "")
@@ -39,7 +35,7 @@ Public Class RunTests
     tdlSettings = Nothing
     Assert.True(ReadSettingsXML(BinFile("CorpusStudioSettings.xml.txt")))
     tdlSettings.Tables("ProjectType").Select("ProjectTypeID=1")(0).Item("Exe") =
-      Path.GetFullPath(Path.Combine(Path.GetDirectoryName(BinFile("x")), "..", "..", "..", "..", "..", "src", "bin", "Debug", "net48", "CorpusSearch"))
+      QueryProgramDir()
     intProjType = intType
     Assert.True(CreateDataSet(strSchemaFile, tdlCrp))
     tdlCrp.Tables("General").Rows.Add(tdlCrp.Tables("General").NewRow)
