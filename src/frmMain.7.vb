@@ -302,9 +302,7 @@ Partial Public Class frmMain
                 Status("There is no complement file " & strFile & ": the line must make a complement, as a mother query, and the queries must have run", -1)
                 Exit Sub
             End If
-            tbOutFileName.Text = strFile
-            tbOutput.Text = IO.File.ReadAllText(strFile)
-            SetTab(tpOutView)
+            ShowOutFile(strFile)
         Catch ex As Exception
             HandleErr("frmMain/cmdCmpOpen_Click error: ", ex)
         End Try
