@@ -134,16 +134,37 @@ Partial Public Class frmMain
     ''' Shows on the results page where the hits of the selected construction line are.
     ''' </summary>
     Private Sub cmdOutLocations_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOutLocations.Click
+        Dim intOutId As Integer = SelectedOutId()   ' The output line of the selected line
+
         Try
-            If objQCed Is Nothing OrElse objQCed.SelectedId() < 0 Then
-                Status("First select a line in the Query constructor", -1)
-                Exit Sub
-            End If
-            If ShowOutLocations(objQCed.SelectedId()) Then SetTab(tpResults)
+            If intOutId > 0 AndAlso ShowOutLocations(intOutId) Then SetTab(tpResults)
         Catch ex As Exception
             HandleErr("frmMain/cmdOutLocations_Click error: ", ex)
         End Try
     End Sub
+
+    ' The output line (OutId) of the construction line selected: a run numbers its output lines
+    ' from 1 over the lines that have an Output name. 0 when no line is selected or the line has
+    ' no output; the status line says so.
+    Private Function SelectedOutId() As Integer
+        Dim arQC() As DataRow       ' The lines with an output up to the selected one
+
+        Try
+            If objQCed Is Nothing OrElse objQCed.SelectedId() < 0 Then
+                Status("First select a line in the Query constructor", -1)
+                Return 0
+            End If
+            arQC = tdlCrp.Tables("QC").Select("QCid<=" & objQCed.SelectedId() & " AND Output<>''", "QCid ASC")
+            If arQC.Length = 0 OrElse CInt(arQC(arQC.Length - 1).Item("QCid")) <> objQCed.SelectedId() Then
+                Status("Line " & objQCed.SelectedId() & " has no output", -1)
+                Return 0
+            End If
+            Return arQC.Length
+        Catch ex As Exception
+            HandleErr("frmMain/SelectedOutId error: ", ex)
+            Return 0
+        End Try
+    End Function
 
     ''' <summary>
     ''' Shows an output file chosen by the user.
@@ -209,15 +230,13 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub cmdOutCreateDb_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOutCreateDb.Click
         Dim strFile As String = ""  ' The database file
+        Dim intOutId As Integer = SelectedOutId()   ' The output line of the selected line
 
         Try
-            If objQCed Is Nothing OrElse objQCed.SelectedId() < 0 Then
-                Status("First select a line in the Query constructor", -1)
-                Exit Sub
-            End If
+            If intOutId <= 0 Then Exit Sub
             If Not DataLoaded() AndAlso Not LoadResults("There are no results available. Would you like to load them?") Then Exit Sub
             If Not InitOutDb() Then Exit Sub
-            If CopyOutToDb(objQCed.SelectedId(), strFile) Then
+            If CopyOutToDb(intOutId, strFile) Then
                 LogOutput("Results database made: " & strFile, False)
                 Status("Results database saved in: " & strFile, -1)
             End If

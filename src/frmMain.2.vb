@@ -24,8 +24,9 @@ Partial Public Class frmMain
                 SaveOne(True, True, True)
                 bDirty = False
             End If
-            ' Empty the crp file
+            ' Empty the crp file, and the period file until one is chosen or read
             strCRPfile = ""
+            strPeriodFile = ""
             ' Make a new set of tables
             If Not CreateDataSet(strSchemaFile, tdlCrp) Then Exit Sub
             ' initialise common settings

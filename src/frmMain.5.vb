@@ -211,7 +211,8 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Makes the editors on the tables of a new or opened project tdlCrp: queries, definitions,
     ''' construction lines with their database features, variables and the period editors.
-    ''' bIsXquery tells whether the project type runs XQuery.
+    ''' bIsXquery tells whether the project type runs XQuery. Nothing of the results of the project
+    ''' before stays: its loaded results, their overview grids and the tree are emptied.
     ''' </summary>
     Private Function InitEditors(ByRef bIsXquery As Boolean) As Boolean
         Dim dtrType() As DataRow    ' Project types
@@ -306,6 +307,12 @@ Partial Public Class frmMain
             End With
             ' Periods
             InitPerEditor()
+            ' The results of the project before
+            tdlResult = Nothing
+            strCurrentResFile = ""
+            DgvClear(objOviewEd)
+            DgvClear(objOviewCatEd)
+            tvTree.Nodes.Clear()
             Return True
         Catch ex As Exception
             HandleErr("frmMain/InitEditors error: ", ex)

@@ -94,8 +94,8 @@ Partial Public Class frmMain
             SetCrpDir(tbQueryDir, GetTableSetting(tdlCrp, "QueryDir", ""))
             SetCrpDir(tbDstDir, GetTableSetting(tdlCrp, "DstDir", ""))
             tbSource.Text = GetTableSetting(tdlCrp, "Source", "")
-            ' The period file of the project
-            If tdlCrp.Tables("PeriodInfo").Rows.Count > 0 Then strPeriodFile = tdlCrp.Tables("PeriodInfo").Rows(0).Item("File").ToString
+            ' The period file of the project (none for a project without periods)
+            strPeriodFile = If(tdlCrp.Tables("PeriodInfo").Rows.Count > 0, tdlCrp.Tables("PeriodInfo").Rows(0).Item("File").ToString, "")
         Catch ex As Exception
             HandleErr("frmMain/ShowCrpInfo error: ", ex)
         End Try

@@ -601,10 +601,21 @@ Partial Public Class frmMain
 
     ' The dialog for a new query (bNew) or for the selected one, and the query it asks for
     Private Function QueryAsk(ByVal bNew As Boolean) As Boolean
+        Dim strDef As String        ' Definition file of the query
+        Dim arDef() As DataRow      ' The definition kept in it
+
         Try
             If Not EdReady(objQed) OrElse Not (bNew OrElse objQed.SelectedId() >= 0) Then Return False
             Using frmThis As New frmQname
-                If Not bNew Then frmThis.tbName.Text = tbQname.Text
+                If Not bNew Then
+                    frmThis.tbName.Text = tbQname.Text
+                    ' The dialog starts from the options that the query's lines hold
+                    strDef = QueryOption(scQtext.Text, "define")
+                    arDef = tdlCrp.Tables("Definition").Select("File='" & strDef.Replace("'", "''") & "'")
+                    frmThis.StartFrom(QueryOption(scQtext.Text, "node"), QueryOption(scQtext.Text, "add_to_ignore"), _
+                                      If(arDef.Length > 0, arDef(0).Item("Name").ToString, IO.Path.GetFileNameWithoutExtension(strDef)), _
+                                      QueryOption(scQtext.Text, "remove_nodes") = "t", QueryOption(scQtext.Text, "print_indices") = "t")
+                End If
                 If frmThis.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return False
                 If QuerySet(bNew, frmThis.Qname, frmThis.Node, frmThis.Ignore, frmThis.Definition, _
                             frmThis.RemoveNodes, frmThis.PrintIndices, frmThis.Dbase) Then Return True
@@ -661,8 +672,8 @@ Partial Public Class frmMain
 
     ' The text of a query. For CorpusSearch: the option lines (definition file, node, nodes to
     ' ignore too, remove nodes, print indices) above strBody, which loses its own such lines; a
-    ' new query gets the project type's default query, or one that finds every node. For XQuery a
-    ' new query is the default query or one that returns every node (or database result).
+    ' new query gets one that finds every node. For XQuery a new query is the project type's
+    ' default query or one that returns every node (or database result).
     Private Function QueryText(ByVal strBody As String, ByVal strNode As String, ByVal strIgnore As String, _
                                ByVal strDef As String, ByVal bRemove As Boolean, ByVal bIndices As Boolean, _
                                ByVal bDbase As Boolean) As String
@@ -671,8 +682,9 @@ Partial Public Class frmMain
         Dim arDef() As DataRow      ' The definition
 
         Try
-            If strBody = "" Then strBody = GetProjTypeValue(intProjType, "DefaultQuery")
             If GetProjTypeValue(intProjType, "Engine") = "Xquery" Then
+                ' Only XQuery project types have a default query
+                If strBody = "" Then strBody = GetProjTypeValue(intProjType, "DefaultQuery")
                 If strBody <> "" Then Return strBody
                 Return "for $search in " & IIf(bDbase, "//Result", IIf(intProjType = ProjType.negra, "//nt", "//eTree")) & vbCrLf & _
                        "  return ru:back($search)" & vbCrLf
@@ -692,6 +704,18 @@ Partial Public Class frmMain
                                            RegexOptions.Multiline Or RegexOptions.IgnoreCase)
         Catch ex As Exception
             HandleErr("frmMain/QueryText error: ", ex)
+            Return ""
+        End Try
+    End Function
+
+    ' The value of option line strName ("node: IP*") of CorpusSearch query text strText; "" when
+    ' the text has no such line
+    Private Function QueryOption(ByVal strText As String, ByVal strName As String) As String
+        Try
+            Return Regex.Match(strText, "^[ \t]*" & strName & "[ \t]*:[ \t]*(.*?)[ \t]*\r?$", _
+                               RegexOptions.Multiline Or RegexOptions.IgnoreCase).Groups(1).Value
+        Catch ex As Exception
+            HandleErr("frmMain/QueryOption error: ", ex)
             Return ""
         End Try
     End Function

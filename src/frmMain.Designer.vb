@@ -1356,6 +1356,7 @@ Partial Class frmMain
         Me.tbSrcDir.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.tbSrcDir.Location = New System.Drawing.Point(130, 8)
         Me.tbSrcDir.Name = "tbSrcDir"
+        Me.tbSrcDir.ReadOnly = True
         Me.tbSrcDir.Size = New System.Drawing.Size(758, 20)
         Me.tbSrcDir.TabIndex = 1
         '
@@ -1383,6 +1384,7 @@ Partial Class frmMain
         Me.tbQueryDir.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.tbQueryDir.Location = New System.Drawing.Point(130, 37)
         Me.tbQueryDir.Name = "tbQueryDir"
+        Me.tbQueryDir.ReadOnly = True
         Me.tbQueryDir.Size = New System.Drawing.Size(758, 20)
         Me.tbQueryDir.TabIndex = 4
         '
@@ -1410,6 +1412,7 @@ Partial Class frmMain
         Me.tbDstDir.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.tbDstDir.Location = New System.Drawing.Point(130, 66)
         Me.tbDstDir.Name = "tbDstDir"
+        Me.tbDstDir.ReadOnly = True
         Me.tbDstDir.Size = New System.Drawing.Size(758, 20)
         Me.tbDstDir.TabIndex = 7
         '

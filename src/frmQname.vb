@@ -5,6 +5,9 @@ Public Class frmQname
     Private strNode As String = ""
     Private strIgnore As String = ""
     Private strDefinition As String = ""
+    Private loc_bStart As Boolean = False       ' A query is changed: the dialog starts from its options
+    Private loc_bRemove As Boolean = False      ' Its remove nodes flag
+    Private loc_bIndices As Boolean = False     ' Its print indices flag
 
     Public ReadOnly Property Qname() As String
         Get
@@ -47,6 +50,24 @@ Public Class frmQname
             Dbase = chbDbase.Checked
         End Get
     End Property
+
+    ''' <summary>
+    ''' The dialog starts from the node, nodes to ignore, definition and flags of a query that is
+    ''' changed, instead of the defaults of a new query.
+    ''' </summary>
+    Public Sub StartFrom(ByVal strStartNode As String, ByVal strStartIgnore As String, ByVal strStartDef As String, _
+                         ByVal bStartRemove As Boolean, ByVal bStartIndices As Boolean)
+        Try
+            strNode = strStartNode
+            strIgnore = strStartIgnore
+            strDefinition = strStartDef
+            loc_bRemove = bStartRemove
+            loc_bIndices = bStartIndices
+            loc_bStart = True
+        Catch ex As Exception
+            HandleErr("frmQname/StartFrom error: ", ex)
+        End Try
+    End Sub
 
     Private Sub cmdOk_Click(sender As Object, e As EventArgs) Handles cmdOk.Click
         Try
@@ -100,6 +121,15 @@ Public Class frmQname
                 .DataSource = bsDefinition
                 .ValueMember = "Name"
             End With
+            ' A query that is changed keeps what the user does not change
+            If loc_bStart Then
+                If strNode <> "" Then tbNode.Text = strNode
+                tbIgnore.Text = strIgnore
+                chbRemoveNodes.Checked = loc_bRemove
+                chbPrintIndices.Checked = loc_bIndices
+                cboDef.SelectedValue = strDefinition
+                If strDefinition = "" Then cboDef.SelectedIndex = -1
+            End If
             With ToolTip1
                 .SetToolTip(tbIgnore, "Nodes or tokens that are to be ignored")
                 .SetToolTip(tbNode, "The node(s) to start looking for the query - typically IP* or IP-MAT*")

@@ -397,7 +397,7 @@ Partial Module modMain
                 strCount = dtrOview.Item("Count").ToString
                 If strCat <> "" Then
                     arCat = tdlResult.Tables("Cat").Select("OviewId=" & dtrOview.Item("OviewId").ToString & " AND Name='" & strCat.Replace("'", "''") & "'")
-                    strCount = IIf(arCat.Length = 0, "0", arCat(0).Item("Count").ToString)
+                    strCount = If(arCat.Length = 0, "0", arCat(0).Item("Count").ToString)
                 End If
                 If Not bNoExmp Then strCount = "<a href='#" & GetAnchor(strName, dtrOview.Item("Period").ToString) & "'>" & strCount & "</a>"
                 colHtml.Add("<td align=center>" & strCount & "</td>", "")

@@ -77,6 +77,8 @@ Partial Module modUtil
         dtrType = tdlSettings.Tables("ProjectType").Select("Exe <> ''", "ProjectTypeID ASC")
       End If
       If (dtrType.Length > 0) Then strExe = dtrType(0).Item("Exe").ToString
+      ' A chosen type brings the extension of its source files
+      If (intProjType > 0) AndAlso (dtrType.Length > 0) Then strSrcExt = dtrType(0).Item("SrcExt").ToString
       ' A relative path is relative to the program folder
       If (strExe <> "") AndAlso (Not Path.IsPathRooted(strExe)) Then
         strExe = Path.GetFullPath(Path.Combine(Application.StartupPath, strExe))

@@ -47,6 +47,15 @@ Namespace My
                 Me("GenActionInet") = value
             End Set
         End Property
+
+        ' Under Mono, Save writes a setting that was not set as an empty value: each is set to
+        ' what it holds (its default, when the user never changed it) before it is saved
+        Public Overrides Sub Save()
+            For Each prpThis As Global.System.Configuration.SettingsProperty In Properties
+                Me(prpThis.Name) = Me(prpThis.Name)
+            Next
+            MyBase.Save()
+        End Sub
     End Class
 End Namespace
 

@@ -133,6 +133,25 @@ Public Class ModulesTests
   End Sub
 
   <Fact>
+  Public Sub Settings_UserFlagsNeverChangedKeepTheirDefaultsWhenSaved()
+    ' A first run, with no stored values, reads the flags and saves them at its exit; the next start
+    ' reads them
+    For Each strFile As String In Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "user.config", SearchOption.AllDirectories)
+      ' The user settings of the test runner, not of any other program
+      If strFile.Contains(AppDomain.CurrentDomain.FriendlyName & "_") Then File.Delete(strFile)
+    Next
+    With CorpusStudio.My.MySettings.Default
+      .Reload()
+      Assert.Equal("True", .GenSyntaxColoring)
+      .Save()
+      .Reload()
+      Assert.Equal("True", .GenSyntaxColoring)
+      Assert.Equal("True", .UpdStartup)
+      Assert.Equal("False", .GenActionInet)
+    End With
+  End Sub
+
+  <Fact>
   Public Sub ContingencyTable_FisherTwoTailed()
     Assert.Equal(0.4857142857, New FalseDiscoveryRateClasses.ContingencyTable(3, 1, 1, 3).getFisher2TailPermutationTest(), 0.000000001)
     Assert.Equal(0.034965035, New FalseDiscoveryRateClasses.ContingencyTable(8, 2, 1, 5).getFisher2TailPermutationTest(), 0.000000001)

@@ -79,6 +79,33 @@ Public Class ProjectTests
   End Sub
 
   <Fact>
+  Public Sub NewProjectTakesTheSourceExtensionOfItsType()
+    intProjType = ProjType.psd
+    NewProject()
+    Assert.Equal(".psd", frmThis.tbGenInpExt.Text)
+    Assert.Equal("*.psd", frmThis.tbSource.Text)
+    Assert.Equal(".psd", GetTableSetting(tdlCrp, "InpExt"))
+  End Sub
+
+  <Fact>
+  Public Sub OpenedProjectHasNothingOfThePeriodFileAndResultsBefore()
+    ' A project without periods
+    NewProject()
+    strCRPfile = Path.Combine(strDir, "b.crpx")
+    Run("mnuFileSave_Click", frmThis, EventArgs.Empty)
+    ' The project before had a period file, loaded results and their tree
+    strPeriodFile = Path.Combine(strDir, "per2.xml")
+    tdlResult = New DataSet
+    strCurrentResFile = Path.Combine(strDir, "a-results.xml")
+    MakeTree(frmThis.tvTree)
+    Assert.True(frmThis.OpenCrpFile(strCRPfile))
+    Assert.Equal("", strPeriodFile)
+    Assert.Null(tdlResult)
+    Assert.Equal("", strCurrentResFile)
+    Assert.Equal(0, frmThis.tvTree.Nodes.Count)
+  End Sub
+
+  <Fact>
   Public Sub OpeningAMissingFileKeepsTheProject()
     NewProject()
     Dim tdlOld As DataSet = tdlCrp

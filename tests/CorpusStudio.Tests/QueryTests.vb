@@ -94,6 +94,36 @@ Public Class QueryTests
   End Sub
 
   <Fact>
+  Public Sub NewCorpusSearchQueryAfterTheSettingsWereApplied()
+    ' Tools > Settings puts a sentence in the default query of a CorpusSearch type, and Apply keeps it
+    Assert.True(ReadSettingsXML(BinFile("CorpusStudioSettings.xml.txt")))
+    tdlSettings.Tables("ProjectType").Select("ProjectTypeID=1")(0).Item("DefaultQuery") = "(You cannot define a default text for a CorpusSearch engine project)"
+    Assert.True(frmThis.QuerySet(True, "after", "IP*", "", "", False, False, False))
+    Assert.Contains("query: (IP* exists)", frmThis.scQtext.Text)
+    Assert.DoesNotContain("You cannot", frmThis.scQtext.Text)
+  End Sub
+
+  <Fact>
+  Public Sub ChangedQueryKeepsTheOptionsNotChangedInTheDialog()
+    Dim tmrUser As New Windows.Forms.Timer With {.Interval = 600}
+    Assert.True(frmThis.QuerySet(True, "psq1", "IP-MAT*", "CODE", "", False, False, False))
+    ' The user gives the query only a new name in the dialog of Query > Change
+    AddHandler tmrUser.Tick, Sub()
+                               For Each frmQ As frmQname In Windows.Forms.Application.OpenForms.OfType(Of frmQname)().ToArray()
+                                 tmrUser.Stop()
+                                 frmQ.tbName.Text = "psq2"
+                                 frmQ.cmdOk.PerformClick()
+                               Next
+                             End Sub
+    tmrUser.Start()
+    Assert.True(GetType(frmMain).GetMethod("QueryAsk", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frmThis, New Object() {False}))
+    Assert.Equal("psq2", frmThis.tbQname.Text)
+    Assert.Contains("node: IP-MAT*", frmThis.scQtext.Text)
+    Assert.Contains("add_to_ignore: CODE", frmThis.scQtext.Text)
+    Assert.Contains("print_indices: f", frmThis.scQtext.Text)
+  End Sub
+
+  <Fact>
   Public Sub ConstructorLineTakesAnEarlierOutput()
     frmThis.QuerySet(True, "subj", "IP*", "", "", False, False, False)
     frmThis.mnuQCadd.PerformClick()

@@ -203,11 +203,13 @@ Public Class ResultsTests
     Assert.Contains(Row("<tr><td>she</td><td>PRO</td>", 0, 4, 4), strHtml)
   End Sub
 
-  ' The construction editor of the open project, with its first line selected
+  ' The construction editor of the open project, with its first line selected; the project's
+  ' results are loaded again, as the editors of a project start without results
   Private Sub InitEditors()
     ' No project types are read here
     tdlSettings = Nothing
     GetType(frmMain).GetMethod("InitEditors", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frmThis, New Object() {False})
+    Click("mnuToolsResults_Click")
   End Sub
 
   <Fact>
@@ -244,6 +246,23 @@ Public Class ResultsTests
     Assert.Equal(5, tdlDb.Tables("Result").Rows.Count)
     Assert.Equal(3, tdlDb.Tables("PeriodFile").Rows.Count)
     Assert.Equal(2, tdlDb.Tables("Member").Rows.Count)
+  End Sub
+
+  <Fact>
+  Public Sub OutButtons_TakeTheOutputLineOfTheSelectedLine()
+    Dim objQCed As DgvHandle
+    ' Line 1 has no output now, so the run's output line 1 (Sbj) is line 2's
+    tdlCrp.Tables("QC").Rows(0).Item("Output") = ""
+    tdlCrp.Tables("QC").Rows(1).Item("Output") = "obj"
+    InitEditors()
+    objQCed = CType(GetType(frmMain).GetField("objQCed", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frmThis), DgvHandle)
+    Assert.True(objQCed.SelectDgvId(2))
+    Click("cmdOutLocations_Click")
+    Assert.True(File.Exists(Path.Combine(strDir, "proj_Sbj_Locations.html")))
+    Assert.True(objQCed.SelectDgvId(1))
+    Click("cmdOutCreateDb_Click")
+    Assert.Equal("Line 1 has no output", frmThis.ToolStripStatusLabel1.Text)
+    Assert.Empty(Directory.GetFiles(strDir, "*_Dbase.xml"))
   End Sub
 
   <Fact>

@@ -110,6 +110,17 @@ Public Class RunTests
   End Sub
 
   <Fact>
+  Public Sub XquerySubcategoryWithoutHitsInAPeriodCountsZeroThere()
+    Dim bErrors As Boolean
+    ' Only period M1 has a subject of more than one word
+    MakeProject(ProjType.psdx, ".psdx", Psdx("he"), Psdx("the old man"),
+      "for $t in .//eTree[@Label='NP-SBJ']" & vbCrLf & "where ru:words($t/@Id) > 1" & vbCrLf & "return ru:back($t, 'long')")
+    Assert.True(ExecuteQueries(bErrors, True))
+    Assert.Matches("Hits_long</td><td align=center><a [^>]*>0</a></td><td align=center><a [^>]*>1</a>",
+                   File.ReadAllText(Path.Combine(strDir, "proj-results.html")))
+  End Sub
+
+  <Fact>
   Public Sub XquerySyntaxErrorIsListedAtItsLine()
     Dim bErrors As Boolean
     MakeProject(ProjType.psdx, ".psdx", Psdx("he"), Psdx("she"),
