@@ -106,7 +106,9 @@ Public Class QueryTests
   <Fact>
   Public Sub ChangedQueryKeepsTheOptionsNotChangedInTheDialog()
     Dim tmrUser As New Windows.Forms.Timer With {.Interval = 600}
-    Assert.True(frmThis.QuerySet(True, "psq1", "IP-MAT*", "CODE", "", False, False, False))
+    frmThis.DefNew("all")
+    frmThis.DefNew("lex")
+    Assert.True(frmThis.QuerySet(True, "psq1", "IP-MAT*", "CODE", "lex", False, False, False))
     ' The user gives the query only a new name in the dialog of Query > Change
     AddHandler tmrUser.Tick, Sub()
                                For Each frmQ As frmQname In Windows.Forms.Application.OpenForms.OfType(Of frmQname)().ToArray()
@@ -121,6 +123,7 @@ Public Class QueryTests
     Assert.Contains("node: IP-MAT*", frmThis.scQtext.Text)
     Assert.Contains("add_to_ignore: CODE", frmThis.scQtext.Text)
     Assert.Contains("print_indices: f", frmThis.scQtext.Text)
+    Assert.Contains("define: lex", frmThis.scQtext.Text)
   End Sub
 
   <Fact>
