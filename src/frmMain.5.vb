@@ -517,7 +517,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Adds the text of the log (tbMonLog) to the log file CorpusStudio.log in the settings
-    ''' directory; with the setting ClearLog the log is emptied afterwards.
+    ''' directory.
     ''' </summary>
     Sub SaveLog()
         Dim strLogFile As String    ' The log file
@@ -528,7 +528,6 @@ Partial Public Class frmMain
             IO.File.AppendAllText(strLogFile, "=== " & Format(Now, "yyyy-MM-dd HH:mm:ss") & " " & strCRPfile & vbCrLf & _
                                   tbMonLog.Text & vbCrLf, System.Text.Encoding.UTF8)
             Status("The log has been saved in: " & strLogFile, -1)
-            If tdlSettings IsNot Nothing AndAlso GetTableSetting(tdlSettings, "ClearLog", "") = "True" Then tbMonLog.Clear()
         Catch ex As Exception
             HandleErr("frmMain/SaveLog error: ", ex)
         End Try

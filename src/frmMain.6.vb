@@ -49,6 +49,7 @@ Partial Public Class frmMain
         Try
             Status("Opening " & strFile & "...", -1)
             If Not ReadDataset(strSchemaFile, strFile, tdlNew) Then Return False
+            CrpDriveChange(tdlNew)
             tdlCrp = tdlNew
             strCRPfile = strFile
             ' Showing the project's values is no change to it
@@ -60,6 +61,12 @@ Partial Public Class frmMain
             tbComments.Enabled = True
             bCrpInit = True
             ShowCrpFile()
+            ' With the setting SyncEntry an unlocked project is synchronised as Tools > Synchronise does
+            If GetSettingValue("SyncEntry") = "True" AndAlso Not bLocked Then
+                SynchExit("Definition")
+                SynchExit("Query")
+                SynchExit("Period")
+            End If
             AdaptRecent(strCRPfile)
             InitSyntaxColoring()
             SetDirty(False)
@@ -71,6 +78,35 @@ Partial Public Class frmMain
             Return False
         End Try
     End Function
+
+    ' The paths of project tdlThis (its directories, period file and the files of its queries and
+    ' definitions) that start with drive X: of a pair X>Y of the setting DriveChange (pairs
+    ' separated by ";") start with drive Y: instead; letters are compared without case
+    Private Sub CrpDriveChange(ByVal tdlThis As DataSet)
+        Dim arPair() As String      ' One pair X>Y
+        Dim strCol As String        ' The column of the path
+        Dim strPath As String       ' A path of the project
+
+        Try
+            For Each strTable As String In New String() {"Setting", "PeriodInfo", "Query", "Definition"}
+                strCol = If(strTable = "Setting", "Value", "File")
+                For Each dtrThis As DataRow In tdlThis.Tables(strTable).Select(If(strTable = "Setting", "Name IN ('SrcDir','QueryDir','DstDir')", ""))
+                    strPath = dtrThis.Item(strCol).ToString
+                    ' The first pair whose drive the path has changes it
+                    For Each strPair As String In Split(GetSettingValue("DriveChange"), ";")
+                        arPair = Split(strPair, ">")
+                        If arPair.Length = 2 AndAlso Trim(arPair(0)) <> "" AndAlso Trim(arPair(1)) <> "" AndAlso _
+                           strPath.StartsWith(Trim(arPair(0)) & ":", StringComparison.OrdinalIgnoreCase) Then
+                            dtrThis.Item(strCol) = Trim(arPair(1)) & Mid(strPath, Len(Trim(arPair(0))) + 1)
+                            Exit For
+                        End If
+                    Next
+                Next
+            Next
+        Catch ex As Exception
+            HandleErr("frmMain/CrpDriveChange error: ", ex)
+        End Try
+    End Sub
 
     ' Shows the Setting table of the project on the General and Files tabs (the reverse of SaveCrpInfo)
     Private Sub ShowCrpInfo()

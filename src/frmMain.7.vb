@@ -489,7 +489,8 @@ Partial Public Class frmMain
         Dim dtrNew As DataRow   ' The row
 
         Try
-            If Not EdReady(objEd) OrElse Trim(strName) = "" Then Return Nothing
+            If Not EdReady(objEd) Then Return Nothing
+            If Trim(strName) = "" Then Status("The " & LCase(strTable) & " has no name", -1) : Return Nothing
             If objEd.Exists("Name='" & strName.Replace("'", "''") & "'") Then
                 Status("There is a " & LCase(strTable) & " named [" & strName & "] already", -1)
                 Return Nothing
@@ -648,7 +649,8 @@ Partial Public Class frmMain
                 If dtrThis Is Nothing Then Return False
             Else
                 dtrThis = EdRow("Query", "QueryId", objQed.SelectedId())
-                If dtrThis Is Nothing OrElse strName = "" Then Return False
+                If dtrThis Is Nothing Then Return False
+                If strName = "" Then Status("The query has no name", -1) : Return False
                 strOld = dtrThis.Item("Name").ToString
                 If strName <> strOld AndAlso objQed.Exists("Name='" & strName.Replace("'", "''") & "'") Then
                     Status("There is a query named [" & strName & "] already", -1)

@@ -24,6 +24,8 @@ Partial Public Class frmMain
         Dim strResult As String         ' The results page
 
         Try
+            ' With the setting ClearLog each run starts with an empty log
+            If GetSettingValue("ClearLog") = "True" Then tbMonLog.Clear()
             ' What the General and Files tabs show is what the run uses
             SaveCrpInfo()
             SetTab(tpOutMon)

@@ -155,6 +155,43 @@ Public Class ProjectTests
   End Sub
 
   <Fact>
+  Public Sub OpeningSynchronisesOnlyAnUnlockedProjectWithSyncEntry()
+    Dim strQfile As String = Path.Combine(strDir, "q1.q")
+    SetTableSetting(tdlSettings, "SyncEntry", "True")
+    For Each bLock As Boolean In {False, True}
+      NewProject()
+      frmThis.cboProjType.SelectedIndex = frmThis.cboProjType.FindStringExact("Penn-psd")
+      frmThis.chbLocked.Checked = bLock
+      Run("SetCrpDir", frmThis.tbQueryDir, strDir)
+      Assert.True(frmThis.QuerySet(True, "q1", "IP*", "", "", False, False, False))
+      strCRPfile = Path.Combine(strDir, "s.crpx")
+      Run("mnuFileSave_Click", frmThis, EventArgs.Empty)
+      ' The query file, edited by hand
+      File.WriteAllText(strQfile, "edited")
+      Assert.True(frmThis.OpenCrpFile(strCRPfile))
+      If bLock Then Assert.Equal("edited", File.ReadAllText(strQfile)) Else Assert.Contains("query: (IP* exists)", File.ReadAllText(strQfile))
+    Next
+  End Sub
+
+  <Fact>
+  Public Sub OpenedProjectPathsTakeTheDriveChange()
+    SetTableSetting(tdlSettings, "DriveChange", "q>R; X>Y")
+    File.WriteAllText(Path.Combine(strDir, "d.crpx"), "<CorpusResearchProject><General>" &
+      "<Setting><Name>SrcDir</Name><Value>x:\corpus</Value></Setting><Setting><Name>QueryDir</Name><Value>X:\queries</Value></Setting>" &
+      "<Setting><Name>DstDir</Name><Value>c:\out</Value></Setting></General>" &
+      "<Query><QueryId>1</QueryId><Name>q1</Name><File>x:\queries\q1.q</File></Query>" &
+      "<Definition><DefId>1</DefId><Name>d1</Name><File>X:\queries\d1.def</File></Definition>" &
+      "<PeriodInfo><File>x:\per.xml</File></PeriodInfo></CorpusResearchProject>")
+    Assert.True(frmThis.OpenCrpFile(Path.Combine(strDir, "d.crpx")))
+    Assert.Equal("Y:\corpus", frmThis.tbSrcDir.Text)
+    Assert.Equal("Y:\queries", frmThis.tbQueryDir.Text)
+    Assert.Equal("c:\out", frmThis.tbDstDir.Text)
+    Assert.Equal("Y:\queries\q1.q", tdlCrp.Tables("Query").Rows(0).Item("File"))
+    Assert.Equal("Y:\queries\d1.def", tdlCrp.Tables("Definition").Rows(0).Item("File"))
+    Assert.Equal("Y:\per.xml", strPeriodFile)
+  End Sub
+
+  <Fact>
   Public Sub SettingsAppliedAreReadBack()
     tdlCrpLng = Nothing
     Assert.True(ReadDataset("CorpusLangSettings.xsd", BinFile("CorpusLang.xml"), tdlCrpLng))

@@ -94,6 +94,19 @@ Public Class QueryTests
   End Sub
 
   <Fact>
+  Public Sub QueryWithoutANameIsRefusedWithThatReason()
+    Status("Project has been opened")
+    Assert.False(frmThis.QuerySet(True, " ", "IP*", "", "", False, False, False))
+    Assert.Contains("no name", frmThis.ToolStripStatusLabel1.Text)
+    Assert.True(frmThis.QuerySet(True, "q1", "IP*", "", "", False, False, False))
+    Status("Settings saved")
+    Assert.False(frmThis.QuerySet(False, "", "IP*", "", "", False, False, False))
+    Assert.Contains("no name", frmThis.ToolStripStatusLabel1.Text)
+    Assert.Equal("q1", frmThis.tbQname.Text)
+    Assert.Equal(1, tdlCrp.Tables("Query").Rows.Count)
+  End Sub
+
+  <Fact>
   Public Sub NewCorpusSearchQueryAfterTheSettingsWereApplied()
     ' Tools > Settings puts a sentence in the default query of a CorpusSearch type, and Apply keeps it
     Assert.True(ReadSettingsXML(BinFile("CorpusStudioSettings.xml.txt")))

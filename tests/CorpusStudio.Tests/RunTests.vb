@@ -138,4 +138,23 @@ Public Class RunTests
     Assert.True(XqErrGoto(CInt(dtrErr.Item("entryId"))))
     Assert.Equal("where ru:words($t/@Id) > (1", frmThis.scQtext.Selection.Text.TrimEnd())
   End Sub
+
+  <Fact>
+  Public Sub ExecuteStartsWithAnEmptyLogWithClearLog()
+    Dim frmThis As frmMain = CorpusStudio.My.MyProject.Forms.frmMain
+    MakeProject(ProjType.psdx, ".psdx", Psdx("he"), Psdx("she"), "for $t in .//eTree[@Label='NP-SBJ'] return $t")
+    SetTableSetting(tdlSettings, "ClearLog", "True")
+    ' Opening a project writes the recent projects in the settings file
+    strSetFile = Path.Combine(strDir, "CorpusStudioSettings.xml")
+    SetTableSetting(tdlCrp, "ProjectType", "Xquery-psdx")
+    tdlCrp.WriteXml(Path.Combine(strDir, "proj.crpx"))
+    Assert.True(frmThis.OpenCrpFile(Path.Combine(strDir, "proj.crpx")))
+    frmThis.LogOutput("An earlier run", False)
+    GetType(frmMain).GetMethod("RunQueries", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frmThis, Nothing)
+    Assert.DoesNotContain("An earlier run", frmThis.tbMonLog.Text)
+    Assert.Contains("Ready; the results are in", frmThis.tbMonLog.Text)
+    ' Saving the log leaves it as it is
+    frmThis.SaveLog()
+    Assert.Contains("Ready; the results are in", frmThis.tbMonLog.Text)
+  End Sub
 End Class
