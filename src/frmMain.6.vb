@@ -61,12 +61,8 @@ Partial Public Class frmMain
             tbComments.Enabled = True
             bCrpInit = True
             ShowCrpFile()
-            ' With the setting SyncEntry an unlocked project is synchronised as Tools > Synchronise does
-            If GetSettingValue("SyncEntry") = "True" AndAlso Not bLocked Then
-                SynchExit("Definition")
-                SynchExit("Query")
-                SynchExit("Period")
-            End If
+            ' With the setting SyncEntry the project is synchronised by Tools > Synchronise (not when locked)
+            If GetSettingValue("SyncEntry") = "True" Then mnuToolsSynch_Click(Me, EventArgs.Empty)
             AdaptRecent(strCRPfile)
             InitSyntaxColoring()
             SetDirty(False)
@@ -83,17 +79,19 @@ Partial Public Class frmMain
     ' definitions) that start with drive X: of a pair X>Y of the setting DriveChange (pairs
     ' separated by ";") start with drive Y: instead; letters are compared without case
     Private Sub CrpDriveChange(ByVal tdlThis As DataSet)
+        Dim arPairs() As String     ' The pairs X>Y of the setting
         Dim arPair() As String      ' One pair X>Y
         Dim strCol As String        ' The column of the path
         Dim strPath As String       ' A path of the project
 
         Try
+            arPairs = Split(GetSettingValue("DriveChange"), ";")
             For Each strTable As String In New String() {"Setting", "PeriodInfo", "Query", "Definition"}
                 strCol = If(strTable = "Setting", "Value", "File")
                 For Each dtrThis As DataRow In tdlThis.Tables(strTable).Select(If(strTable = "Setting", "Name IN ('SrcDir','QueryDir','DstDir')", ""))
                     strPath = dtrThis.Item(strCol).ToString
                     ' The first pair whose drive the path has changes it
-                    For Each strPair As String In Split(GetSettingValue("DriveChange"), ";")
+                    For Each strPair As String In arPairs
                         arPair = Split(strPair, ">")
                         If arPair.Length = 2 AndAlso Trim(arPair(0)) <> "" AndAlso Trim(arPair(1)) <> "" AndAlso _
                            strPath.StartsWith(Trim(arPair(0)) & ":", StringComparison.OrdinalIgnoreCase) Then
