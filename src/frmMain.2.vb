@@ -19,9 +19,9 @@ Partial Public Class frmMain
         Dim bIsXquery As Boolean = False
         Dim slNoSynt As New StringColl    ' List of defs without syntax
         Try
-            ' First save if dirty
+            ' First save if dirty; Cancel (of the question or of the file dialog) keeps the project
             If bDirty Then
-                SaveOne(True, True, True)
+                If Not SaveOne(True, True, True) Then Exit Sub
                 bDirty = False
             End If
             ' Empty the crp file, and the period file until one is chosen or read

@@ -23,8 +23,8 @@ Public Class frmSetting
   Private objLPed As DgvHandle           ' Editor for Language-Period
   Private objLDed As DgvHandle           ' Editor for Language-Definitions
   ''' <summary>
-  ''' Records which language sub-editor had focus last. Clicking cmdNew moves focus to the button,
-  ''' so the Focused tests in cmdNew_Click would fail without this remembered value.
+  ''' Records which language sub-editor had focus last. Clicking cmdNew or cmdRemove moves focus to
+  ''' the button, so their Focused tests would fail without this remembered value.
   ''' </summary>
   Private loc_strProjectFocus As String = "" ' General purpose to keep track of the last focus
   ' =============================================================================================
@@ -917,6 +917,8 @@ Public Class frmSetting
             ' This concerns the language itself
             TryAddNew(objLngEd, "Language")
           End If
+          ' The language file is written on Apply (TryAddNew has made the settings dirty)
+          bLngDirty = True
         Case Else
           ' Show this
           Status("Projects can only be added when you are on the project tab", -1)
@@ -959,8 +961,8 @@ Public Class frmSetting
             Status(strThis, -1)
           End If
         Case Me.tpLang.Name                 ' Selected Language editor tab
-          ' Specificy comment
-          If dgvLngPer.Focused Then
+          ' As in cmdNew, the last recorded focus counts, because the click has taken the focus
+          If dgvLngPer.Focused OrElse loc_strProjectFocus = "LngPer" Then
             If objLPed.Remove() Then
               strThis = "Period file link has been removed"
               Status(strThis, -1)
@@ -968,7 +970,7 @@ Public Class frmSetting
               strThis = "This Period file link could not be removed"
               Status(strThis, -1)
             End If
-          ElseIf dgvLngDef.Focused Then
+          ElseIf dgvLngDef.Focused OrElse loc_strProjectFocus = "LngDef" Then
             If objLDed.Remove() Then
               strThis = "Definition file link has been removed"
               Status(strThis, -1)
@@ -985,6 +987,8 @@ Public Class frmSetting
               Status(strThis, -1)
             End If
           End If
+          ' The language file is written on Apply, as after a change of its text fields
+          MakeDirty() : bLngDirty = True
         Case Else
           ' Show this
           strThis = "Projects can only be removed when you are on the project tab"

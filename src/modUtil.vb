@@ -758,7 +758,7 @@ Module modUtil
         ' Walk the array
         For intI = 0 To UBound(ar)
           ' Add it only if it is unique, or UNIQUE is not demanded
-          If (Not bUnique OrElse Not IsInSemiStack(strOrg, ar(intI), ";")) Then
+          If (Not bUnique OrElse Not IsInSemiStack(strOrg, ar(intI), strDivider)) Then
             ' Add the stack item
             strOrg &= strDivider & ar(intI)
           End If
@@ -981,7 +981,7 @@ Module modUtil
     ' Values:     Success
     ' ==============================================================================================================
     Dim WC As New WebClient
-    Dim uriDown As New Uri(strSrc)                          ' Address contained within a URI Class
+    Dim uriDown As Uri                                      ' Address contained within a URI Class
     Dim wrDown As WebRequest = Nothing                    '"Web Request".
     Dim wrDownResponse As WebResponse = Nothing          '"Web Response".
     Dim stmLocal As Stream = Nothing
@@ -996,6 +996,7 @@ Module modUtil
     Try
       ' Check for validity
       If (strSrc = "") Then Return False
+      uriDown = New Uri(strSrc)
       ' Set the security protocol
       System.Net.ServicePointManager.SecurityProtocol = m_securityProtocol
       ' Request a connection and get a response
@@ -1103,7 +1104,7 @@ Module modUtil
           ' intSize counts bytes while intTotalWrite counts characters, so for multi-byte text the
           ' percentage ends below 100. Example: a 1,000-byte file holding 900 characters ends at
           ' CInt(100 * 900 / 1000) = 90.
-          intPercent = CInt(100 * (intTotalWrite / intSize))
+          intPercent = If(intSize = 0, 100, CInt(100 * (intTotalWrite / intSize)))
           Status("Network to local [" & System.IO.Path.GetFileNameWithoutExtension(strSrc) & "] " & intPercent & "%", intPercent)
         End If
         ' Check the interruption

@@ -40,12 +40,14 @@ Module modViewer
       tblFiles = New DataTable("File")
       With tblFiles
         .Columns.Add("Name", Type.GetType("System.String")) 'Base filename
+        .Columns.Add("File", Type.GetType("System.String")) 'Path below the input directory, without extension
       End With
       ' Get all the *.psdx names + directory and fill in the table
       For Each strFile In System.IO.Directory.GetFiles(loc_strInDir, "*" & loc_strInExt, IO.SearchOption.AllDirectories)
-        ' Only base names are stored, so same-named files in different subfolders give duplicate
-        ' rows. ViewFileContent rebuilds the path from the name.
-        tblFiles.Rows.Add(Path.GetFileNameWithoutExtension(strFile))
+        ' Same-named files in different subfolders give rows of the same name; each row keeps its
+        ' own path below the input directory, from which ViewFileContent rebuilds the file name.
+        tblFiles.Rows.Add(Path.GetFileNameWithoutExtension(strFile), _
+          Path.ChangeExtension(Mid(strFile, loc_strInDir.Length + 1).TrimStart("\"c, "/"c), Nothing))
       Next strFile
       ' Transfer to dataview
       dtvFiles = New DataView(tblFiles)
@@ -93,7 +95,7 @@ Module modViewer
 '
   Public Sub ViewFileSelectionChanged()
     ' Purpose:   Respond to the selection of another file
-    Dim strFile As String = ""  'Base filename lacking extension [.psdx]
+    Dim strFile As String = ""  'File below the input directory, lacking extension [.psdx]
     Try
       If (frmHost.lboViewFile.Items.Count = 0) Then Exit Sub
       ' Extract the file we wish to copy
@@ -102,7 +104,7 @@ Module modViewer
         Status("modViewer: could not find a selected file")
         Exit Sub
       End If
-      strFile = drvConstr("Name")
+      strFile = drvConstr("File")
 
       Call ViewFileContent(strFile)
 
@@ -254,7 +256,7 @@ Module modViewer
 
   Private Sub ViewFileContent(strFile As String)
     ' Purpose: show the contents of [strFile]
-    '         Note: [strFile] should be a path + file + extension
+    '         Note: [strFile] is the file below the input directory, without its extension
     Dim strLoc As String = ""       ' Location within file: 1.5.3 (= 'chapter.line.word')
     Dim strText As String = ""      ' Section of text that is displayed
     Dim xnForest1 As XmlNode = Nothing        ' Start of physical line (discourse [forest] to display

@@ -83,7 +83,7 @@ Module modXqErr
         ' Only the first entry with this name is examined. A name found nowhere returns
         ' "indeterminable" and leaves the ByRef outputs unchanged.
         If (arQinfo(intI).Name = strFile) Then
-          ' Step 2+3: go through the Xquery element in [arQinfo] until they total more than [intLine]
+          ' Step 2+3: go through the Xquery element in [arQinfo] until they total at least [intLine]
           intLineCnt = 0
           intJ = 0
           For intJ = 0 To arQinfo(intI).arQel.Length - 1

@@ -360,8 +360,9 @@ Module modXqHelp
       ' Validate
       If strValue = "" Then Return ""
       If tdlCrp Is Nothing OrElse tdlCrp.Tables("Variable") Is Nothing Then Return ""
-      ' Get the first row in Variable table which has the given string in its description
-      myRows = tdlCrp.Tables("Variable").Select("Descr LIKE '*" & strValue.Replace("'", "''") & "*'")
+      ' Get the first row in Variable table which has the given string in its description; its
+      ' wildcard characters (* % [ ]) are put in brackets, so that they are matched literally
+      myRows = tdlCrp.Tables("Variable").Select("Descr LIKE '*" & Text.RegularExpressions.Regex.Replace(strValue.Replace("'", "''"), "[*%\[\]]", "[$0]") & "*'")
       ' LIKE with "*" on both sides finds the text anywhere in Descr. No sort order is given, so
       ' "first" means first in table order.
       If myRows.Length > 0 Then

@@ -200,6 +200,40 @@ Public Class DialogTests
   End Sub
 
   <Fact>
+  Public Sub Setting_RemoveTakesTheChosenPeriodLinkOfTheLanguage()
+    Dim strDir As String = TempDir()
+    Dim objGuard As New ErrorDialogGuard
+
+    ' The shipped settings, and one language with one period link
+    strSetFile = Path.Combine(strDir, "CorpusStudioSettings.xml")
+    File.Copy(BinFile("CorpusStudioSettings.xml.txt"), strSetFile)
+    tdlSettings = Nothing
+    Assert.True(ReadSettingsXML(strSetFile))
+    tdlCrpLng = Nothing
+    Assert.True(ReadDataset("CorpusLangSettings.xsd", BinFile("CorpusLang.xml"), tdlCrpLng))
+    tdlCrpLng.Tables("LangPer").Rows.Add(1, 1, "OE")
+    tdlCrpLng.Tables("LangPer").Rows(0).SetParentRow(tdlCrpLng.Tables("Lang").Rows(0))
+    strCrpLngFile = Path.Combine(strDir, "CorpusLang.xml")
+    Using frm As New frmSetting
+      frm.Show()
+      Pump(400)
+      frm.TabControl1.SelectedTab = frm.tpLang
+      Pump(100)
+      ' The user clicks the link, then the Remove button, which takes the focus, then Apply
+      frm.dgvLngPer.Focus()
+      frm.cmdRemove.Focus()
+      frm.cmdRemove.PerformClick()
+      frm.cmdOk.PerformClick()
+    End Using
+    objGuard.Dispose()
+    Assert.Equal(1, tdlCrpLng.Tables("Lang").Rows.Count)
+    Assert.Equal(0, tdlCrpLng.Tables("LangPer").Rows.Count)
+    Assert.Contains("English", File.ReadAllText(strCrpLngFile))
+    Assert.DoesNotContain("OE", File.ReadAllText(strCrpLngFile))
+    Directory.Delete(strDir, True)
+  End Sub
+
+  <Fact>
   Public Sub Setting_ApplyWritesTheSettingsFile()
     Dim strDir As String = TempDir()
     Dim strDefaults As String = BinFile("CorpusStudioSettings.xml.txt")

@@ -79,6 +79,36 @@ Public Class ProjectTests
   End Sub
 
   <Fact>
+  Public Sub NewProjectKeepsTheChangedProjectWhenItsSavingIsCancelled()
+    Dim tmrUser As New Windows.Forms.Timer With {.Interval = 300}
+    Dim lstAnswer As New List(Of Windows.Forms.DialogResult)
+    ' The user answers each dialog that File > New shows with the next answer of the list
+    AddHandler tmrUser.Tick, Sub()
+                               For Each frmDlg As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToArray()
+                                 If frmDlg.Modal AndAlso frmDlg.Visible Then frmDlg.DialogResult = lstAnswer(0) : lstAnswer.RemoveAt(0)
+                               Next
+                             End Sub
+    tmrUser.Start()
+    strWorkDir = strDir
+    ' Cancel in the question to save, and Cancel in the file dialog after Yes there
+    For Each arAnswer In {({Windows.Forms.DialogResult.Cancel}), ({Windows.Forms.DialogResult.Yes, Windows.Forms.DialogResult.Cancel})}
+      NewProject()
+      frmThis.tbName.Text = "changed"
+      frmThis.SetDirty(True)
+      Dim tdlOld As DataSet = tdlCrp
+      lstAnswer.AddRange(arAnswer)
+      lstAnswer.Add(Windows.Forms.DialogResult.Cancel)
+      Run("mnuFileNew_Click", frmThis, EventArgs.Empty)
+      Assert.Same(tdlOld, tdlCrp)
+      Assert.EndsWith(" *", frmThis.Text)
+      ' No other dialog came
+      Assert.Single(lstAnswer)
+      lstAnswer.Clear()
+    Next
+    tmrUser.Dispose()
+  End Sub
+
+  <Fact>
   Public Sub NewProjectTakesTheSourceExtensionOfItsType()
     intProjType = ProjType.psd
     NewProject()
