@@ -85,7 +85,7 @@ Public Class ProjectTests
     ' The user answers each dialog that File > New shows with the next answer of the list
     AddHandler tmrUser.Tick, Sub()
                                For Each frmDlg As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToArray()
-                                 If frmDlg.Modal AndAlso frmDlg.Visible Then frmDlg.DialogResult = lstAnswer(0) : lstAnswer.RemoveAt(0)
+                                 If frmDlg.Modal AndAlso frmDlg.Visible AndAlso lstAnswer.Count > 0 Then frmDlg.DialogResult = lstAnswer(0) : lstAnswer.RemoveAt(0)
                                Next
                              End Sub
     tmrUser.Start()
@@ -96,6 +96,7 @@ Public Class ProjectTests
       frmThis.tbName.Text = "changed"
       frmThis.SetDirty(True)
       Dim tdlOld As DataSet = tdlCrp
+      ' One answer more, for a dialog that must not come
       lstAnswer.AddRange(arAnswer)
       lstAnswer.Add(Windows.Forms.DialogResult.Cancel)
       Run("mnuFileNew_Click", frmThis, EventArgs.Empty)
