@@ -219,6 +219,8 @@ Public Class XmlForest
       ' DTDs and entities are not fetched.
       loc_xrdSet.ProhibitDtd = False
       loc_xrdSet.XmlResolver = Nothing
+      ' Closing the reader also closes the file it reads
+      loc_xrdSet.CloseInput = True
       ndxCurrentHeader = Nothing
 
       'Create holding for the forests
@@ -258,6 +260,8 @@ Public Class XmlForest
         End If
       End If
 
+      'Close the file read before, if any
+      If loc_xrdFile IsNot Nothing Then loc_xrdFile.Close()
       'Get a reader that starts at the beginning of [strFile]
       loc_rdThis = New StreamReader(strFile)
       'Set the global XML reader to the reader object
@@ -268,6 +272,10 @@ Public Class XmlForest
         'There is no teiHeader in the file
         frmMain.LogOutput("PsdxPerForest_FirstForest error: cannot find <teiHeader> in file [" & strFile & "]", False)
         ndxCurrentHeader = Nothing
+        ' The search has read the whole file, so the forests are read from its start again
+        loc_xrdFile.Close()
+        loc_rdThis = New StreamReader(strFile)
+        loc_xrdFile = XmlReader.Create(loc_rdThis, loc_xrdSet)
       Else
         ' The header gets its own document. Reading its outer XML moves the forward-only reader
         ' past the header, so it must be read before the forest search below starts.
@@ -278,7 +286,7 @@ Public Class XmlForest
       End If
 
       'BREAKPOINT
-      If strFile.Contains("m00060") Then
+      If strFile.Contains("m00060") AndAlso System.Diagnostics.Debugger.IsAttached Then
         System.Diagnostics.Debugger.Break()
       End If
 
@@ -293,6 +301,8 @@ Public Class XmlForest
           End If
           'Has no <forest> yet -- possibly beyond end of file or something is wrong
           frmMain.LogOutput("PsdxPerForest_FirstForest error: cannot find <forest> in file [" & strFile & "]", False)
+          loc_xrdFile.Close()
+          loc_xrdFile = Nothing
           Return False
         Else
           'Fill the array for the first time
@@ -436,6 +446,8 @@ Public Class XmlForest
         End If
       Else
         'Set the current forest via the [loc_strNext] reading
+        ' A new document, since the old one is kept as the newest preceding forest
+        loc_pdxThis = New XmlDocument()
         loc_pdxThis.LoadXml(strNext)
         ndxNew = loc_pdxThis.SelectSingleNode("./descendant::forest[1]")
         'Parse this forest (in case of databasing)
@@ -707,6 +719,8 @@ Public Class XmlForest
         End With
       Else
         'Set the current forest via the [loc_strNext] reading
+        ' A new document, since the old one is kept as the newest preceding forest
+        loc_pdxThis = New XmlDocument()
         loc_pdxThis.LoadXml(strNext)
         ndxNew = loc_pdxThis.SelectSingleNode("./descendant::forest[1]")
         'Parse this forest (in case of databasing)

@@ -70,8 +70,12 @@ Partial Module modRu
               End If
               'Look for simple children with a lower offset: edges with siblings of this one
               loNode2 = XmlVariables.ndxCurrentForest.SelectSingleNode(".//edge[@idref='" & strId1 & "']")
+              ' The root has no edge pointing at it, and so no siblings
+              If loNode2 Is Nothing Then Return Nothing
               'Simple children of a non-terminal are siblings
-              loNodes = loNode2.SelectNodes("./sibling::edge")
+              loNodes = loNode2.SelectNodes("./preceding-sibling::edge | ./following-sibling::edge")
+              ' The offset of a non-terminal is that of its leftmost terminal
+              If Not DoOneRef(NegraTerminal(strId1, "Leftmost"), intOffSet2) Then Return Nothing
               ' Keeps the sibling whose rightmost terminal lies closest to the left of this node
               ' and passes RuCond. With own offset 5 and sibling offsets 2, 4 and 7, offset 4
               ' wins. The returned node is that terminal, not the sibling edge.
@@ -91,7 +95,7 @@ Partial Module modRu
                     'Set a node
                     loNode1 = loNodes(i)
                     'Evaluate this candidate
-                    If RuCond(loNode1, arArg) Then
+                    If arArg.Length = 0 OrElse RuCond(loNode1, arArg) Then
                       'This is better than the previous
                       strCurrentId = strIdTerm
                       intCurrentOffSet = intOffSet
@@ -113,12 +117,15 @@ Partial Module modRu
               End If
               'Look for simple children with a higher offset: edges with siblings of this one
               loNode2 = XmlVariables.ndxCurrentForest.SelectSingleNode(".//edge[@idref='" & strId1 & "']")
+              If loNode2 Is Nothing Then Return Nothing
               'Simple children of a non-terminal are siblings
-              loNodes = loNode2.SelectNodes("./sibling::edge")
+              loNodes = loNode2.SelectNodes("./preceding-sibling::edge | ./following-sibling::edge")
+              ' The offset of a non-terminal is that of its rightmost terminal
+              If Not DoOneRef(NegraTerminal(strId1, "Rightmost"), intOffSet2) Then Return Nothing
               If loNodes.Count > 0 Then
                 'Try to find node with shortest distance
                 Dim strCurrentId As String = strId1
-                Dim intCurrentOffSet As Integer = intOffSet2
+                Dim intCurrentOffSet As Integer = Integer.MaxValue
                 For i = 0 To loNodes.Count - 1
                   'Take the next possible value
                   strIdTerm = NegraTerminal(loNodes(i).Attributes("idref").Value, "Leftmost")
@@ -131,7 +138,7 @@ Partial Module modRu
                     'Set a node
                     loNode1 = loNodes(i)
                     'Evaluate this candidate
-                    If RuCond(loNode1, arArg) Then
+                    If arArg.Length = 0 OrElse RuCond(loNode1, arArg) Then
                       'This is better than the previous
                       strCurrentId = strIdTerm
                       intCurrentOffSet = intOffSet
@@ -139,7 +146,7 @@ Partial Module modRu
                   End If
                 Next
                 'Check result
-                If intCurrentOffSet > intOffSet2 Then
+                If intCurrentOffSet < Integer.MaxValue Then
                   'Get the node with this Id
                   Return NegraNode(strCurrentId)
                 End If

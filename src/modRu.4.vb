@@ -228,7 +228,7 @@ hell:
 									intCount += 1
 								End If
 							Next
-							Return (RuCondList(arReturn))
+							Return (RuCondList(arReturn, arArg))
 						Case "Follows", "follows"
 							' This mirrors Precedes: this node's rightmost terminal is compared
 							' with each nt's leftmost terminal.
@@ -252,7 +252,7 @@ hell:
 									intCount += 1
 								End If
 							Next
-							Return (RuCondList(arReturn))
+							Return (RuCondList(arReturn, arArg))
 						Case "Sibling", "sibling" ' check edges and non-terminals
 							' Siblings are the other edges under the nt that holds the edge
 							' pointing at this node. XmlListToArray turns those edges into the
@@ -260,10 +260,10 @@ hell:
 							ndxTemp = ndxCurrentForest.SelectSingleNode(".//edge[@idref='" & strId1 & "']")
 							If ndxTemp Is Nothing Then Return (Nothing)
 							ndxOthers = ndxTemp.ParentNode.SelectNodes("./child::edge[not(@idref='" & strId1 & "')]")
-							Return (RuCondList(XmlListToArray(ndxOthers)))
+							Return (RuCondList(XmlListToArray(ndxOthers), arArg))
 						Case "Child", "child", "iDominates", "iDoms"
 							ndxOthers = ndxThis.SelectNodes("./child::edge")
-							Return (RuCondList(XmlListToArray(ndxOthers)))
+							Return (RuCondList(XmlListToArray(ndxOthers), arArg))
 					End Select
 				Case 2 ' Tuebingen
 					If Not IsNumeric(strId1) Then Return (Nothing)
@@ -275,13 +275,13 @@ hell:
 						Case "Precedes", "precedes"
 							' XPath preceding and following exclude ancestors and descendants, so
 							' only nodes wholly before or after this one are returned.
-							Return (RuCondList(XmlListToArray(ndxThis.SelectNodes("./preceding::eTree"))))
+							Return (RuCondList(XmlListToArray(ndxThis.SelectNodes("./preceding::eTree")), arArg))
 						Case "Follows", "follows"
-							Return (RuCondList(XmlListToArray(ndxThis.SelectNodes("./following::eTree"))))
+							Return (RuCondList(XmlListToArray(ndxThis.SelectNodes("./following::eTree")), arArg))
 						Case "Sibling", "sibling" ' check edges and non-terminals
-							Return (RuCondList(XmlListToArray(ndxThis.SelectNodes("./preceding-sibling::eTree | ./following-sibling::eTree"))))
+							Return (RuCondList(XmlListToArray(ndxThis.SelectNodes("./preceding-sibling::eTree | ./following-sibling::eTree")), arArg))
 						Case "Child", "child", "iDominates", "iDoms"
-							Return (RuCondList(XmlListToArray(ndxThis.SelectNodes("./child::eTree"))))
+							Return (RuCondList(XmlListToArray(ndxThis.SelectNodes("./child::eTree")), arArg))
 					End Select
 			End Select
 			Return (Nothing)
@@ -298,12 +298,12 @@ hell:
 
 		Try
 			If ndxList Is Nothing Then Return (Nothing)
-			' With no conditions, the list is returned unchanged. RuAll always calls it this way.
+			' With no conditions, the list is returned unchanged.
 			If arArg.Length = 0 Then Return (ndxList)
 			ReDim arReturn(0)
-			For intCount = 0 To UBound(arArg)
+			For intCount = 0 To UBound(ndxList)
 				If RuCond(ndxList(intCount), arArg) Then
-					ReDim arReturn(I)
+					ReDim Preserve arReturn(I)
 					arReturn(I) = ndxList(intCount)
 					I += 1
 				End If

@@ -81,7 +81,7 @@ Partial Module modRu
                 ndxSecond = ndxFirst
             Else : ndxSecond = IdToNode(CInt(strId2))
             End If
-            If ndxSecond Is Nothing Then System.Diagnostics.Debugger.Break()
+            If ndxSecond Is Nothing AndAlso System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
             If ndxFirst Is Nothing OrElse ndxSecond Is Nothing Then
                 RuAvd = False
                 Exit Function

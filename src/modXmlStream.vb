@@ -15,6 +15,8 @@ Module modXmlStream
       ' fetched.
       loc_xrdSet.ProhibitDtd = False
       loc_xrdSet.XmlResolver = Nothing
+      ' Closing the reader also closes the file it reads
+      loc_xrdSet.CloseInput = True
 
       ' (0) Initializations
       ndxForest = Nothing
@@ -33,14 +35,21 @@ Module modXmlStream
         loc_arFoll(intI) = New XmlDocument
         loc_arFollCnt(intI) = New Context
       Next intI
+      ' Close the reader of the file read before, if any
+      If loc_xrdFile IsNot Nothing Then loc_xrdFile.Close()
       ' Create a new reader
       loc_rdThis = New System.IO.StreamReader(strFile)
       loc_xrdFile = Xml.XmlReader.Create(loc_rdThis, loc_xrdSet)
 
       ' Reads 1 + intFollNum forests: the first becomes current, the rest fill loc_arFoll(0 ..
-      ' intFollNum-1). If the file holds fewer forests, this logs an error and returns False.
+      ' intFollNum-1). If the file holds fewer forests, the rest of loc_arFoll stays empty; a file
+      ' without forests logs an error and returns False.
       For intI = 0 To GlobalVariables.intFollNum
         If Not (loc_xrdFile.IsStartElement("forest") OrElse loc_xrdFile.ReadToFollowing("forest")) Then
+          If intI > 0 Then
+            Array.Clear(loc_arFoll, intI - 1, GlobalVariables.intFollNum - intI + 1)
+            Exit For
+          End If
           ' Failure in reading the first forest
           frmMain.LogOutput("StreamFirstForest error: cannot find <forest> in file [" & strFile & "]", False)
           Return False
@@ -172,6 +181,8 @@ Module modXmlStream
         End If
       Else
         ' Otherwise, simply take the constructed forest as the [current] pointer
+        ' A new document, since the old one is kept as the newest preceding forest
+        loc_pdxThis = New XmlDocument
         loc_pdxThis.LoadXml(strElem)
         ' MainCtxt current created - limit the search [20110310]
         ndxTmp = loc_pdxThis.SelectSingleNode("./descendant::forest[1]")

@@ -94,6 +94,25 @@ Public Class ModulesTests
   End Sub
 
   <Fact>
+  Public Sub XmlStream_ReadsAFileWithFewerForestsThanTheWindow()
+    Dim strFile As String = WriteFile("two.psdx", "<TEI><forestGrp>",
+      "<forest forestId=""1"" TextId=""two"" Location=""1.1""><eTree Id=""1"" Label=""VB""><eLeaf Type=""Vern"" Text=""Go""/></eTree></forest>",
+      "<forest forestId=""2"" TextId=""two"" Location=""1.2""><eTree Id=""2"" Label=""INTJ""><eLeaf Type=""Vern"" Text=""No""/></eTree></forest>",
+      "</forestGrp></TEI>")
+    Dim ndxForest As XmlNode = Nothing
+    Dim lstLoc As New List(Of String)
+
+    GlobalVariables.intPrecNum = 1
+    GlobalVariables.intFollNum = 2
+    Assert.True(modXmlStream.StreamFirstForest(ndxForest, strFile))
+    While ndxForest IsNot Nothing
+      lstLoc.Add(ndxForest.Attributes("Location").Value)
+      Assert.True(modXmlStream.StreamNextForest(ndxForest))
+    End While
+    Assert.Equal(New String() {"1.1", "1.2"}, lstLoc.ToArray())
+  End Sub
+
+  <Fact>
   Public Sub Settings_DefaultsFillTheGlobals()
     Dim strDefaults As String = BinFile("CorpusStudioSettings.xml.txt")
 

@@ -87,6 +87,30 @@ Public Class RuTests
   End Sub
 
   <Fact>
+  Public Sub NegraImmediateNeighboursOfNonTerminals()
+    ' [S [NP Der Mann] sieht [NP den Hund]]: the neighbour is the nearest terminal of a sibling
+    Using objGuard As New ErrorDialogGuard
+      LoadForest(NEGRA.Replace("<t id='s1.3' word='schlaeft' pos='VVFIN'/>", "<t id='s1.3' word='sieht' pos='VVFIN'/><t id='s1.4' word='den' pos='ART'/><t id='s1.5' word='Hund' pos='NN'/>") _
+        .Replace("<nt id='s1.501' cat='S'>", "<nt id='s1.502' cat='NP'><edge label='NK' idref='s1.4'/><edge label='NK' idref='s1.5'/></nt><nt id='s1.501' cat='S'>") _
+        .Replace("idref='s1.3'/></nt>", "idref='s1.3'/><edge label='OA' idref='s1.502'/></nt>"), "//s", ProjType.negra)
+      Assert.Equal("s1.3", Id(RuOne("s1.500", "iFollows"), "id"))
+      Assert.Equal("s1.4", Id(RuOne("s1.500", "iFollows", "OA"), "id"))
+      Assert.Null(RuOne("s1.502", "iFollows"))
+      Assert.Equal("s1.3", Id(RuOne("s1.502", "iPrecedes"), "id"))
+      Assert.Equal("s1.2", Id(RuOne("s1.502", "iPrecedes", "SB"), "id"))
+      Assert.Null(RuOne("s1.500", "iPrecedes"))
+      Assert.Null(RuOne("s1.501", "iPrecedes"))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub AllNodesThatMeetTheConditions()
+    LoadForest(PSDX, "//forest[1]", ProjType.psdx)
+    Assert.Equal(New String() {"2", "4"}, RuAll("1", "child", "NP*").Select(Function(n) Id(n)).ToArray())
+    Assert.Equal(New String() {"2", "3", "4", "7"}, RuAll("1", "child").Select(Function(n) Id(n)).ToArray())
+  End Sub
+
+  <Fact>
   Public Sub NegraClauseAsHtml()
     Dim pdxThis As XmlDocument = LoadForest(NEGRA, "//s", ProjType.negra)
     Dim strHtml As String = OnePsd(pdxThis.SelectSingleNode("//t[@id='s1.2']"))
