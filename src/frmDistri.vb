@@ -179,17 +179,21 @@ Public Class frmDistri
   Private Sub tbDistriSize_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbDistriSize.TextChanged
     ' Check whether a numerical size has been given
     Dim strMsg As String
-    If IsNumeric(tbDistriSize.Text) Then
-      ' The text is converted to Integer with rounding, so "2.7" gives 3; empty or non-numeric
-      ' text keeps the previous step.
-      loc_intDstep = tbDistriSize.Text
-      Status("Ok", -1)
-    ElseIf tbDistriSize.Text = "" Then
-      Status("...", -1)
-    Else
-      strMsg = "Give a numerical size: [" & tbDistriSize.Text & "]"
-      Status(strMsg, -1)
-    End If
+    Try
+      If IsNumeric(tbDistriSize.Text) Then
+        ' The text is converted to Integer with rounding, so "2.7" gives 3; empty or non-numeric
+        ' text keeps the previous step.
+        loc_intDstep = tbDistriSize.Text
+        Status("Ok", -1)
+      ElseIf tbDistriSize.Text = "" Then
+        Status("...", -1)
+      Else
+        strMsg = "Give a numerical size: [" & tbDistriSize.Text & "]"
+        Status(strMsg, -1)
+      End If
+    Catch ex As Exception
+      HandleErr("frmDistri/tbDistriSize error: ", ex)
+    End Try
   End Sub
 
 End Class

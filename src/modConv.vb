@@ -44,7 +44,7 @@ Module modConv
             strMyLine = ""
             intMyPos = 1
             ' bnf_Item runs first, so bDone reflects the line it just scanned before it is tested.
-            Do While bnf_Item(strItem, bDone) AndAlso Not bDone AndAlso Not filThis.EndOfStream
+            Do While bnf_Item(strItem, bDone) AndAlso Not bDone
                 ' 1. Prepare a string with this XML item
                 colOut.Add(strItem, "")
             Loop
@@ -67,6 +67,8 @@ Module modConv
         Catch ex As Exception
             ' Warn user
             HandleErr("modConv/OutToXml error: ", ex)
+            ' Release the input file
+            If filThis IsNot Nothing Then filThis.Close()
             ' Return failure
             Return False
         End Try
@@ -337,9 +339,9 @@ Module modConv
             End If
             ' Return what we got
             If iBracket > 0 Then
-                ' The last piece is cut from column 1, and intMyPos is left on the target itself,
+                ' The last piece is cut from the cursor, and intMyPos is left on the target itself,
                 ' so callers add the target's length to move past it.
-                strBack &= Left(strMyLine, iBracket - 1)
+                strBack &= Mid(strMyLine, intMyPos, iBracket - intMyPos)
                 intMyPos = iBracket
                 Return True
             Else
@@ -413,9 +415,11 @@ Module modConv
             If Not filThis.EndOfStream() Then
                 strMyLine = filThis.ReadLine()
                 intMyPos = 1
+                ' Return positively
+                Return True
             End If
-            ' Return positively
-            Return Not filThis.EndOfStream()
+            ' At the end of the stream no line is read
+            Return False
         Catch ex As Exception
             ' Warn user
             HandleErr("modConv/bnf_GetLine error: ", ex)

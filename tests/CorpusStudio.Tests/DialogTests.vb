@@ -50,6 +50,18 @@ Public Class DialogTests
   End Sub
 
   <Fact>
+  Public Sub Distri_SizeBeyondTheIntegersIsReportedAndKeepsTheStep()
+    Using frm As New frmDistri
+      frm.Init(New String() {"Century"})
+      Dim objGuard As New ErrorDialogGuard
+      frm.tbDistriSize.Text = "99999999999"
+      Assert.Equal(2, frm.Dstep)
+      ' The overflow is reported in the program's error dialog
+      Assert.ThrowsAny(Of Exception)(Sub() objGuard.Dispose())
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub Lex_ReturnsTheChosenLineAndDivision()
     Dim arQid() As String = {"1: NP subject", "2: NP object", "3: PP"}
     Dim arDiv() As String = {"Century", "Genre"}

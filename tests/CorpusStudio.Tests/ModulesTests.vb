@@ -68,6 +68,23 @@ Public Class ModulesTests
   End Sub
 
   <Fact>
+  Public Sub OutToXml_KeepsOneLineQuotesAndTheLastLines()
+    ' A quote on one line, and the last tree ends where the one-line footer starts the last line
+    Dim strOut As String = WriteFile("tempQC2.out",
+      "/~* He slept. *~/", "/*", "1 IP-MAT:  1 IP-MAT, 2 NP-SBJ", "*/",
+      "(  (IP-MAT (NP-SBJ (PRO He)) (VBD slept))", "  (ID mini,1.1))", "",
+      "/~* No. *~/", "/*", "1 IP-MAT:  1 IP-MAT, 2 INTJ", "*/", "(  (IP-MAT (INTJ No))", "  (ID mini,1.2))", "",
+      "/* FOOTER hits 2 */")
+    Dim strXml As String = Path.Combine(strDir, "tempQC2.xml")
+    Dim pdxOut As New XmlDocument
+
+    Assert.True(modConv.OutToXml(strOut, strXml))
+    pdxOut.Load(strXml)
+    Assert.Equal(New String() {"He slept.", "No."}, pdxOut.SelectNodes("/CSout/Item/Quote").Cast(Of XmlNode).Select(Function(n) n.InnerText).ToArray())
+    Assert.Equal("1.2", pdxOut.SelectSingleNode("/CSout/Item[2]/@TextLoc").Value)
+  End Sub
+
+  <Fact>
   Public Sub XmlForest_ReadsEveryForestOfAPsdxFile()
     Dim strFile As String = WriteFile("mini.psdx",
       "<?xml version=""1.0"" encoding=""utf-8""?>",
