@@ -383,7 +383,7 @@ Module modOview
     Dim strFld As String
     Dim c As String
     Dim i As Integer, j As Integer, k As Integer
-    Dim arTables() As String = {"PeriodInfo", "Period", "Member", "Division", "Group"}
+    Dim arTables() As String = {"PeriodInfo", "Period", "PeriodFile", "Member", "Division", "Group"}
     Try
       '-- read the file
       If Not File.Exists(strFile) Then Return False
@@ -860,7 +860,7 @@ Module modOview
             strDivName = dtrForp.Item("Name").ToString
 
             '-- find the associated division
-            If tdlResult.Tables("Division").Select("Name='" & strDivName & "'").Length = 0 Then
+            If tdlResult.Tables("Division").Select("Name='" & strDivName.Replace("'", "''") & "'").Length = 0 Then
               ' A failed copy aborts the initialization and leaves tdlResult partly filled with
               ' bOviewInit still False.
               If Not CopyOneDatarow(tdlCrp, tdlResult, "Division", "DivisionId", intDivId, "PeriodList", "", 0, dtrPer) Then Return False
@@ -988,6 +988,7 @@ Module modOview
     Dim strMat As String = "IP-MAT"
     Dim strSub As String = "IP-SUB"
     Dim strWord As String = "IP-"
+    Dim xrdProjFile As XmlTextReader = Nothing
     Try
       Dim i As Integer
       Dim s As String, arFile() As String
@@ -1027,7 +1028,7 @@ Module modOview
             strSub = "IP-SUB*|SBAR"
             strWord = "IP-*|S|SBAR"
             ' the only information we collect, the number of IP-MAT, IP-SUB, "words"
-            Dim xrdProjFile As New XmlTextReader(s)
+            xrdProjFile = New XmlTextReader(s)
             Dim strLbl As String = ""
             Dim intIPcatsMat As Integer = 0  'Alternatively count "cat" categories
             Dim intIPcountSimp As Integer = 0 'Alternatively count "Forest" elements
@@ -1157,6 +1158,8 @@ Module modOview
       Return True
     Catch ex As Exception
       HandleErr("modOview/DoIPcount error: ", ex)
+      ' Release the file that was being counted
+      If xrdProjFile IsNot Nothing Then xrdProjFile.Close()
       Return False
     End Try
   End Function
@@ -1647,7 +1650,7 @@ Module modOview
           ardPerFile = tdlResult.Tables("PeriodFile").Select("PeriodId=" & intGrpId)
           ' The overview row is found by output description plus period name. Each such pair must
           ' have exactly one Oview row, and only the first match is used.
-          ardOview = tdlResult.Tables("Oview").Select("Out='" & strOut & "' AND Period='" & strCurPer & "'")  'RESULTS DATAROW
+          ardOview = tdlResult.Tables("Oview").Select("Out='" & strOut.Replace("'", "''") & "' AND Period='" & strCurPer.Replace("'", "''") & "'")  'RESULTS DATAROW
           ' A missing overview row aborts the whole calculation. The rows are expected to have
           ' been created by InitOviewCounting.
           If ardOview.Length = 0 Then
@@ -1726,7 +1729,7 @@ Module modOview
             ardPerFile = tdlResult.Tables("PeriodFile").Select("PeriodId=" & intGrpId)
             ' Subcategory statistics are kept on the Cat row for this name, period and QC line.
             ' Combinations that never received a hit have no row and are skipped here.
-            ardOview = tdlResult.Tables("Cat").Select("Name='" & strCat & "' AND Period='" & strCurPer & "' AND QCline=" & intOutLine)
+            ardOview = tdlResult.Tables("Cat").Select("Name='" & strCat.Replace("'", "''") & "' AND Period='" & strCurPer.Replace("'", "''") & "' AND QCline=" & intOutLine)
             If ardOview.Length <> 0 Then
 
               cllExamples.Clear()
@@ -1744,7 +1747,7 @@ Module modOview
                 If strResFile <> "" Then
                   ' The result filter also requires the Cat column to equal the subcategory name,
                   ' so only hits of this subcategory in this file are counted.
-                  ardRslt = tdlResult.Tables("Result").Select("OviewId=" & intOviewId & " AND Cat='" & strCat & "' AND File='" & strResFile.Replace("'", "''") & "'")
+                  ardRslt = tdlResult.Tables("Result").Select("OviewId=" & intOviewId & " AND Cat='" & strCat.Replace("'", "''") & "' AND File='" & strResFile.Replace("'", "''") & "'")
                   If ardRslt.Length > 0 Then
                     intCountPeriodFiles = ardRslt.Length '# examples
 
@@ -1868,7 +1871,7 @@ Module modOview
           '-- Get output information
           'QC line + period -> description and subcats
           ardResult = tdlResult.Tables("Oview") _
-            .Select("Out='" & strOut & "' AND Period='" & strPeriodNr & "'")
+            .Select("Out='" & strOut.Replace("'", "''") & "' AND Period='" & strPeriodNr.Replace("'", "''") & "'")
           ' Each output and period pair must have an Oview row. A missing one stops the table.
           If ardResult.Length = 0 Then
             Status("Problem in MeanSdev-1", -1)
@@ -1906,7 +1909,7 @@ Module modOview
             strPeriodNr = ardPeriod(intPeriods).Item("Name").ToString
             'QC line + category -> description and subcats
             ardResult = tdlResult.Tables("Cat") _
-              .Select("Name='" & strCatName & "' AND Period='" & strPeriodNr & "' AND QCline=" & intCatLine)
+              .Select("Name='" & strCatName.Replace("'", "''") & "' AND Period='" & strPeriodNr.Replace("'", "''") & "' AND QCline=" & intCatLine)
             ' A subcategory without hits in a period shows 0 in all three rows.
             If ardResult.Length = 0 Then
               slText.Add("<td align='center'>0</td>", "")
@@ -3155,6 +3158,8 @@ Module modOview
           If strLine.Length = 1 Then
             'Find the first NON-EMPTY line
             Do
+              ' A lone "(" on the last line has no line after it
+              If t.EndOfStream Then Exit Do
               strLine = t.ReadLine()
               strThis &= strLine & vbCrLf
             Loop Until strLine <> ""

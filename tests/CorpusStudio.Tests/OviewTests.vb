@@ -90,6 +90,39 @@ Public Class OviewTests
     Assert.Equal(3, dtrOview.Item("N"))
   End Sub
 
+  ''' <summary>
+  ''' Subcategory "it's" of line o1 has 2 hits in the one text of P1, of 200 clauses: 10 per 1000.
+  ''' </summary>
+  <Fact>
+  Public Sub MeanOfASubcategoryWhoseNameHasAnApostrophe()
+    Dim dtrThis As DataRow, dtrOview As DataRow, dtrCat As DataRow
+    Dim strHtml As String = ""
+    Using objGuard As New ErrorDialogGuard
+      tdlResult = New DataSet
+      tdlResult.ReadXmlSchema(BinFile("CrpResult.xsd.txt"))
+      intNormSize = 1000
+      strFromUntilPeriod = ""
+      AddOneDataRow(tdlResult, "Period", "PeriodId", "PeriodList").Item("Name") = "P1"
+      dtrThis = AddOneDataRowWithParent(tdlResult, "PeriodFile", "FileId", tdlResult.Tables("Period").Rows(0))
+      dtrThis.Item("Name") = "f1" : dtrThis.Item("IPmat") = 150 : dtrThis.Item("IPsub") = 50
+      AddOneDataRow(tdlResult, "Out", "OutId", "OutList").Item("Descr") = "o1"
+      dtrOview = AddOneDataRow(tdlResult, "Oview", "OviewId", "OviewList")
+      dtrOview.Item("Period") = "P1" : dtrOview.Item("Out") = "o1"
+      dtrThis = AddOneDataRow(tdlResult, "CatOut", "CatOutId", "CatOutList")
+      dtrThis.Item("Name") = "it's" : dtrThis.Item("QCline") = 1
+      dtrCat = AddOneDataRow(tdlResult, "Cat", "CatId", "CatList")
+      dtrCat.Item("Name") = "it's" : dtrCat.Item("QCline") = 1 : dtrCat.Item("Period") = "P1" : dtrCat.Item("OviewId") = dtrOview.Item("OviewId")
+      For intI As Integer = 1 To 2
+        dtrThis = AddOneDataRowWithParent(tdlResult, "Result", "ResId", dtrOview)
+        dtrThis.Item("File") = "out/f1.psdx" : dtrThis.Item("Cat") = "it's"
+      Next
+      bInterrupt = False
+      Assert.True(DoMeanSdev(strHtml, True))
+      Assert.Equal("10.000", dtrCat.Item("Mean"))
+      Assert.Contains("<td nowrap>_it's</td><td align='center'>10</td>", strHtml)
+    End Using
+  End Sub
+
   <Fact>
   Public Sub SecondRunHasOneOviewRowPerPeriodAndOutput()
     Dim strDir As String = NewDir()
@@ -141,6 +174,20 @@ Public Class OviewTests
     Dim strContext As String = PsdContext(arLine, 1, 2, 0)
     Assert.Contains("firstword", strContext)
     Assert.Contains("secondword", strContext)
+    Directory.Delete(strDir, True)
+  End Sub
+
+  <Fact>
+  Public Sub PsdFileEndingInALoneBracketIsRead()
+    Dim strDir As String = NewDir()
+    Dim strFile As String = Path.Combine(strDir, "text.psd")
+    Dim arLine() As String = {""}, arId() As String = Nothing, arContext() As String = Nothing
+    File.WriteAllText(strFile, "( (IP-MAT (NP-SBJ (PRO he)) (VBD came))" & vbCrLf & "  (ID text,1.1))" & vbCrLf & "(" & vbCrLf)
+    Dim tskRead As Task(Of Boolean) = Task.Run(Function() ReadPsd(strFile, arLine, arId, arContext))
+    ' The reading ends
+    Assert.True(tskRead.Wait(5000))
+    Assert.True(tskRead.Result)
+    Assert.Equal("1.1", arId(0))
     Directory.Delete(strDir, True)
   End Sub
 End Class

@@ -66,6 +66,13 @@ Public Class PeriodTests
   End Sub
 
   <Fact>
+  Public Sub FileMovedToAnotherPeriodDiffersFromThePeriodFile()
+    Assert.False(DifferPeriods(strFile))
+    Assert.True(frmThis.PerFileToPeriod(1, 2))
+    Assert.True(DifferPeriods(strFile))
+  End Sub
+
+  <Fact>
   Public Sub FilesAddedOnceToSelectedPeriod()
     Assert.Equal(1, frmThis.PerAddFiles(New String() {Path.Combine(strDir, "textC.psdx"), Path.Combine(strDir, "textB.psdx")}))
     Assert.Equal(1, tdlCrp.Tables("PeriodFile").Select("Name='textC'")(0).Item("PeriodId"))
