@@ -150,19 +150,22 @@ noexmp:
       If GlobalVariables.intPrecNum = 0 And GlobalVariables.intFollNum = 0 And Not bShowPsd Then
         'If one word only and word only, no need to give context for each example...
         strRes = "<p>" & strExpText & vbCrLf
+        If strEtreeMsg <> "" Then
+          strRes &= "<br>" & strEtreeMsg & vbCrLf
+        End If
         objQ.CatExamp( _
           intCatLine - 1).AddOrAppend(CatFilename(objQ.HtmlFile, intCatLine), strRes)
       Else
         'Write "Example" for each line
         strRes = "<p><b>Example " & intCatCount & "</b><p>" & strExpText & "<p>" & vbCrLf
+        If strEtreeMsg <> "" Then
+          strRes &= "<br>" & strEtreeMsg & vbCrLf
+        End If
         objQ.CatExamp(intCatLine - 1).AddOrAppend(CatFilename(objQ.HtmlFile, intCatLine), strRes)
 
         'Show the psd of this example
         If bShowPsd Then
           strRes = "<p>" & strExpPsd & vbCrLf
-          If strEtreeMsg <> "" Then
-            strRes &= "<br>" & strEtreeMsg & vbCrLf
-          End If
           objQ.CatExamp(intCatLine - 1).AddOrAppend(CatFilename(objQ.HtmlFile, intCatLine), strRes)
         End If
       End If

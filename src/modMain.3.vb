@@ -86,6 +86,7 @@ Partial Module modMain
         Dim dsLex As DataSet = Nothing
         Dim bHasLexicon As Boolean = False
         Dim myLexList As New StringColl
+        Dim bFirstFile As Boolean = True    'No file has been done yet
 
         Try
 
@@ -229,7 +230,7 @@ Partial Module modMain
                     'xx (ss) Get the "short" source name
                     strFile = IO.Path.GetFileNameWithoutExtension(strSource)
                     'xx Get the list of oviews associated with this period
-                    arHelp = tdlResult.Tables("Oview").Select("Period='" & strPeriod & "'", "OviewId ASC")
+                    arHelp = tdlResult.Tables("Oview").Select("Period='" & strPeriod.Replace("'", "''") & "'", "OviewId ASC")
                     'xx Within that, loop through all the input lines
                     'yy Obtain the content of the source file
                     ReDim arPos(0)
@@ -432,7 +433,7 @@ Partial Module modMain
                                 ' across all files and periods. They are deleted only before
                                 ' the very first file, and after that each file's output is
                                 ' appended.
-                                If iPeriod = 0 AndAlso iFile = 0 Then
+                                If bFirstFile Then
                                     'First time: delete the results file if it exists
                                     IO.File.Delete(strOutFile)
                                     IO.File.Delete(strAnchor)
@@ -448,6 +449,7 @@ Partial Module modMain
                             End If
                         End With
                     Next iQuery
+                    bFirstFile = False
                 Next iFile
                 ' Finished going through _all_ the files of this particular period
                 'Concatenate everything of this period
@@ -478,7 +480,7 @@ Partial Module modMain
                 If arQuery(iQuery).OviewLine >= 0 Then
                     ' This gives one cell per Oview row whose Out equals this description, in
                     ' strFromUntilOview order.
-                    arrDrOut = tdlResult.Tables("Oview").Select("Out='" & arQuery(iQuery).Descr & "'", strFromUntilOview)
+                    arrDrOut = tdlResult.Tables("Oview").Select("Out='" & arQuery(iQuery).Descr.Replace("'", "''") & "'", strFromUntilOview)
                     myResultList.Add("<tr><td nowrap>" & arQuery(iQuery).Descr & "</td>", "")
                     For iAnchor = 0 To arrDrOut.Length - 1
                         ' NoExmp queries get no example section, so their count is plain text
@@ -527,9 +529,9 @@ Partial Module modMain
                         frmMain.LogOutput("Combining HTML step " & iQuery + 1 & "/" & arQuery.Length, False)
                         .Examp.Flush(.HtmlFile)
                         ' DoAppend runs before the delete, so the example file is removed only
-                        ' after it was appended. If anything throws, the file is kept and the
-                        ' report points to it instead.
-                        DoAppend(strComplete, .HtmlFile)
+                        ' after it was appended. If the append fails or anything throws, the
+                        ' file is kept and the report points to it instead.
+                        If Not DoAppend(strComplete, .HtmlFile) Then Throw New IOException("The examples were not appended: " & .HtmlFile)
                         'And finally remove the input file
                         IO.File.Delete(.HtmlFile)
                     Catch ex As Exception
@@ -731,8 +733,10 @@ Partial Module modMain
             strName = IO.Path.GetFileNameWithoutExtension(strQfile)
             strMsg = "Error executing query " & strName & ":" & vbCrLf
             'Iterate through the errorlist to find the ones that have taken place
-            If objCompiler.ErrorList Is Nothing Then
+            If objCompiler.ErrorList Is Nothing OrElse objCompiler.ErrorList.Count = 0 Then
                 strMsg = strMsg & "No errorlist: " & ex.Message & vbCrLf
+                ' Without compile errors the cause goes to the log
+                frmMain.LogOutput(strMsg, False)
             Else
                 For Each xErr In objCompiler.ErrorList
                     strNode = GetXqErrLoc(arQinfo, strName, xErr.LineNumber, strExtra, strLoc, iQc)

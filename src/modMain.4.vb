@@ -84,7 +84,7 @@ Partial Module modMain
             strBack &= StrDup(intLevel, " ") & "<tr><td align=middle>" & strOut & "</td></tr>" & vbCrLf
             strQ1 = OneTreeH(tblThis, intId.ToString() & "/out")
             If strQ1 = "" Then
-              If InStr(strOut, "tmp") > 0 Then strQ1 = "<font color=red><b>empty</b></font>"
+              If InStr(strOut, "(tmp)") > 0 Then strQ1 = "<font color=red><b>empty</b></font>"
             End If
             strBack &= StrDup(intLevel, " ") & "<tr><td align=middle>" & strQ1 & "</td>"
             strBack &= StrDup(intLevel, " ") & "</tr>" & vbCrLf
@@ -495,19 +495,19 @@ Partial Module modMain
       If DatasetVariables.tdlCrp Is Nothing Then Return ""
       drActs = DatasetVariables.tdlCrp.Tables("Member").Select("DivisionId=" & _
               intDivId & " AND " & _
-              "Group='" & strGroup & "'")
+              "Group='" & strGroup.Replace("'", "''") & "'")
       If drActs Is Nothing Then Return ""
       If drActs.Length > 0 Then
         If bGiveIds Then
           strBack = "PeriodId=" & drActs(0)("PeriodId").ToString
         Else
-          strBack = "Period='" & drActs(0)("Period").ToString & "'"
+          strBack = "Period='" & drActs(0)("Period").ToString.Replace("'", "''") & "'"
         End If
         For i = 1 To drActs.Length - 1
           If bGiveIds Then
             strBack &= " OR PeriodId=" & drActs(i)("PeriodId").ToString
           Else
-            strBack &= " OR Period='" & drActs(i)("Period").ToString & "'"
+            strBack &= " OR Period='" & drActs(i)("Period").ToString.Replace("'", "''") & "'"
           End If
         Next i
       End If

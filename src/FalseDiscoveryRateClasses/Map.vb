@@ -5,11 +5,11 @@ Public Class Map(Of K, V)
     Private m_lKeys As List(Of K) = Nothing
 
     ''' <summary>
-    ''' Rebuilt only when the key count changes. Otherwise the same list instance is returned.
+    ''' Rebuilt only when the keys change. Otherwise the same list instance is returned.
     ''' </summary>
     Public ReadOnly Property KeyList() As List(Of K)
         Get
-            If m_lKeys Is Nothing OrElse m_lKeys.Count <> Keys.Count Then
+            If m_lKeys Is Nothing OrElse m_lKeys.Count <> Keys.Count OrElse Not m_lKeys.TrueForAll(AddressOf ContainsKey) Then
                 m_lKeys = New List(Of K)(Keys)
             End If
             Return m_lKeys

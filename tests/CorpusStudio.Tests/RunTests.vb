@@ -93,6 +93,21 @@ Public Class RunTests
   End Sub
 
   <Fact>
+  Public Sub PsdRunInterruptedWhileAppendingTheExamplesKeepsThem()
+    Dim bErrors As Boolean
+    Dim frmThis As frmMain = CorpusStudio.My.MyProject.Forms.frmMain
+    ' The user interrupts the run while the examples are added to the report
+    Dim hdlInterrupt As EventHandler = Sub(s, e) bInterrupt = bInterrupt OrElse frmThis.ToolStripStatusLabel1.Text.StartsWith("Appending file")
+    MakeProject(ProjType.psd, ".psd", "( (IP-MAT (NP-SBJ (PRO he)) (VBD came))" & vbCrLf & "  (ID t,1))" & vbCrLf, "",
+      "node: IP*" & vbCrLf & "query: (IP* iDominates NP-SBJ)" & vbCrLf)
+    AddHandler frmThis.ToolStripStatusLabel1.TextChanged, hdlInterrupt
+    ExecuteQueries(bErrors, False)
+    RemoveHandler frmThis.ToolStripStatusLabel1.TextChanged, hdlInterrupt
+    Assert.True(File.Exists(Path.Combine(strDir, "proj-QC1.html")))
+    Assert.Contains("The examples can be found in", File.ReadAllText(Path.Combine(strDir, "proj-results.html")))
+  End Sub
+
+  <Fact>
   Public Sub XqueryRunWithRuFunction()
     Dim bErrors As Boolean
     ' Subjects of more than one word, in subcategory "long"
