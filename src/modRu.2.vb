@@ -67,7 +67,7 @@ Partial Module modRu
             xTypeList = Nothing
             xDistri = Nothing
             ' This pass only collects the distinct group names, in member Order.
-            xRowList = tdlResult.Tables("Member").Select("Parent.Name = '" & strPerDiv & "'", "Order ASC")
+            xRowList = tdlResult.Tables("Member").Select("Parent.Name = '" & strPerDiv.Replace("'", "''") & "'", "Order ASC")
             Dim strGroupMembersSql() As String
             Dim strGroupCount() As Integer
             Dim i0 As Integer
@@ -79,7 +79,7 @@ Partial Module modRu
 
             For i0 = 0 To strGroupNames.Count - 1
 
-                xRowList = tdlResult.Tables("Member").Select("Parent.Name = '" & strPerDiv & "' AND Group = '" & strGroupNames(i0) & "'", "Order ASC")
+                xRowList = tdlResult.Tables("Member").Select("Parent.Name = '" & strPerDiv.Replace("'", "''") & "' AND Group = '" & strGroupNames(i0).Replace("'", "''") & "'", "Order ASC")
                 strMemberNames = ""
                 strMemberValues = ""
                 For i = 0 To xRowList.Length - 1
@@ -90,7 +90,7 @@ Partial Module modRu
                     If strMemberValues <> "" Then
                         strMemberValues &= "|"
                     End If
-                    strMemberNames &= "Period = '" & xRowList(i)("Period").ToString & "'"
+                    strMemberNames &= "Period = '" & xRowList(i)("Period").ToString.Replace("'", "''") & "'"
                     strMemberValues &= xRowList(i)("Period").ToString
                 Next
                 strMemberNames = "(" & strMemberNames & ")"
