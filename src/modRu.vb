@@ -483,8 +483,8 @@ Partial Module modRu
                             ' Total counts every row of this type and period whatever its Number,
                             ' so the percentages in a column can add up to less than 100.
                             intTotal = System.Linq.Enumerable.Count _
-                               (tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod & "'"))
-                            ndxSelect2 = tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod _
+                               (tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod.Replace("'", "''") & "'"))
+                            ndxSelect2 = tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod.Replace("'", "''") _
                                                                            & "' AND Number >= " & intLeft & " AND Number <= " & intRight)
                             intCount = System.Linq.Enumerable.Count(ndxSelect2)
                             ' The "/" works on Doubles, so a period with no rows gives 0/0 and a

@@ -142,31 +142,33 @@ Public Class RuTests
     Dim strHtmlFile As String = ""
     Directory.CreateDirectory(strDir)
     tdlResult = Nothing
-    ' Count: period O1 gets 1 and 3, period M1 gets 2
-    strCurrentPeriod = "O1"
+    ' Count: period O'1 gets 1 and 3, period M1 gets 2 (names may hold an apostrophe)
+    strCurrentPeriod = "O'1"
     Assert.True(RuDistri(1, "len"))
     Assert.True(RuDistri(3, "len"))
     strCurrentPeriod = "M1"
     Assert.True(RuDistri(2, "len"))
-    ' Division "rough" puts both periods in group "early"
+    ' Division "r'ough" puts both periods in group "ear'ly"
     Dim dtrDiv As DataRow = AddOneDataRow(tdlResult, "Division", "DivisionId", "PeriodList")
-    dtrDiv.Item("Name") = "rough"
-    For Each strPer As String In {"O1", "M1"}
+    dtrDiv.Item("Name") = "r'ough"
+    For Each strPer As String In {"O'1", "M1"}
       Dim dtrMem As DataRow = tdlResult.Tables("Member").NewRow
       dtrMem.Item("MemberId") = tdlResult.Tables("Member").Rows.Count + 1
       dtrMem.Item("Period") = strPer
-      dtrMem.Item("Group") = "early"
+      dtrMem.Item("Group") = "ear'ly"
       dtrMem.Item("Order") = 1
       dtrMem.SetParentRow(dtrDiv)
       tdlResult.Tables("Member").Rows.Add(dtrMem)
     Next
-    strOutputDir = strDir
-    Assert.True(RuDistriResults("rough", "lin", 2, "proj-results.xml", strHtmlFile))
-    Dim strText As String = File.ReadAllText(strHtmlFile)
-    Assert.EndsWith("proj_rough.htm", strHtmlFile)
-    ' Range 1-2 holds 2 of the 3 numbers of group early, range 3-4 the third
-    Assert.Contains("<tr><td>1</td><td>2</td><td>2</td><td>3</td><td>66.67</td></tr>", strText)
-    Assert.Contains("<tr><td>3</td><td>4</td><td>1</td><td>3</td><td>33.33</td></tr>", strText)
+    Using objGuard As New ErrorDialogGuard
+      strOutputDir = strDir
+      Assert.True(RuDistriResults("r'ough", "lin", 2, "proj-results.xml", strHtmlFile))
+      Dim strText As String = File.ReadAllText(strHtmlFile)
+      Assert.EndsWith("proj_r'ough.htm", strHtmlFile)
+      ' Range 1-2 holds 2 of the 3 numbers of group ear'ly, range 3-4 the third
+      Assert.Contains("<tr><td>1</td><td>2</td><td>2</td><td>3</td><td>66.67</td></tr>", strText)
+      Assert.Contains("<tr><td>3</td><td>4</td><td>1</td><td>3</td><td>33.33</td></tr>", strText)
+    End Using
     Directory.Delete(strDir, True)
   End Sub
 
