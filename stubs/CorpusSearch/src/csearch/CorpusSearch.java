@@ -1,6 +1,6 @@
 /*
  * Stand-in for the external CorpusSearch Java program, which cannot be had here. It is written
- * only from what the main program sends it (modMain.3.vb ExecuteQueriesCsearchFast) and reads
+ * only from what the main program sends it (modMain.CorpusSearchRun.vb ExecuteQueriesCsearchFast) and reads
  * back (modConv.vb OutToXml): it is not the original program and holds only what that use needs.
  *
  * Command line:
