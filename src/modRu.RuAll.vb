@@ -51,7 +51,7 @@ Partial Module modRu
 			If strCond = "" Then Return (False)
 
 			Select Case intProjType
-				Case 2
+				Case ProjType.psdx
 					If arArg.Length = 1 Then
 						If ndxThis.Name = "eTree" Then
 							Return (DoLike((ndxThis.Attributes("Label").Value), strCond))
@@ -72,7 +72,7 @@ Partial Module modRu
 						End Select
 					Next
 					Return (False)
-				Case 3
+				Case ProjType.negra
 					If arArg.Length = 1 Then
 						Select Case ndxThis.Name
 							Case "nt"
@@ -146,7 +146,7 @@ hell:
 						End Select
 					Next
 					Return (True)
-				Case 4
+				Case ProjType.tbau
 					Return (False)
 			End Select
 
@@ -194,7 +194,7 @@ hell:
 			If strId1 = "" OrElse strType = "" Then Return (Nothing)
 
 			Select Case intProjType
-				Case 3 ' Negra
+				Case ProjType.negra
 					ndxThis = NegraNode(strId1)
 					If ndxThis Is Nothing Then Return (Nothing)
 					If Not DoLike(ndxThis.Name, "t|nt") Then Return (Nothing)
@@ -265,7 +265,7 @@ hell:
 							ndxOthers = ndxThis.SelectNodes("./child::edge")
 							Return (RuCondList(XmlListToArray(ndxOthers), arArg))
 					End Select
-				Case 2 ' Tuebingen
+				Case ProjType.psdx
 					If Not IsNumeric(strId1) Then Return (Nothing)
 					' Id is compared as a number, so the value is inserted without quotes. If no
 					' eTree has that Id, the next call fails and the catch returns Nothing.
@@ -332,9 +332,9 @@ hell:
 			ReDim ndxListArray(intCount - 1)
 			For I = 0 To intCount - 1
 				Select Case intProjType
-					Case 2, 4
+					Case ProjType.psdx, ProjType.tbau
 						ndxListArray(I) = ndxList(I)
-					Case 3
+					Case ProjType.negra
 						If ndxList(I).Name = "edge" Then
 							ndxListArray(I) = NegraNode(ndxList(I).Attributes("idref").Value)
 						Else
@@ -359,13 +359,13 @@ hell:
 		Dim ndxThis As XmlNode
 		Try
 			Select Case intProjType
-				Case 3
+				Case ProjType.negra
 					Return (-1)
-				Case 4
+				Case ProjType.tbau
 					Return (-1)
-				Case 1
+				Case ProjType.psd
 					Return (-1)
-				Case 2
+				Case ProjType.psdx
 					If Not IsNumeric(strId1) Then Return (-1)
 					ndxThis = ndxCurrentForest.SelectSingleNode(".//eTree[@Id=" & CInt(strId1) & "]")
 					If ndxThis Is Nothing Then Return (-1)
@@ -417,13 +417,13 @@ hell:
 
 		Try
 			Select Case intProjType
-				Case 3
+				Case ProjType.negra
 					Return ("")
-				Case 4
+				Case ProjType.tbau
 					Return ("")
-				Case 1
+				Case ProjType.psd
 					Return ("")
-				Case 2
+				Case ProjType.psdx
 					rwDivs = tdlCrp.Tables("Division").Select("Name = '" & strDiv.Replace("'", "''") & "'")
 					If rwDivs.Length = 0 Then Return ("")
 					intInd = rwDivs(0).Item("DivisionId")

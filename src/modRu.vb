@@ -208,7 +208,7 @@ Partial Module modRu
             End If
             ' Only project type 2 is measured; any other type returns False.
             Select Case intProjType
-                Case 2
+                Case ProjType.psdx
                     ndxFirstForest = ndxFirst.SelectSingleNode("./ancestor-or-self::forest[1]")
                     ndxSecondForest = ndxSecond.SelectSingleNode("./ancestor-or-self::forest[1]")
                     If ndxSecondForest Is Nothing OrElse ndxFirstForest Is Nothing Then
