@@ -52,7 +52,7 @@ Partial Module modMain
 
             ' Only types 2 and 3 yield a location; all others return False.
             Select Case GlobalVariables.intProjType
-                Case 2
+                Case ProjType.psdx
                     If ndxThis.Name <> "forest" Then
                         GetForestLoc = False
                         Exit Function
@@ -62,18 +62,18 @@ Partial Module modMain
                     ' False and strLoc keeps its previous value.
                     strLoc = ndxThis.Attributes("Location").Value
 
-                Case 1
+                Case ProjType.psd
                     GetForestLoc = False
                     Exit Function
 
-                Case 3
+                Case ProjType.negra
                     If ndxThis.Name <> "s" Then
                         GetForestLoc = False
                         Exit Function
                     End If
 
                     strLoc = ndxThis.Attributes("id").Value
-                Case 4
+                Case ProjType.tbau
                     GetForestLoc = False
                     Exit Function
                 Case Else

@@ -1020,7 +1020,7 @@ Module modOview
         Dim xdo As XmlDocument
         Dim nxlSent As XmlNodeList
         Select Case intProjType
-          Case 2
+          Case ProjType.psdx
             ' Type 2 is the XML tree format. Labels are tested as main clause first, then
             ' subordinate, then any other clause label, so one eTree is counted in one category
             ' only.
@@ -1077,7 +1077,7 @@ Module modOview
             If intSubIP = 0 Then intSubIP = intMatIP
             xrdProjFile.Close()
 
-          Case 1
+          Case ProjType.psd
             strMat = "IP-MAT"
             strSub = "IP-SUB"
             strContent = File.ReadAllText(s)
@@ -1105,7 +1105,7 @@ Module modOview
             ' clauses.
             intWords = intSubIP + intMatIP
 
-          Case 3
+          Case ProjType.negra
             'hint: ./negra/dataTypes.zip contains the doc. about the structure
             strMat = "SMAIN"
             strSub = "SSUB"
@@ -2640,7 +2640,7 @@ Module modOview
     Try
       If ndStart Is Nothing Then Return ""
       Select Case intProjType
-        Case 2
+        Case ProjType.psdx
           ndxThis = ndStart
           If ndxThis.Name = "forest" Then
             ' A forest renders every top-level child. Any other node renders only itself.
@@ -2677,7 +2677,7 @@ Module modOview
               End If
             End If
           Next
-        Case 3
+        Case ProjType.negra
           'hint: ./negra/dataTypes.zip contains the doc. about the structure
           ndxlList = ndStart.SelectNodes("./ancestor::graph/descendant::nt")
           ' A graph without nt nodes is shown from its last terminal.
