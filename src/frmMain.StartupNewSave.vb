@@ -178,7 +178,7 @@ Partial Public Class frmMain
                 ' otherwise type 2.
                 Dim sProjType As String = ""
                 ' First try to read from the "recent" value
-                If intProjType > 0 Then sProjType = GetProjTypeName(intProjType) Else sProjType = GetProjTypeName(2)
+                If intProjType > 0 Then sProjType = GetProjTypeName(intProjType) Else sProjType = GetProjTypeName(ProjType.psdx)
                 cboProjType.SelectedIndex = cboProjType.FindString(sProjType)
             End If
 

@@ -140,7 +140,7 @@ Public Class frmQname
             End With
             ' Any other project type keeps the designer visibility.
             Select Case intProjType
-                Case 1
+                Case ProjType.psd
                     tbIgnore.Visible = True
                     chbPrintIndices.Visible = True
                     chbRemoveNodes.Visible = True
@@ -150,7 +150,7 @@ Public Class frmQname
                     Label4.Visible = True
                     cboDef.Visible = True
                     chbDbase.Visible = False
-                Case 2, 3, 4
+                Case ProjType.psdx, ProjType.negra, ProjType.tbau
                     tbIgnore.Visible = False
                     chbPrintIndices.Visible = False
                     chbRemoveNodes.Visible = False

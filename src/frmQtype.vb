@@ -61,7 +61,7 @@ Public Class frmQtype
             '#3: show the project types of the settings in the dgv, with the chosen name in tbProjType
             If Not InitProjTypeEditor() Then Exit Sub
             '#3: re-select row 2 of project type dgv, just in case
-            Call objPTed.SelectDgvId(2)
+            Call objPTed.SelectDgvId(ProjType.psdx)
         Catch ex As Exception
             '#3: report any error
             Call HandleErr("frmQtype/DoInit error: ", ex)
