@@ -129,9 +129,8 @@ Partial Public Class frmMain
                                     ' Read into the definition editor
                                     ReadIntoDefEditor(strMyDefFile)
                                     ' Possibly add the definition to [dgvDefList]
-                                    Dim strDefName As String = Path.GetFileNameWithoutExtension(strMyDefFile)
                                     ' But select it (which will remember it as well)
-                                    objDed.SelectName(strDefName)
+                                    objDed.SelectName(Path.GetFileNameWithoutExtension(strMyDefFile))
                                     ' SetDirty
                                     SetDirty(True)
                                 End If
@@ -592,29 +591,18 @@ Partial Public Class frmMain
     End Function
 
     Private Function SaveOpenWork(ByVal bSaveAs As Boolean, ByVal bOverWrite As Boolean) As Boolean
-        Dim sInitPath As String     ' Initial path (work dir)
-        Dim sInitFile As String     ' Initial file
-        Dim sFileExt As String      ' Which file extension will be saved here
-        Dim sFileFilter As String   ' File filter to be used
-        Dim ofd As SaveFileDialog   ' To be used for saving
-
         ' The dialog is forced by an empty strCRPfile (as after FileNew) or by bSaveAs. Answering
         ' No to the overwrite question sets bSaveAs, so the dialog comes back.
         While strCRPfile = "" OrElse bSaveAs
-            ' Ask user name for Corpus Research Project
-            ofd = SaveFileDialog1
-            sInitPath = strWorkDir
-            sInitFile = tbName.Text & ".crpx"
-            sFileExt = "crpx"
-            sFileFilter = "Corpus Research Project files|*.crpx"
             ' Make sure project work dir exists
             If Not CheckDir(strWorkDir) Then Return False
+            ' Ask user name for Corpus Research Project
             ' Fill in default or previous answer
-            With ofd
-                .InitialDirectory = sInitPath
-                .FileName = sInitFile
-                .DefaultExt = sFileExt
-                .Filter = sFileFilter
+            With SaveFileDialog1
+                .InitialDirectory = strWorkDir
+                .FileName = tbName.Text & ".crpx"
+                .DefaultExt = "crpx"
+                .Filter = "Corpus Research Project files|*.crpx"
                 ' Show the dialog
                 Select Case .ShowDialog
                     ' SaveFileDialog gives OK or Cancel. Anything other than OK or Yes returns

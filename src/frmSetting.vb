@@ -511,7 +511,6 @@ Public Class frmSetting
   ''' </summary>
   Private Sub DoSaving(strFile As String)
     Dim ptlMain As DataRow
-    Dim tblThis As DataTable
     Dim i As Integer
 
     Try
@@ -540,8 +539,7 @@ Public Class frmSetting
       ptlMain = tdlSettings.Tables("ProjectTypeList").Rows(0)
       ' ProjectTypeList must have at least one row, or Rows(0) throws and nothing is written. By
       ' then the table changes have already been accepted.
-      tblThis = Me.tblProjType
-      With tblThis
+      With Me.tblProjType
         ' Every project type row, including rows added in this dialog, is given the single list
         ' row as parent.
         For i = 1 To .Rows.Count
@@ -932,7 +930,6 @@ Public Class frmSetting
   Private Sub cmdRemove_Click(sender As System.Object, e As System.EventArgs) _
         Handles cmdRemove.Click
     Dim msgAns As MsgBoxResult
-    Dim strThis As String
 
     Try
       ' Check where we are
@@ -940,8 +937,7 @@ Public Class frmSetting
         Case Me.tpProjEditor.Name           ' Selected Project editor tab
           ' Check if current project type is a user project type or not
           If objPEed.SelectedId() <= 5 Then
-            strThis = "Cannot remove internal project type"
-            Status(strThis, -1)
+            Status("Cannot remove internal project type", -1)
             Exit Sub
           End If
           ' Ask if is is ok to remove this project type
@@ -950,49 +946,39 @@ Public Class frmSetting
           ' Check the answer
           If msgAns = MsgBoxResult.Yes Then
             If objPEed.Remove() Then
-              strThis = "The project has been removed"
-              Status(strThis, -1)
+              Status("The project has been removed", -1)
             Else
-              strThis = "The project could not be removed succesfully"
-              Status(strThis, -1)
+              Status("The project could not be removed succesfully", -1)
             End If
           Else
-            strThis = "The project was not removed"
-            Status(strThis, -1)
+            Status("The project was not removed", -1)
           End If
         Case Me.tpLang.Name                 ' Selected Language editor tab
           ' As in cmdNew, the last recorded focus counts, because the click has taken the focus
           If dgvLngPer.Focused OrElse loc_strProjectFocus = "LngPer" Then
             If objLPed.Remove() Then
-              strThis = "Period file link has been removed"
-              Status(strThis, -1)
+              Status("Period file link has been removed", -1)
             Else
-              strThis = "This Period file link could not be removed"
-              Status(strThis, -1)
+              Status("This Period file link could not be removed", -1)
             End If
           ElseIf dgvLngDef.Focused OrElse loc_strProjectFocus = "LngDef" Then
             If objLDed.Remove() Then
-              strThis = "Definition file link has been removed"
-              Status(strThis, -1)
+              Status("Definition file link has been removed", -1)
             Else
-              strThis = "This Definition file link could not be removed"
-              Status(strThis, -1)
+              Status("This Definition file link could not be removed", -1)
             End If
           Else
             If objLngEd.Remove() Then
-              strThis = "Language has been removed"
-              Status(strThis, -1)
+              Status("Language has been removed", -1)
             Else
-              strThis = "This language could not be removed"
-              Status(strThis, -1)
+              Status("This language could not be removed", -1)
             End If
           End If
           ' The language file is written on Apply, as after a change of its text fields
           MakeDirty() : bLngDirty = True
         Case Else
           ' Show this
-          strThis = "Projects can only be removed when you are on the project tab"
-          Status(strThis, -1)
+          Status("Projects can only be removed when you are on the project tab", -1)
       End Select
     Catch ex As Exception
       ' Show error message

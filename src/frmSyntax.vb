@@ -38,8 +38,7 @@ Public Class frmSyntax
       bInit = True
 
       ' Start with a ready state
-      Dim sReady As String = "Ready"
-      Status(sReady, -1)
+      Status("Ready", -1)
 
     Catch ex As Exception
       ' Warn user

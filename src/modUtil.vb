@@ -679,7 +679,7 @@ Module modUtil
     ' ==============================================================================================================
     Try
       ' Try to find the value
-      GetSettingValue = GetTableSetting(tdlSettings, strName, "").ToString
+      GetSettingValue = GetTableSetting(tdlSettings, strName, "")
     Catch ex As Exception
       ' Show an error
       HandleErr("GetSettingValue error: ", ex)
@@ -986,9 +986,6 @@ Module modUtil
     Dim wrDownResponse As WebResponse = Nothing          '"Web Response".
     Dim stmLocal As Stream = Nothing
     Dim stmServer As Stream = Nothing
-    ' ServicePointManager.SecurityProtocol applies to the whole process, so after this runs every
-    ' later web request of the program, TryAppendLog included, is limited to TLS 1.2.
-    Dim m_securityProtocol As SecurityProtocolType = SecurityProtocolType.Tls12   ' Use TLS 1.2
     Dim buffer(0 To 1024 - 1) As Byte
     Dim BytesRead As Integer
     Dim BytesReadSoFar As Integer = 0
@@ -998,7 +995,9 @@ Module modUtil
       If (strSrc = "") Then Return False
       uriDown = New Uri(strSrc)
       ' Set the security protocol
-      System.Net.ServicePointManager.SecurityProtocol = m_securityProtocol
+      ' ServicePointManager.SecurityProtocol applies to the whole process, so after this runs every
+      ' later web request of the program, TryAppendLog included, is limited to TLS 1.2.
+      System.Net.ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
       ' Request a connection and get a response
       Try
         wrDown = WebRequest.Create(strSrc)

@@ -98,7 +98,7 @@ Module modXqErr
           End If
           ' Step 4: keep track of which line has been reached, record the line offset in [intLocalPos] = line - total
           intLineCnt = intLineCnt - arQinfo(intI).arQel(intJ).Lines
-          intLocalPos = CInt(intLine - intLineCnt)
+          intLocalPos = intLine - intLineCnt
           With arQinfo(intI).arQel(intJ)
             ' Step 5: return the particular error
             strName = .Name
