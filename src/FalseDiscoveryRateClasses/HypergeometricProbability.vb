@@ -19,46 +19,40 @@ Friend Class HypergeometricProbability
         Dim d As Integer = ct.getD()
 
 
-        Dim start3 As Double = a + b + c + d
-        Dim start4 As Double = b + d
-        Dim start5 As Double = a + 1
-        Dim end6 As Double = a + b
-        diff = start5
-        While diff <= end6
+        Dim dDivisor As Double = a + b + c + d
+        Dim dDivisorEnd As Double = b + d
+        diff = a + 1
+        While diff <= a + b
 
             ' This loop builds (a+b)!/(a!b!). The later loops multiply in (a+c)!/c! and (c+d)!/d!.
             current *= diff / (diff - a)
             ' Divides by n, n-1, ... down to b+d+1 whenever the product exceeds 1, so it never
             ' overflows.
-            While current > 1 AndAlso start3 > start4
-                current /= start3
-                start3 -= 1
+            While current > 1 AndAlso dDivisor > dDivisorEnd
+                current /= dDivisor
+                dDivisor -= 1
             End While
             diff += 1
         End While
 
-        Dim start7 As Double = c + 1
-        Dim end8 As Double = a + c
-        diff = start7
-        While diff <= end8
+        diff = c + 1
+        While diff <= a + c
 
             current *= diff
-            While current > 1 AndAlso start3 > start4
-                current /= start3
-                start3 -= 1
+            While current > 1 AndAlso dDivisor > dDivisorEnd
+                current /= dDivisor
+                dDivisor -= 1
             End While
             diff += 1
         End While
 
-        Dim start9 As Double = d + 1
-        Dim end10 As Double = c + d
-        diff = start9
-        While diff <= end10
+        diff = d + 1
+        While diff <= c + d
 
             current *= diff
-            While current > 1 AndAlso start3 > start4
-                current /= start3
-                start3 -= 1
+            While current > 1 AndAlso dDivisor > dDivisorEnd
+                current /= dDivisor
+                dDivisor -= 1
             End While
             diff += 1
         End While
@@ -69,13 +63,13 @@ Friend Class HypergeometricProbability
             Return Double.Epsilon
         End If
 
-        While start3 > start4 AndAlso current > 0
+        While dDivisor > dDivisorEnd AndAlso current > 0
 
-            current /= start3
+            current /= dDivisor
             If current = 0 Then
                 Return Double.Epsilon
             Else
-                start3 -= 1
+                dDivisor -= 1
             End If
         End While
         ' Caps the result at 1 so it stays a probability.
