@@ -26,7 +26,7 @@ Public Class frmSetting
   ''' Records which language sub-editor had focus last. Clicking cmdNew or cmdRemove moves focus to
   ''' the button, so their Focused tests would fail without this remembered value.
   ''' </summary>
-  Private loc_strProjectFocus As String = "" ' General purpose to keep track of the last focus
+  Private loc_strLastFocus As String = "" ' General purpose to keep track of the last focus
   ' =============================================================================================
 
   Private Sub frmSetting_Load(sender As Object, e As System.EventArgs) _
@@ -886,7 +886,7 @@ Public Class frmSetting
           ' The period-link branch is chosen either by current focus or by the last recorded
           ' focus, because the click itself has already taken focus away from the grid.
           If dgvLngPer.Focused OrElse tbLngPerDescr.Focused OrElse tbLngPerName.Focused OrElse _
-              loc_strProjectFocus = "LngPer" Then
+              loc_strLastFocus = "LngPer" Then
             Dim lngid As Integer
             Dim rowLng() As DataRow
             ' Get the selected language id
@@ -899,7 +899,7 @@ Public Class frmSetting
             Dim rowPer() As DataRow = tdlCrpLng.Tables("LangPer").Select("PerId=" & objLPed.SelectedId())
             If rowPer.Length > 0 Then rowPer(0).SetParentRow(rowLng(0))
           ElseIf dgvLngDef.Focused OrElse tbLngDefDescr.Focused OrElse tbLngDefName.Focused OrElse _
-              loc_strProjectFocus = "LngDef" Then
+              loc_strLastFocus = "LngDef" Then
             Dim lngid As Integer
             Dim rowLng() As DataRow
             ' Get the selected language id
@@ -955,13 +955,13 @@ Public Class frmSetting
           End If
         Case Me.tpLang.Name                 ' Selected Language editor tab
           ' As in cmdNew, the last recorded focus counts, because the click has taken the focus
-          If dgvLngPer.Focused OrElse loc_strProjectFocus = "LngPer" Then
+          If dgvLngPer.Focused OrElse loc_strLastFocus = "LngPer" Then
             If objLPed.Remove() Then
               Status("Period file link has been removed", -1)
             Else
               Status("This Period file link could not be removed", -1)
             End If
-          ElseIf dgvLngDef.Focused OrElse loc_strProjectFocus = "LngDef" Then
+          ElseIf dgvLngDef.Focused OrElse loc_strLastFocus = "LngDef" Then
             If objLDed.Remove() Then
               Status("Definition file link has been removed", -1)
             Else
@@ -1138,39 +1138,39 @@ Public Class frmSetting
 
   Private Sub tbLngPerName_GotFocus(sender As Object, e As System.EventArgs) _
         Handles tbLngPerName.GotFocus
-    loc_strProjectFocus = "LngPer"
+    loc_strLastFocus = "LngPer"
   End Sub
 
   Private Sub dgvLngPer_GotFocus(sender As Object, e As System.EventArgs) _
         Handles dgvLngPer.GotFocus
-    loc_strProjectFocus = "LngPer"
+    loc_strLastFocus = "LngPer"
   End Sub
 
   Private Sub tbLngPerDescr_GotFocus(sender As Object, e As System.EventArgs) _
         Handles tbLngPerDescr.GotFocus
-    loc_strProjectFocus = "LngPer"
+    loc_strLastFocus = "LngPer"
   End Sub
 
   Private Sub dgvLang_GotFocus(sender As Object, e As System.EventArgs) _
         Handles dgvLang.GotFocus
     ' Selecting the language grid makes a later New add a language. Focus in the language's own
     ' text boxes does not change the recorded value.
-    loc_strProjectFocus = "Language"
+    loc_strLastFocus = "Language"
   End Sub
 
   Private Sub dgvLngDef_GotFocus(sender As Object, e As System.EventArgs) _
         Handles dgvLngDef.GotFocus
-    loc_strProjectFocus = "LngDef"
+    loc_strLastFocus = "LngDef"
   End Sub
 
   Private Sub tbLngDefName_GotFocus(sender As Object, e As System.EventArgs) _
         Handles tbLngDefName.GotFocus
-    loc_strProjectFocus = "LngDef"
+    loc_strLastFocus = "LngDef"
   End Sub
 
   Private Sub tbLngDefDescr_GotFocus(sender As Object, e As System.EventArgs) _
         Handles tbLngDefDescr.GotFocus
-    loc_strProjectFocus = "LngDef"
+    loc_strLastFocus = "LngDef"
   End Sub
 
   ''' <summary>

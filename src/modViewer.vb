@@ -98,13 +98,13 @@ Module modViewer
     Dim strFile As String = ""  'File below the input directory, lacking extension [.psdx]
     Try
       If (frmHost.lboViewFile.Items.Count = 0) Then Exit Sub
-      ' Extract the file we wish to copy
-      Dim drvConstr As DataRowView = frmHost.lboViewFile.SelectedItem
-      If (drvConstr Is Nothing) Then
+      ' Extract the file we wish to show
+      Dim drvFile As DataRowView = frmHost.lboViewFile.SelectedItem
+      If (drvFile Is Nothing) Then
         Status("modViewer: could not find a selected file")
         Exit Sub
       End If
-      strFile = drvConstr("File")
+      strFile = drvFile("File")
 
       Call ViewFileContent(strFile)
 
@@ -162,13 +162,12 @@ Module modViewer
     Dim strLabel As String = ""
     Dim xnoForest As XmlNode = Nothing    ' This is a particular *forest*: main objective
     
-    Dim xnlForest As XmlNodeList
+    Dim xnlWord As XmlNodeList
     Dim xatEform As XmlAttribute = Nothing
     Dim xatText As XmlAttribute = Nothing
     Dim intSylnum As Integer
     Dim intI As Integer
     Dim intJ As Integer
-    Dim intCnt As Integer
 
     Try
       ' Check file
@@ -178,12 +177,12 @@ Module modViewer
 
       ' Load the file
       xmlDoc.Load(strFile)
-      ' Now cycle through each [forest]
-      xnlForest = xmlDoc.SelectNodes("//eLeaf[@Type='Vern']")
-      For intI = 0 To xnlForest.Count - 1
+      ' Now cycle through each word
+      xnlWord = xmlDoc.SelectNodes("//eLeaf[@Type='Vern']")
+      For intI = 0 To xnlWord.Count - 1
         ' get the word
-        strWord = xnlForest(intI).Attributes("Text").Value
-        strLabel = xnlForest(intI).ParentNode.Attributes("Label").Value
+        strWord = xnlWord(intI).Attributes("Text").Value
+        strLabel = xnlWord(intI).ParentNode.Attributes("Label").Value
         ' Have the word
         intSylnum = GetSylNum(strWord)
         ' Hyphenated words go to the separate H collections. Keys are the length or syllable count
@@ -201,12 +200,10 @@ Module modViewer
 
       Next intI
       ' Now return the word & line numbers...
-      intCnt = xnlForest.Count
       ' The totals are added to, not set, so callers must zero them before the first file. Words
       ' are the Vern leaves; lines are all forest elements in the document.
-      intWords += intCnt
-      intCnt = xmlDoc.SelectNodes("//forest").Count
-      intLines += intCnt
+      intWords += xnlWord.Count
+      intLines += xmlDoc.SelectNodes("//forest").Count
       Return (True)
     Catch ex As Exception
       HandleErr("modViewer/OneWordCount error: ", ex)
