@@ -2,10 +2,6 @@
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' All Boolean fields here start as False when the form is constructed, and nothing in this
-    ''' file sets them.
-    ''' </summary>
     Private bDirty As Boolean
     Private bQedDirty As Boolean
     Private bCedDirty As Boolean
@@ -18,10 +14,6 @@ Partial Public Class frmMain
     Private bCedIsInit As Boolean
     Private bDedIsInit As Boolean
     Private bPedIsInit As Boolean
-    ''' <summary>
-    ''' These counters start at 0, and that start value cannot be told apart from a real stored 0
-    ''' until code assigns them.
-    ''' </summary>
     Private intAddedRows As Integer
     Private intQedRow As Integer
     Private intCedRow As Integer
@@ -33,24 +25,11 @@ Partial Public Class frmMain
     Private intPerEditId As Integer
     Private intCurrentDefId As Integer
     Private intCurrentQryId As Integer
-    ''' <summary>
-    ''' These DgvHandle fields are not declared WithEvents, so no Handles clause can refer to them.
-    ''' They stay Nothing until assigned, and any member access before that throws
-    ''' NullReferenceException.
-    ''' </summary>
     Private objQCed As DgvHandle
     Private objVFed As DgvHandle
     Private objVLed As DgvHandle
-    ''' <summary>
-    ''' A String field starts as Nothing, not as an empty string. The VB = operator treats the two
-    ''' as equal, but calling a member such as Length on the field before it is assigned throws.
-    ''' </summary>
     Private loc_strQname As String
     Private colDefPos As StringColl
-    ''' <summary>
-    ''' These handles are Public, so code outside the form can read and replace them. The form
-    ''' cannot assume it is the only code that sets them.
-    ''' </summary>
     Public objQed As DgvHandle
     Public objDed As DgvHandle
     Public objPed As DgvHandle
@@ -62,9 +41,6 @@ Partial Public Class frmMain
 
     ' Constants
     Private Const HELP_CS As String = "http://corpussearch.sourceforge.net/"
-    ''' <summary>
-    ''' Private Const values are fixed at build time and can be used only inside frmMain.
-    ''' </summary>
     Private Const HELP_XQ As String = "http://www.w3.org/XML/Query/"
     Private Const HELP_IEXPLORE As String = "C:\Program Files\Internet Explorer\iexplore.exe"
 
@@ -80,10 +56,6 @@ Partial Public Class frmMain
     Friend WithEvents dteQdate As System.Windows.Forms.DateTimePicker
     Friend WithEvents cmdQFile As System.Windows.Forms.Button
     Friend WithEvents tpHierView As System.Windows.Forms.TabPage
-    ''' <summary>
-    ''' WebBrowser hosts the Internet Explorer engine and must be used from an STA thread, as must
-    ''' FolderBrowserDialog.
-    ''' </summary>
     Friend WithEvents wbText As System.Windows.Forms.WebBrowser
     Friend WithEvents tpTreeView As System.Windows.Forms.TabPage
     Friend WithEvents tvTree As System.Windows.Forms.TreeView
@@ -110,22 +82,11 @@ Partial Public Class frmMain
     Friend WithEvents Label31 As System.Windows.Forms.Label
     Friend WithEvents dgvQcLine As System.Windows.Forms.DataGridView
     Friend WithEvents Label32 As System.Windows.Forms.Label
-    ''' <summary>
-    ''' A ComboBox raises SelectedIndexChanged when its DataSource or SelectedIndex is set from
-    ''' code, not only when the user picks an item.
-    ''' </summary>
     Friend WithEvents cboQcQuery As System.Windows.Forms.ComboBox
-    ''' <summary>
-    ''' CheckedChanged fires when Checked is set from code as well as when the user clicks it.
-    ''' </summary>
     Friend WithEvents chbQcCmp As System.Windows.Forms.CheckBox
     Friend WithEvents Label26 As System.Windows.Forms.Label
     Friend WithEvents cboQcInput As System.Windows.Forms.ComboBox
     Friend WithEvents mnuViewUpdTree As System.Windows.Forms.ToolStripMenuItem
-    ''' <summary>
-    ''' SplitterDistance must leave at least Panel1MinSize and Panel2MinSize on each side, or
-    ''' setting it throws.
-    ''' </summary>
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
     Friend WithEvents tpDefinitions As System.Windows.Forms.TabPage
@@ -166,10 +127,6 @@ Partial Public Class frmMain
     Friend WithEvents tbQcResult As System.Windows.Forms.TextBox
     Friend WithEvents Label54 As System.Windows.Forms.Label
     Friend WithEvents mnuToolsResults As System.Windows.Forms.ToolStripMenuItem
-    ''' <summary>
-    ''' wbResults, wbText and wbViewer are separate WebBrowser instances, and each keeps its own
-    ''' navigation history for GoBack and GoForward.
-    ''' </summary>
     Friend WithEvents wbResults As System.Windows.Forms.WebBrowser
     Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuViewResBack As System.Windows.Forms.ToolStripMenuItem
@@ -204,10 +161,6 @@ Partial Public Class frmMain
     Friend WithEvents mnuPeriodRepair As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmdOutLocations As System.Windows.Forms.Button
     Friend WithEvents mnuToolsLoad As System.Windows.Forms.ToolStripMenuItem
-    ''' <summary>
-    ''' tsLine and tsLock are status-strip labels, so whatever they show is only text and is not
-    ''' tied to any control's state.
-    ''' </summary>
     Friend WithEvents tsLine As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents mnuEditJumpTo As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuEditJumpBack As System.Windows.Forms.ToolStripMenuItem
