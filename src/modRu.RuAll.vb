@@ -103,7 +103,6 @@ Partial Module modRu
 								Return (False)
 						End Select
 					End If
-hell:
 					' The arguments are read in pairs, so arArg(intStart + 1) must exist for every
 					' even index.
 					For intStart = 0 To arArg.Length - 1 Step 2

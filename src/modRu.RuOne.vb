@@ -2,10 +2,7 @@ Imports System.Xml
 Imports CorpusStudio.modXml
 Imports CorpusStudio.modNegra
 Imports CorpusStudio.modUtil
-Imports CorpusStudio.Rapport
 Imports CorpusStudio.modMain
-Imports CorpusStudio.QueryItem
-Imports CorpusStudio.modReg
 Imports CorpusStudio.modOview
 Partial Module modRu
 #Region "Relations"
@@ -307,10 +304,7 @@ Partial Module modRu
         ' psdx ids are numeric attributes, so a non-numeric id cannot match and returns Nothing.
         Case ProjType.psdx
           'The Id is a number
-          If IsNumeric(strId1) Then
-          Else
-            Return Nothing
-          End If
+          If Not IsNumeric(strId1) Then Return Nothing
           'Get the node with the correct Id
           loNode1 = XmlVariables.ndxCurrentForest.SelectSingleNode(".//eTree[@Id=" & CInt(strId1) & "]")
 
