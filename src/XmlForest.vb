@@ -88,8 +88,6 @@ Public Class XmlForest
   ''' following window is filled ahead of it.
   ''' </summary>
   Public Function FirstForest(ByRef ndxForest As XmlNode, strFile As String) As Boolean
-    Dim bOk As Boolean      'Return value
-
     Try
       'Call a function specific for the type
       Select Case loc_Type
@@ -105,9 +103,8 @@ Public Class XmlForest
         Case Else
           Return False
       End Select
-      bOk = True
 
-      Return bOk
+      Return True
     Catch ex As Exception
       'Some kind of error occurred
       HandleErr("XmlForest/FirstForest error: ", ex)
@@ -120,8 +117,6 @@ Public Class XmlForest
   ''' exception was caught, so callers must test ndxForest, not the return value.
   ''' </summary>
   Public Function NextForest(ByRef ndxForest As XmlNode) As Boolean
-    Dim bOk As Boolean      'Return value
-
     Try
       'Call a function specific for the type
       Select Case loc_Type
@@ -136,9 +131,8 @@ Public Class XmlForest
         Case Else
           Return False
       End Select
-      bOk = True
 
-      Return bOk
+      Return True
     Catch ex As Exception
       'Some kind of error occurred
       HandleErr("XmlForest/NextForest error: ", ex)
@@ -205,7 +199,7 @@ Public Class XmlForest
 
 #Region " Psdx PerForest"
   Private Function PsdxPerForest_FirstForest(ByRef ndxForest As XmlNode, strFile As String) As Boolean
-    Dim dtrThis As New MdiReader
+    Dim objMdi As New MdiReader
     Dim ndxNew As XmlNode
     Dim i As Integer
 
@@ -245,11 +239,11 @@ Public Class XmlForest
       Next i
 
       'Get MDI file corresponding to this OMDOC file
-      Dim strMdi As String = dtrThis.getMdi(strFile)
+      Dim strMdi As String = objMdi.getMdi(strFile)
       ' getMdi returning "" means there is no MDI file, and the Session lookup is skipped.
       If strMdi <> "" Then
         'Load the pdxThis from the PSDX
-        loc_pdxThis = dtrThis.Read(strMdi)
+        loc_pdxThis = objMdi.Read(strMdi)
         'Adapt the current nodes
         If loc_pdxThis IsNot Nothing Then
           ' The Session node is looked for anywhere in the MDI document. The root element is
@@ -430,19 +424,19 @@ Public Class XmlForest
           loc_arFoll(intFollNum - 1) = Nothing
           loc_arFollCnt(intFollNum - 1) = New Context
         Else
-        'Add the one forest to the list of following forests
-        loc_arFoll(intFollNum - 1) = New XmlDocument()
-        ' A new document is needed for the last slot because after the shift its old document is
-        ' still held by the slot before it, or by loc_pdxThis when intFollNum is 1. Loading into
-        ' that old document would overwrite the forest already held there.
-        loc_arFoll(intFollNum - 1).LoadXml(strNext)
-        ndxNew = loc_arFoll(intFollNum - 1).SelectSingleNode("./descendant::forest[1]")
-        'Parse this forest (in case of databasing)
-        With loc_arFollCnt(intFollNum - 1)
-          .Seg = GetSeg(ndxNew)
-          .Loc = ndxNew.Attributes("Location").Value
-          .TxtId = ndxNew.Attributes("TextId").Value
-        End With
+          'Add the one forest to the list of following forests
+          loc_arFoll(intFollNum - 1) = New XmlDocument()
+          ' A new document is needed for the last slot because after the shift its old document is
+          ' still held by the slot before it, or by loc_pdxThis when intFollNum is 1. Loading into
+          ' that old document would overwrite the forest already held there.
+          loc_arFoll(intFollNum - 1).LoadXml(strNext)
+          ndxNew = loc_arFoll(intFollNum - 1).SelectSingleNode("./descendant::forest[1]")
+          'Parse this forest (in case of databasing)
+          With loc_arFollCnt(intFollNum - 1)
+            .Seg = GetSeg(ndxNew)
+            .Loc = ndxNew.Attributes("Location").Value
+            .TxtId = ndxNew.Attributes("TextId").Value
+          End With
         End If
       Else
         'Set the current forest via the [loc_strNext] reading

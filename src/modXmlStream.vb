@@ -7,7 +7,6 @@ Module modXmlStream
   Public Function StreamFirstForest(ByRef ndxForest As XmlNode, ByVal strFile As String) As Boolean
     Dim ndxNode As XmlNode
     Dim intI As Integer
-    Dim strElem As String
     Try
       If loc_xrdSet Is Nothing OrElse strFile = "" Then Return False
       If Not System.IO.File.Exists(strFile) Then Return False
@@ -165,19 +164,19 @@ Module modXmlStream
           loc_arFoll(GlobalVariables.intFollNum - 1) = Nothing
           loc_arFollCnt(GlobalVariables.intFollNum - 1) = New Context
         Else
-        ' Add the [current] forest to foll
-        loc_arFoll(GlobalVariables.intFollNum - 1) = New XmlDocument
-        ' The slot was given a new document just above because after the shift it still points at
-        ' the same document as its neighbour, or as the current forest when only one follower is
-        ' kept; loading in place would overwrite that document too.
-        loc_arFoll(GlobalVariables.intFollNum - 1).LoadXml(strElem)
-        ' MainCtxt foll(-1) created - limit the search [20110310]
-        ndxTmp = loc_arFoll(GlobalVariables.intFollNum - 1).SelectSingleNode("./descendant::forest[1]")
-        With loc_arFollCnt(GlobalVariables.intFollNum - 1)
-          .Seg = modParse.GetSeg(ndxTmp)
-          .Loc = ndxTmp.Attributes("Location").Value
-          .TxtId = ndxTmp.Attributes("TextId").Value
-        End With
+          ' Add the [current] forest to foll
+          loc_arFoll(GlobalVariables.intFollNum - 1) = New XmlDocument
+          ' The slot was given a new document just above because after the shift it still points at
+          ' the same document as its neighbour, or as the current forest when only one follower is
+          ' kept; loading in place would overwrite that document too.
+          loc_arFoll(GlobalVariables.intFollNum - 1).LoadXml(strElem)
+          ' MainCtxt foll(-1) created - limit the search [20110310]
+          ndxTmp = loc_arFoll(GlobalVariables.intFollNum - 1).SelectSingleNode("./descendant::forest[1]")
+          With loc_arFollCnt(GlobalVariables.intFollNum - 1)
+            .Seg = modParse.GetSeg(ndxTmp)
+            .Loc = ndxTmp.Attributes("Location").Value
+            .TxtId = ndxTmp.Attributes("TextId").Value
+          End With
         End If
       Else
         ' Otherwise, simply take the constructed forest as the [current] pointer
