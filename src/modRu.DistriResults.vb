@@ -23,8 +23,8 @@ Partial Module modRu
         Dim strFileBase As String = ""
 
         Dim intColumnCount As Integer
-        Dim intTypeCount As Integer
-        Dim iPeriodCount As Integer
+        Dim intTypeId As Integer
+        Dim intType As Integer
         Dim intCount As Integer
         Dim sngPerc As Double
         Dim intTypeTotal As Integer
@@ -35,9 +35,9 @@ Partial Module modRu
         Dim intTillNr As Integer
         Dim strGroupNames As New StringColl
 
-        Dim strRU_DISTRIALS() As String = {"(all periods)", "(rough periods)"}
-        Dim strRU_DISTRI() As String = {"OE", "ME", "eModE", "LmodE"}
-        Dim strRU_DISTRIW() As String = {"O*", "M*", "E*", "B*"}
+        Dim strPerType() As String = {"(all periods)", "(rough periods)"}
+        Dim strPerText() As String = {"OE", "ME", "eModE", "LmodE"}
+        Dim strPerAbbr() As String = {"O*", "M*", "E*", "B*"}
 
         Try
             If tdlResult.Tables("Distri") Is Nothing Then
@@ -68,14 +68,14 @@ Partial Module modRu
             xDistri = Nothing
             ' This pass only collects the distinct group names, in member Order.
             xRowList = tdlResult.Tables("Member").Select("Parent.Name = '" & strPerDiv.Replace("'", "''") & "'", "Order ASC")
-            Dim strGroupMembersSql() As String
-            Dim strGroupCount() As Integer
+            Dim strGroupPeriods() As String
+            Dim intGroupCount() As Integer
             Dim i0 As Integer
             For i0 = 0 To xRowList.Length - 1
                 strGroupNames.AddUnique(xRowList(i0)("Group").ToString, "")
             Next
-            ReDim strGroupMembersSql(strGroupNames.Count - 1)
-            ReDim strGroupCount(strGroupNames.Count - 1)
+            ReDim strGroupPeriods(strGroupNames.Count - 1)
+            ReDim intGroupCount(strGroupNames.Count - 1)
 
             For i0 = 0 To strGroupNames.Count - 1
 
@@ -95,10 +95,10 @@ Partial Module modRu
                 Next
                 strMemberNames = "(" & strMemberNames & ")"
                 Debug.Print(strGroupNames(i0))
-                ' Exmp of each group holds its row filter. strGroupMembersSql holds the same
+                ' Exmp of each group holds its row filter. strGroupPeriods holds the same
                 ' periods joined by "|", which DoLike matches against.
                 strGroupNames.Exmp(i0) = strMemberNames
-                strGroupMembersSql(i0) = strMemberValues
+                strGroupPeriods(i0) = strMemberValues
             Next
             ' aanroep
             If colRuDistriType Is Nothing Then colRuDistriType = New StringColl
@@ -111,10 +111,10 @@ Partial Module modRu
             End If
 
             strOut.Add("<h3>Distribution counting</h3>", "")
-            For iPeriodCount = 0 To colRuDistriType.Count - 1
-                strType = colRuDistriType.Item(iPeriodCount)
+            For intType = 0 To colRuDistriType.Count - 1
+                strType = colRuDistriType.Item(intType)
                 ' Exmp holds the TypeId, which must be numeric for CInt.
-                intTypeCount = CInt(colRuDistriType.Exmp(iPeriodCount))
+                intTypeId = CInt(colRuDistriType.Exmp(intType))
                 strOut.Add("<h4>Type: " & strType & "</h4>", "")
                 strOut.Add("<table><tr><td>From</td><td>Until</td>", "")
                 intColumnCount = strGroupNames.Count
@@ -145,9 +145,9 @@ Partial Module modRu
                 intTypeTotal = 0
                 For i0 = 0 To strGroupNames.Count - 1
                     strMemberNames = strGroupNames.Exmp(i0)
-                    xDistri = tdlResult.Tables("Distri").Select("TypeId=" & intTypeCount & " AND " & strMemberNames)
+                    xDistri = tdlResult.Tables("Distri").Select("TypeId=" & intTypeId & " AND " & strMemberNames)
                     intRowCount = xDistri.Length
-                    strGroupCount(i0) = intRowCount
+                    intGroupCount(i0) = intRowCount
                     intTypeTotal = intTypeTotal + intRowCount
                 Next
 
@@ -155,13 +155,13 @@ Partial Module modRu
                     strOut.Add("<tr><td>" & intFromNr & "</td><td>" & intTillNr & "</td>", "")
                     Status("Distribution [" & strType & "]: " & "(" & intFromNr & "-" & intTillNr & ") ", -1)
                     xDistri = tdlResult.Tables("Distri").Select( _
-                        "TypeId=" & intTypeCount & _
+                        "TypeId=" & intTypeId & _
                         " AND Number >= " & intFromNr & _
                         " AND Number <= " & intTillNr)
                     For i = 0 To intColumnCount - 1
                         strMemberKey = strGroupNames.Item(i)
                         strMemberNames = strGroupNames.Exmp(i)
-                        strMemberValues = strGroupMembersSql(i)
+                        strMemberValues = strGroupPeriods(i)
                         intCount = 0
                         Dim xDistriRow As DataRow
                         For intRow = 0 To xDistri.Length - 1
@@ -171,7 +171,7 @@ Partial Module modRu
                             End If
                             xDistriRow = Nothing
                         Next
-                        intRowCount = strGroupCount(i)
+                        intRowCount = intGroupCount(i)
                         ' A group with no rows for this type shows 0 instead of dividing by zero.
                         If intRowCount = 0 Then
                             sngPerc = 0
@@ -193,16 +193,16 @@ Partial Module modRu
                             intTillNr = intTillNr * intIntVal
                     End Select
                     xDistri = tdlResult.Tables("Distri").Select( _
-                        "TypeId=" & intTypeCount & _
+                        "TypeId=" & intTypeId & _
                         " AND Number >= " & intFromNr)
                 Loop Until intTillNr > 1000 OrElse intTypeTotal <= 0 OrElse xDistri.Length = 0
 
                 strOut.Add("</table>", "")
-            Next iPeriodCount
+            Next intType
             ' toon de groepering
             strOut.Add("<p><h4>Period groups</h4><table><tr><td>Group</td><td>Contains</td></tr>", "")
             For i0 = 0 To strGroupNames.Count - 1
-                strOut.Add("<tr><td>" & strGroupNames(i0) & "</td><td>" & strGroupMembersSql(i0) & "</td></tr>", "")
+                strOut.Add("<tr><td>" & strGroupNames(i0) & "</td><td>" & strGroupPeriods(i0) & "</td></tr>", "")
             Next
             strOut.Add("</table>", "")
 
