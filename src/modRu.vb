@@ -286,12 +286,12 @@ Partial Module modRu
         'Calculate ard averages and show the information as an HTML table
         Dim Reply As New StringColl
         Dim ndxThese(), ndxSelect1(), ndxSelect2() As DataRow
+        Dim strType As String = ""
         Dim strPeriod As String = ""
-        Dim strExact As String = ""
         Dim intCount As Integer
         Dim dblAvg, dblQuad, dblDist As Double
         Dim intPer As Integer, intPerc As Integer, intLength As Integer
-        Dim intStart As Integer, intStep As Integer, intEnd As Integer
+        Dim intStart As Integer, intStep As Integer, intExact As Integer
         Dim strExactType() As String = New String() {"(all)", "(>0)"}
         Dim strPerType() As String = New String() {"(all periods)", "(rough periods)"}
         Dim strPerText() As String = New String() {"OE", "ME", "eModE", "LmodE"}
@@ -307,9 +307,9 @@ Partial Module modRu
             ndxSelect1 = Nothing
             ndxSelect2 = Nothing
             For intPer = 0 To 1
-                ' strPeriod holds the current type name and is cleared for each pass, so the first
+                ' strType holds the current type name and is cleared for each pass, so the first
                 ' type of a pass is always printed.
-                strPeriod = ""
+                strType = ""
                 'Add a table frame for title and other information
                 Reply.Add("<table><tr><td><b>Type</b></td>", "")
                 'Compile the titles for the table
@@ -340,29 +340,29 @@ Partial Module modRu
                 ndxThese = tdlResult.Tables("Ard").Select("", "Type ASC")
                 For intStart = 0 To ndxThese.Length - 1
                     'Try the type
-                    If strPeriod <> ndxThese(intStart).Item("Type") Then
+                    If strType <> ndxThese(intStart).Item("Type") Then
                         'Show this type
-                        strPeriod = ndxThese(intStart).Item("Type")
+                        strType = ndxThese(intStart).Item("Type")
                         'Walk exactness
-                        For intEnd = 0 To 1
-                            Reply.Add("<tr><td>" & strPeriod & " " & strExactType(intEnd) & "</td>", "")
+                        For intExact = 0 To 1
+                            Reply.Add("<tr><td>" & strType & " " & strExactType(intExact) & "</td>", "")
                             'Walk the different periods
                             For intPerc = 0 To intLength - 1
                                 If intPer = 0 Then
                                     'The four period names
-                                    strExact = ndxSelect1(intPerc).Item("Name").ToString
+                                    strPeriod = ndxSelect1(intPerc).Item("Name").ToString
                                 Else
                                     ' The rough periods are LIKE patterns with a trailing
                                     ' wildcard, so strPerText and strPerAbbr must keep the same
                                     ' length and order.
-                                    strExact = strPerAbbr(intPerc)
+                                    strPeriod = strPerAbbr(intPerc)
                                 End If
-                                If intEnd = 0 Then
+                                If intExact = 0 Then
                                     'All senses count
-                                    ndxSelect2 = tdlResult.Tables("Ard").Select("Type='" & strPeriod & "' AND Period LIKE '" & strExact & "'")
+                                    ndxSelect2 = tdlResult.Tables("Ard").Select("Type='" & strType & "' AND Period LIKE '" & strPeriod & "'")
                                 Else
                                     'Only counts that are larger than 0
-                                    ndxSelect2 = tdlResult.Tables("Ard").Select("Type='" & strPeriod & "' AND Period LIKE'" & strExact & "' AND IPdist>0")
+                                    ndxSelect2 = tdlResult.Tables("Ard").Select("Type='" & strType & "' AND Period LIKE'" & strPeriod & "' AND IPdist>0")
                                 End If
                                 intCount = 0
                                 dblAvg = 0
@@ -400,7 +400,7 @@ Partial Module modRu
                                     & "</td><td align='center'><font size='1'>" & Format(dblQuad, "0.000") & "</font></td>", "")
                             Next intPerc
                             Reply.Add("</tr>", "")
-                        Next intEnd
+                        Next intExact
                     End If
                 Next intStart
                 Reply.Add("</table>", "")
@@ -424,9 +424,9 @@ Partial Module modRu
         Dim intTotal As Integer
         Dim intStart As Integer, intStep As Integer, intEnd As Integer
         Dim intLeft As Integer, intRight As Integer, intM As Integer, intLength As Integer
-        Dim strPerText() As String = New String() {"(all periods)", "(rough periods)"}
-        Dim strPerText1() As String = New String() {"OE", "ME", "eModE", "LmodE"}
-        Dim strPerText2() As String = New String() {"O*", "M*", "E*", "B*"}
+        Dim strPerType() As String = New String() {"(all periods)", "(rough periods)"}
+        Dim strPerText() As String = New String() {"OE", "ME", "eModE", "LmodE"}
+        Dim strPerAbbr() As String = New String() {"O*", "M*", "E*", "B*"}
 
         Try
             'Check whether the necessary table is there and of the right size
@@ -455,9 +455,9 @@ Partial Module modRu
                         Next intM
                         Reply.Add("</tr>", "")
                     Else
-                        intLength = strPerText1.Length
+                        intLength = strPerText.Length
                         For intM = 0 To intLength - 1
-                            Reply.Add("<td colspan='3' align='center'><b>" & strPerText1(intM) & "</b></td>", "")
+                            Reply.Add("<td colspan='3' align='center'><b>" & strPerText(intM) & "</b></td>", "")
                         Next intM
                         Reply.Add("</tr>", "")
                     End If
@@ -478,7 +478,7 @@ Partial Module modRu
                                 'The four period names
                                 strPeriod = ndxSelect1(intEnd).Item("Name").ToString
                             Else
-                                strPeriod = strPerText2(intEnd)
+                                strPeriod = strPerAbbr(intEnd)
                             End If
                             ' Total counts every row of this type and period whatever its Number,
                             ' so the percentages in a column can add up to less than 100.
