@@ -482,11 +482,10 @@ Partial Module modRu
                             End If
                             ' Total counts every row of this type and period whatever its Number,
                             ' so the percentages in a column can add up to less than 100.
-                            intTotal = System.Linq.Enumerable.Count _
-                               (tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod.Replace("'", "''") & "'"))
+                            intTotal = tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod.Replace("'", "''") & "'").Length
                             ndxSelect2 = tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod.Replace("'", "''") _
                                                                            & "' AND Number >= " & intLeft & " AND Number <= " & intRight)
-                            intCount = System.Linq.Enumerable.Count(ndxSelect2)
+                            intCount = ndxSelect2.Length
                             ' The "/" works on Doubles, so a period with no rows gives 0/0 and a
                             ' NaN percentage instead of an exception.
                             Reply.Add("<td>" & intCount & "</td><td>" & intTotal & "</td><td>" & Format((100 * intCount / intTotal), "0.00") & "</td>", "")
