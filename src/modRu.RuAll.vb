@@ -177,8 +177,8 @@ Partial Module modRu
 
 
 	Public Function RuAll(ByVal strId1 As String, ByVal strType As String, ParamArray arArg() As String) As XmlNode()
-		Dim dbRef1 As Integer
-		Dim dbRef2 As Integer
+		Dim intRef1 As Integer
+		Dim intRef2 As Integer
 		' When nothing matches, the result still has one element, which is Nothing.
 		Dim arReturn(0) As XmlNode
 		Dim strId2 As String
@@ -206,13 +206,13 @@ Partial Module modRu
 							' 5, an nt whose rightmost terminal has ref 4 is included, and one
 							' ending at 5 is not.
 							strId1 = NegraTerminal(strId1, "Leftmost")
-							If Not (DoOneRef(strId1, dbRef1)) Then Return (Nothing)
+							If Not (DoOneRef(strId1, intRef1)) Then Return (Nothing)
 							For I = 0 To ndxOthers.Count - 1
 								strId2 = ndxOthers.Item(I).Attributes("id").Value
 								' A single id that DoOneRef cannot convert stops the whole search
 								' with Nothing.
-								If Not (DoOneRef(strId2, dbRef2)) Then Return (Nothing)
-								If dbRef2 < dbRef1 Then
+								If Not (DoOneRef(strId2, intRef2)) Then Return (Nothing)
+								If intRef2 < intRef1 Then
 									ReDim Preserve arReturn(intCount)
 									arReturn(intCount) = ndxOthers.Item(I)
 									intCount += 1
@@ -220,8 +220,8 @@ Partial Module modRu
 							Next
 							For I = 0 To ndxList.Count - 1
 								strId2 = NegraTerminal(ndxList.Item(I).Attributes("id").Value, "Rightmost")
-								If Not (DoOneRef(strId2, dbRef2)) Then Return (Nothing)
-								If dbRef2 < dbRef1 Then
+								If Not (DoOneRef(strId2, intRef2)) Then Return (Nothing)
+								If intRef2 < intRef1 Then
 									ReDim Preserve arReturn(intCount)
 									arReturn(intCount) = ndxList.Item(I)
 									intCount += 1
@@ -232,11 +232,11 @@ Partial Module modRu
 							' This mirrors Precedes: this node's rightmost terminal is compared
 							' with each nt's leftmost terminal.
 							strId1 = NegraTerminal(strId1, "Rightmost")
-							If Not (DoOneRef(strId1, dbRef1)) Then Return (Nothing)
+							If Not (DoOneRef(strId1, intRef1)) Then Return (Nothing)
 							For I = 0 To ndxOthers.Count - 1
 								strId2 = ndxOthers.Item(I).Attributes("id").Value
-								If Not (DoOneRef(strId2, dbRef2)) Then Return (Nothing)
-								If dbRef2 > dbRef1 Then
+								If Not (DoOneRef(strId2, intRef2)) Then Return (Nothing)
+								If intRef2 > intRef1 Then
 									ReDim Preserve arReturn(intCount)
 									arReturn(intCount) = ndxOthers.Item(I)
 									intCount += 1
@@ -244,8 +244,8 @@ Partial Module modRu
 							Next
 							For I = 0 To ndxList.Count - 1
 								strId2 = NegraTerminal(ndxList.Item(I).Attributes("id").Value, "Leftmost")
-								If Not (DoOneRef(strId2, dbRef2)) Then Return (Nothing)
-								If dbRef2 > dbRef1 Then
+								If Not (DoOneRef(strId2, intRef2)) Then Return (Nothing)
+								If intRef2 > intRef1 Then
 									ReDim Preserve arReturn(intCount)
 									arReturn(intCount) = ndxList.Item(I)
 									intCount += 1
