@@ -9,7 +9,7 @@ Public Class SaxEnum
     Private ndThis As XmlNode = Nothing
     Private arList As ArrayList = New ArrayList()
 
-    Private this As List(Of XdmValue) = New List(Of XdmValue)
+    Private lstValues As List(Of XdmValue) = New List(Of XdmValue)
 
     Public ReadOnly Property Current() As Object Implements IEnumerator.Current
         Get
@@ -17,7 +17,7 @@ Public Class SaxEnum
                 ' Before the first MoveNext, or past the end, this returns Nothing instead of
                 ' throwing.
                 If intCurrent >= 0 AndAlso intSize > 0 AndAlso intCurrent < intSize Then
-                    Return Me.this(intCurrent)
+                    Return Me.lstValues(intCurrent)
                 Else
                     Return Nothing
                 End If
@@ -49,10 +49,10 @@ Public Class SaxEnum
 
                     Dim i As Integer = 0
                     For i = 0 To UBound(arThis)
-                        .this.Add(New XdmValue(arThis(i)))
+                        .lstValues.Add(New XdmValue(arThis(i)))
 
                     Next i
-                    .intSize = .this.Count
+                    .intSize = .lstValues.Count
                     .intCurrent = -1
                 End With
             End If
