@@ -636,7 +636,7 @@ Module modOview
     Dim strDivName As String
     Dim intDivId As Integer, intMemId As Integer, intPerId As Integer
     Dim i As Integer, k As Integer, intProc As Integer, intPerc As Integer
-    Dim intIP As Integer = 0, intSubCat As Integer = 0, intMatCat As Integer = 0
+    Dim intSubIP As Integer = 0, intMatIP As Integer = 0, intWords As Integer = 0
     Dim bUseDbase As Boolean
 
     Try
@@ -813,7 +813,7 @@ Module modOview
           End With
 
           'Set the I/P count for this new periodfile
-          DoIPcount(dtrPer, intIP, intSubCat, intMatCat, strInDir)
+          DoIPcount(dtrPer, intSubIP, intMatIP, intWords, strInDir)
 
           'Set one flag, and thereby update the list
           frmMain.objPIed.DoEditDirty(True)
@@ -835,7 +835,7 @@ Module modOview
         ' clause count are left as they are.
         For i = 0 To arPerRow.Length - 1
           '-- Correct I/P count if needed
-          DoIPcount(arPerRow(i), intIP, intSubCat, intMatCat, strInDir)
+          DoIPcount(arPerRow(i), intSubIP, intMatIP, intWords, strInDir)
 
           '-- Get period id
           intPerId = arPerRow(i).Item("PeriodId")
