@@ -1591,7 +1591,7 @@ Module modOview
     '           14/dec/2009 Also add mean and sdev per output-subcategory (/cat/)
     '           18/dec/2009 bugs corrected (/file/ instead of /dir/ as fieldname)
     Dim intI As Integer, intC As Integer, intD As Integer, intE As Integer, intProc As Integer
-    Dim intCountPeriodFiles As Integer, intOviewId As Integer, intIP As Integer, intOutLine As Integer, intGrpId As Integer
+    Dim intFileHits As Integer, intOviewId As Integer, intIP As Integer, intOutLine As Integer, intGrpId As Integer
     Dim strResFile As String, strCat As String, strCurPer As String, strOut As String
     Dim dblExamples As Double, dblMean As Double, dblSdev As Double
     Dim ardOview() As DataRow, ardPeriod() As DataRow, ardPerFile() As DataRow
@@ -1674,9 +1674,7 @@ Module modOview
             If strResFile <> "" Then
               ardRslt = tdlResult.Tables("Result").Select("OviewId=" & intOviewId & " AND File = '" & strResFile.Replace("'", "''") & "'", "File ASC")
               If ardRslt.Length > 0 Then
-                ' Despite its name, this holds the number of Result rows (hits) for this one file,
-                ' not a number of files.
-                intCountPeriodFiles = ardRslt.Length '# examples
+                intFileHits = ardRslt.Length '# examples
 
                 '-- Calculate normalized value for this file
                 intIP = GetNumber(ardPerFile(intD).Item("IPmat").ToString _
@@ -1687,12 +1685,12 @@ Module modOview
                 ' A file without a clause count is not dropped. Its raw hit count goes into the
                 ' statistics unnormalized.
                 If intIP = 0 Then
-                  dblExamples = intCountPeriodFiles
+                  dblExamples = intFileHits
                 Else
                   ' Normalizes the hit count to intNormSize clauses. For example, with intNormSize
                   ' = 1000, 12 results in a file with 3000 main plus subordinate clauses give 12 *
                   ' 1000 / 3000 = 4.0.
-                  dblExamples = (intCountPeriodFiles * intNormSize) / intIP
+                  dblExamples = (intFileHits * intNormSize) / intIP
                 End If
                 cllExamples.Add(dblExamples)
 
@@ -1749,15 +1747,15 @@ Module modOview
                   ' so only hits of this subcategory in this file are counted.
                   ardRslt = tdlResult.Tables("Result").Select("OviewId=" & intOviewId & " AND Cat='" & strCat.Replace("'", "''") & "' AND File='" & strResFile.Replace("'", "''") & "'")
                   If ardRslt.Length > 0 Then
-                    intCountPeriodFiles = ardRslt.Length '# examples
+                    intFileHits = ardRslt.Length '# examples
 
                     '-- Calculate normalized value for this file
                     intIP = GetNumber(ardPerFile(intE).Item("IPmat").ToString _
                       ) + GetNumber(ardPerFile(intE).Item("IPsub").ToString)
                     If intIP = 0 Then
-                      dblExamples = intCountPeriodFiles
+                      dblExamples = intFileHits
                     Else
-                      dblExamples = (intCountPeriodFiles * intNormSize) / intIP
+                      dblExamples = (intFileHits * intNormSize) / intIP
                     End If
                     cllExamples.Add(dblExamples)
 
