@@ -292,19 +292,19 @@ Partial Module modRu
 
 	Private Function RuCondList(ByRef ndxList() As XmlNode, ParamArray arArg() As String) As XmlNode()
 		Dim arReturn() As XmlNode
-		Dim intCount As Integer
-		Dim I As Integer = 0
+		Dim I As Integer
+		Dim intCount As Integer = 0
 
 		Try
 			If ndxList Is Nothing Then Return (Nothing)
 			' With no conditions, the list is returned unchanged.
 			If arArg.Length = 0 Then Return (ndxList)
 			ReDim arReturn(0)
-			For intCount = 0 To UBound(ndxList)
-				If RuCond(ndxList(intCount), arArg) Then
-					ReDim Preserve arReturn(I)
-					arReturn(I) = ndxList(intCount)
-					I += 1
+			For I = 0 To UBound(ndxList)
+				If RuCond(ndxList(I), arArg) Then
+					ReDim Preserve arReturn(intCount)
+					arReturn(intCount) = ndxList(I)
+					intCount += 1
 				End If
 			Next
 			Return (arReturn)
