@@ -290,8 +290,8 @@ Partial Module modRu
         Dim strPeriod As String = ""
         Dim intCount As Integer
         Dim dblAvg, dblQuad, dblDist As Double
-        Dim intPer As Integer, intPerc As Integer, intLength As Integer
-        Dim intStart As Integer, intStep As Integer, intExact As Integer
+        Dim intPer As Integer, intPeriod As Integer, intLength As Integer
+        Dim intStart As Integer, intRow As Integer, intExact As Integer
         Dim strExactType() As String = New String() {"(all)", "(>0)"}
         Dim strPerType() As String = New String() {"(all periods)", "(rough periods)"}
         Dim strPerText() As String = New String() {"OE", "ME", "eModE", "LmodE"}
@@ -347,15 +347,15 @@ Partial Module modRu
                         For intExact = 0 To 1
                             Reply.Add("<tr><td>" & strType & " " & strExactType(intExact) & "</td>", "")
                             'Walk the different periods
-                            For intPerc = 0 To intLength - 1
+                            For intPeriod = 0 To intLength - 1
                                 If intPer = 0 Then
                                     'The four period names
-                                    strPeriod = ndxSelect1(intPerc).Item("Name").ToString
+                                    strPeriod = ndxSelect1(intPeriod).Item("Name").ToString
                                 Else
                                     ' The rough periods are LIKE patterns with a trailing
                                     ' wildcard, so strPerText and strPerAbbr must keep the same
                                     ' length and order.
-                                    strPeriod = strPerAbbr(intPerc)
+                                    strPeriod = strPerAbbr(intPeriod)
                                 End If
                                 If intExact = 0 Then
                                     'All senses count
@@ -370,35 +370,35 @@ Partial Module modRu
                                 ' A first pass finds the mean and a second sums squared
                                 ' deviations. The standard deviation divides by the count, not
                                 ' count-1, so distances 2 and 4 give ARD 3.000 and Sdev 1.000.
-                                For intStep = 0 To ndxSelect2.Length - 1
+                                For intRow = 0 To ndxSelect2.Length - 1
                                     intCount += 1
-                                    If ndxSelect2(intStep).Item("forestDist") = 0 Then
-                                        dblDist = CDbl(ndxSelect2(intStep).Item("IPdist"))
+                                    If ndxSelect2(intRow).Item("forestDist") = 0 Then
+                                        dblDist = CDbl(ndxSelect2(intRow).Item("IPdist"))
                                     Else
                                         ' A nonzero forestDist turns the row into a ratio, e.g.
                                         ' IPdist 6 with forestDist 4 counts as 1.5.
-                                        dblDist = CDbl(ndxSelect2(intStep).Item("IPdist") / ndxSelect2(intStep).Item("forestDist"))
+                                        dblDist = CDbl(ndxSelect2(intRow).Item("IPdist") / ndxSelect2(intRow).Item("forestDist"))
                                     End If
                                     dblAvg += dblDist
-                                Next intStep
+                                Next intRow
                                 ' With no matching rows, Count shows 0 and ARD and Sdev both show
                                 ' 0.000.
                                 If intCount > 0 Then
 
                                     dblAvg = dblAvg / intCount
-                                    For intStep = 0 To ndxSelect2.Length - 1
-                                        If ndxSelect2(intStep).Item("forestDist") = 0 Then
-                                            dblDist = CDbl(ndxSelect2(intStep).Item("IPdist"))
+                                    For intRow = 0 To ndxSelect2.Length - 1
+                                        If ndxSelect2(intRow).Item("forestDist") = 0 Then
+                                            dblDist = CDbl(ndxSelect2(intRow).Item("IPdist"))
                                         Else
-                                            dblDist = CDbl(ndxSelect2(intStep).Item("IPdist") / ndxSelect2(intStep).Item("forestDist"))
+                                            dblDist = CDbl(ndxSelect2(intRow).Item("IPdist") / ndxSelect2(intRow).Item("forestDist"))
                                         End If
                                         dblQuad += (dblDist - dblAvg) ^ 2
-                                    Next intStep
+                                    Next intRow
                                     dblQuad = Math.Sqrt(dblQuad / intCount)
                                 End If
                                 Reply.Add("<td align='center'><i>" & intCount & "</i></td><td align='center'>" & Format(dblAvg, "0.000") _
                                     & "</td><td align='center'><font size='1'>" & Format(dblQuad, "0.000") & "</font></td>", "")
-                            Next intPerc
+                            Next intPeriod
                             Reply.Add("</tr>", "")
                         Next intExact
                     End If
@@ -422,7 +422,7 @@ Partial Module modRu
         Dim strPeriod As String = ""
         Dim intCount As Integer
         Dim intTotal As Integer
-        Dim intStart As Integer, intStep As Integer, intEnd As Integer
+        Dim intType As Integer, intPer As Integer, intPeriod As Integer
         Dim intLeft As Integer, intRight As Integer, intM As Integer, intLength As Integer
         Dim strPerType() As String = New String() {"(all periods)", "(rough periods)"}
         Dim strPerText() As String = New String() {"OE", "ME", "eModE", "LmodE"}
@@ -437,16 +437,16 @@ Partial Module modRu
             'Add a title
             Reply.Add("<h3>Distribution counting</h3>", "")
             'Treat all periods or just for those
-            For intStep = 0 To 1
+            For intPer = 0 To 1
                 'Walk all types
-                For intStart = 0 To colRuDistriType.Count - 1
+                For intType = 0 To colRuDistriType.Count - 1
                     'Try the type
-                    strType = colRuDistriType(intStart)
+                    strType = colRuDistriType(intType)
                     'Show this type
                     Reply.Add("<h4>Type: " & strType & "</h4>", "")
                     Reply.Add("<table><tr><td>From</td><td>Until</td>", "")
                     'Compile the titles for the table
-                    If intStep = 0 Then
+                    If intPer = 0 Then
                         'The four period names
                         ndxSelect1 = tdlResult.Tables("Period").Select("", strFromUntilPeriod)
                         intLength = ndxSelect1.Length
@@ -473,30 +473,30 @@ Partial Module modRu
                     Do
                         Reply.Add("<tr><td>" & intLeft & "</td><td>" & intRight & "</td>", "")
                         'Walk the different periods
-                        For intEnd = 0 To intLength - 1
-                            If intStep = 0 Then
+                        For intPeriod = 0 To intLength - 1
+                            If intPer = 0 Then
                                 'The four period names
-                                strPeriod = ndxSelect1(intEnd).Item("Name").ToString
+                                strPeriod = ndxSelect1(intPeriod).Item("Name").ToString
                             Else
-                                strPeriod = strPerAbbr(intEnd)
+                                strPeriod = strPerAbbr(intPeriod)
                             End If
                             ' Total counts every row of this type and period whatever its Number,
                             ' so the percentages in a column can add up to less than 100.
-                            intTotal = tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod.Replace("'", "''") & "'").Length
-                            ndxSelect2 = tdlResult.Tables("Distri").Select("TypeId=" & intStart & " AND Period LIKE '" & strPeriod.Replace("'", "''") _
+                            intTotal = tdlResult.Tables("Distri").Select("TypeId=" & intType & " AND Period LIKE '" & strPeriod.Replace("'", "''") & "'").Length
+                            ndxSelect2 = tdlResult.Tables("Distri").Select("TypeId=" & intType & " AND Period LIKE '" & strPeriod.Replace("'", "''") _
                                                                            & "' AND Number >= " & intLeft & " AND Number <= " & intRight)
                             intCount = ndxSelect2.Length
                             ' The "/" works on Doubles, so a period with no rows gives 0/0 and a
                             ' NaN percentage instead of an exception.
                             Reply.Add("<td>" & intCount & "</td><td>" & intTotal & "</td><td>" & Format((100 * intCount / intTotal), "0.00") & "</td>", "")
-                        Next intEnd
+                        Next intPeriod
                         Reply.Add("</tr>", "")
                         intLeft = intRight + 1
                         intRight = intRight * 2
                     Loop Until intRight > 1000
                     Reply.Add("</table>", "")
-                Next intStart
-            Next intStep
+                Next intType
+            Next intPer
             'Completed
             RuDistriHtml = Reply.Text
 
