@@ -53,7 +53,7 @@ Partial Module modMain
         Dim iQuery As Integer
         Dim iQueryMax As Integer
         Dim iFileMax As Integer
-        Dim iAnchor As Integer
+        Dim iOview As Integer
         Dim iExample As Integer
         Dim iTree As Integer
         Dim iOviewId As Integer
@@ -66,8 +66,8 @@ Partial Module modMain
         Dim ndlItems As XmlNodeList
         Dim ndItems As XmlNode
         Dim arRows() As DataRow
-        Dim arHelp() As DataRow
-        Dim arHelpp() As DataRow
+        Dim arOview() As DataRow
+        Dim arPerFiles() As DataRow
         Dim drNewSort As DataRow
         Dim drHelp As DataRow
         Dim arrDrOut() As DataRow
@@ -210,17 +210,17 @@ Partial Module modMain
                     End With
                 Next iQuery
                 'Obtain the valid files for this period
-                arHelpp = tdlResult.Tables("PeriodFile").Select("PeriodId=" & intItem, "Name ASC")
+                arPerFiles = tdlResult.Tables("PeriodFile").Select("PeriodId=" & intItem, "Name ASC")
                 'And go through the list of files
-                iFileMax = arHelpp.Length - 1
+                iFileMax = arPerFiles.Length - 1
                 For iFile = 0 To iFileMax
                     If bInterrupt Then Return False
                     ' Retrieve this filename
-                    strFileName = arHelpp(iFile).Item("Name").ToString
+                    strFileName = arPerFiles(iFile).Item("Name").ToString
                     'xx (ss) Fetch the path of the relevant result file
                     ' SourceFile sets bInterrupt if necessary
                     If Not SourceFile(arSource, strFileName, strSource, strMsg) Then
-                        MsgBox("There's a problem with file: " & arHelpp(iFile).Item("Name").ToString & vbCrLf & "Message: " & strMsg & vbCrLf & "Location: modMain/ExecuteQueriesCsearchFast()")
+                        MsgBox("There's a problem with file: " & arPerFiles(iFile).Item("Name").ToString & vbCrLf & "Message: " & strMsg & vbCrLf & "Location: modMain/ExecuteQueriesCsearchFast()")
                         Return False
                     End If
                     If Not IO.File.Exists(strSource) Then
@@ -230,7 +230,7 @@ Partial Module modMain
                     'xx (ss) Get the "short" source name
                     strFile = IO.Path.GetFileNameWithoutExtension(strSource)
                     'xx Get the list of oviews associated with this period
-                    arHelp = tdlResult.Tables("Oview").Select("Period='" & strPeriod.Replace("'", "''") & "'", "OviewId ASC")
+                    arOview = tdlResult.Tables("Oview").Select("Period='" & strPeriod.Replace("'", "''") & "'", "OviewId ASC")
                     'xx Within that, loop through all the input lines
                     'yy Obtain the content of the source file
                     ReDim arPos(0)
@@ -246,7 +246,7 @@ Partial Module modMain
                     ' ========== Start of query-loop ============
                     For iQuery = 0 To UBound(arQuery)
                         iProg = (iQuery + 1) * 100 \ arQuery.Length
-                        Status("Processing period " & iPeriod + 1 & "/" & arRows.Length & " file " & iFile + 1 & "/" & arHelpp.Length & " [" & strFile & "] " & iProg & "%", iProg)
+                        Status("Processing period " & iPeriod + 1 & "/" & arRows.Length & " file " & iFile + 1 & "/" & arPerFiles.Length & " [" & strFile & "] " & iProg & "%", iProg)
                         ' Check if we should break this
                         Application.DoEvents()
                         ' DoEvents just above lets pending UI events run, so a change to
@@ -339,24 +339,24 @@ Partial Module modMain
                                     ' entry and the hit is recorded nowhere: there is no Count
                                     ' increment, no Result row and no example.
                                     If arPos(intItem) = strTxt Then
-                                        ' OviewLine is a position in arHelp, the Oview rows of
+                                        ' OviewLine is a position in arOview, the Oview rows of
                                         ' this period sorted by OviewId; it is not an OviewId.
                                         ' A negative value means the query feeds no overview
                                         ' line, so its hits are neither counted nor stored.
                                         ' Count lives in the shared Oview DataRow, so
-                                        ' selecting arHelp again for each file keeps the
+                                        ' selecting arOview again for each file keeps the
                                         ' running total for the whole period.
                                         lTreeId = ndItems.Attributes("Hit").Value
                                         'Try to find the correct (mother-daughter) outline to fill a result
-                                        iAnchor = arQuery(iQuery).OviewLine
+                                        iOview = arQuery(iQuery).OviewLine
                                         'Retrieve the correct oview for this QUERY
-                                        If iAnchor >= 0 Then
+                                        If iOview >= 0 Then
                                             'yy In the case of a motherquery, update the RECORD list [fill the mother-daughter result stuff]
-                                            iExample = CInt(arHelp(iAnchor).Item("Count")) + 1
+                                            iExample = CInt(arOview(iOview).Item("Count")) + 1
                                             'Register this result for the correct daughter C0,C1,Px,Sx
-                                            arHelp(iAnchor).Item("Count") = iExample
+                                            arOview(iOview).Item("Count") = iExample
                                             'Retrieve the id of this OVIEW
-                                            iOviewId = arHelp(iAnchor).Item("OviewId")
+                                            iOviewId = arOview(iOview).Item("OviewId")
                                             'xx Determine (from max) whether we need to register the results or not
                                             If (iExample <= GlobalVariables.intMaxExamples Or GlobalVariables.intMaxExamples <= 0) AndAlso Not .NoExmp Then
                                                 ' arContext caches the converted context per forest
@@ -381,7 +381,7 @@ Partial Module modMain
                                                 strSyn = ""
                                             End If
                                             'Register this into the Result table for the given OviewId
-                                            drNewSort = AddOneDataRowWithParent(tdlResult, "Result", "ResId", arHelp(iAnchor))
+                                            drNewSort = AddOneDataRowWithParent(tdlResult, "Result", "ResId", arOview(iOview))
                                             With drNewSort
                                                 .Item("OviewId") = iOviewId
                                                 .Item("File") = strSource
@@ -482,16 +482,16 @@ Partial Module modMain
                     ' strFromUntilOview order.
                     arrDrOut = tdlResult.Tables("Oview").Select("Out='" & arQuery(iQuery).Descr.Replace("'", "''") & "'", strFromUntilOview)
                     myResultList.Add("<tr><td nowrap>" & arQuery(iQuery).Descr & "</td>", "")
-                    For iAnchor = 0 To arrDrOut.Length - 1
+                    For iOview = 0 To arrDrOut.Length - 1
                         ' NoExmp queries get no example section, so their count is plain text
                         ' instead of a link.
                         If arQuery(iQuery).NoExmp Then
-                            myResultList.Add("<td align=center>" & arrDrOut(iAnchor).Item("Count").ToString & "</td>" & vbCrLf, "")
+                            myResultList.Add("<td align=center>" & arrDrOut(iOview).Item("Count").ToString & "</td>" & vbCrLf, "")
                         Else
                             ' This matches the anchor written in the example section for this
                             ' description and period.
-                            strAnchor = GetAnchor(arQuery(iQuery).Descr, arrDrOut(iAnchor).Item("Period").ToString)
-                            myResultList.Add("<td align=center><a href='#" & strAnchor & "'>" & arrDrOut(iAnchor).Item("Count").ToString & "</a></td>", "")
+                            strAnchor = GetAnchor(arQuery(iQuery).Descr, arrDrOut(iOview).Item("Period").ToString)
+                            myResultList.Add("<td align=center><a href='#" & strAnchor & "'>" & arrDrOut(iOview).Item("Count").ToString & "</a></td>", "")
                         End If
                     Next
                     'Finish this line
