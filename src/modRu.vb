@@ -285,7 +285,7 @@ Partial Module modRu
     Public Function RuArdHtml() As String
         'Calculate ard averages and show the information as an HTML table
         Dim Reply As New StringColl
-        Dim ndxThese(), ndxSelect1(), ndxSelect2() As DataRow
+        Dim dtrArd(), dtrPer(), dtrFound() As DataRow
         Dim strType As String = ""
         Dim strPeriod As String = ""
         Dim intCount As Integer
@@ -304,8 +304,8 @@ Partial Module modRu
             'Add a title
             Reply.Add("<h3>Average counting</h3>", "")
             'Treat all periods or just for those
-            ndxSelect1 = Nothing
-            ndxSelect2 = Nothing
+            dtrPer = Nothing
+            dtrFound = Nothing
             For intPer = 0 To 1
                 ' strType holds the current type name and is cleared for each pass, so the first
                 ' type of a pass is always printed.
@@ -315,12 +315,12 @@ Partial Module modRu
                 'Compile the titles for the table
                 If intPer = 0 Then
                     'The four period names
-                    ndxSelect1 = tdlResult.Tables("Period").Select("", strFromUntilPeriod)
+                    dtrPer = tdlResult.Tables("Period").Select("", strFromUntilPeriod)
                     ' intLength is set here and reused for the subtitles and the data cells, so
                     ' the header and body columns stay in line.
-                    intLength = ndxSelect1.Length
+                    intLength = dtrPer.Length
                     For intStart = 0 To intLength - 1
-                        Reply.Add("<td colspan='3' align='center'><b>" & ndxSelect1(intStart).Item("Name") & "</b></td>", "")
+                        Reply.Add("<td colspan='3' align='center'><b>" & dtrPer(intStart).Item("Name") & "</b></td>", "")
                     Next intStart
                     Reply.Add("</tr>", "")
                 Else
@@ -337,12 +337,12 @@ Partial Module modRu
                 Next intStart
                 Reply.Add("</tr>", "")
                 'Walk all types
-                ndxThese = tdlResult.Tables("Ard").Select("", "Type ASC")
-                For intStart = 0 To ndxThese.Length - 1
+                dtrArd = tdlResult.Tables("Ard").Select("", "Type ASC")
+                For intStart = 0 To dtrArd.Length - 1
                     'Try the type
-                    If strType <> ndxThese(intStart).Item("Type") Then
+                    If strType <> dtrArd(intStart).Item("Type") Then
                         'Show this type
-                        strType = ndxThese(intStart).Item("Type")
+                        strType = dtrArd(intStart).Item("Type")
                         'Walk exactness
                         For intExact = 0 To 1
                             Reply.Add("<tr><td>" & strType & " " & strExactType(intExact) & "</td>", "")
@@ -350,7 +350,7 @@ Partial Module modRu
                             For intPeriod = 0 To intLength - 1
                                 If intPer = 0 Then
                                     'The four period names
-                                    strPeriod = ndxSelect1(intPeriod).Item("Name").ToString
+                                    strPeriod = dtrPer(intPeriod).Item("Name").ToString
                                 Else
                                     ' The rough periods are LIKE patterns with a trailing
                                     ' wildcard, so strPerText and strPerAbbr must keep the same
@@ -359,10 +359,10 @@ Partial Module modRu
                                 End If
                                 If intExact = 0 Then
                                     'All senses count
-                                    ndxSelect2 = tdlResult.Tables("Ard").Select("Type='" & strType & "' AND Period LIKE '" & strPeriod & "'")
+                                    dtrFound = tdlResult.Tables("Ard").Select("Type='" & strType & "' AND Period LIKE '" & strPeriod & "'")
                                 Else
                                     'Only counts that are larger than 0
-                                    ndxSelect2 = tdlResult.Tables("Ard").Select("Type='" & strType & "' AND Period LIKE'" & strPeriod & "' AND IPdist>0")
+                                    dtrFound = tdlResult.Tables("Ard").Select("Type='" & strType & "' AND Period LIKE'" & strPeriod & "' AND IPdist>0")
                                 End If
                                 intCount = 0
                                 dblAvg = 0
@@ -370,14 +370,14 @@ Partial Module modRu
                                 ' A first pass finds the mean and a second sums squared
                                 ' deviations. The standard deviation divides by the count, not
                                 ' count-1, so distances 2 and 4 give ARD 3.000 and Sdev 1.000.
-                                For intRow = 0 To ndxSelect2.Length - 1
+                                For intRow = 0 To dtrFound.Length - 1
                                     intCount += 1
-                                    If ndxSelect2(intRow).Item("forestDist") = 0 Then
-                                        dblDist = CDbl(ndxSelect2(intRow).Item("IPdist"))
+                                    If dtrFound(intRow).Item("forestDist") = 0 Then
+                                        dblDist = CDbl(dtrFound(intRow).Item("IPdist"))
                                     Else
                                         ' A nonzero forestDist turns the row into a ratio, e.g.
                                         ' IPdist 6 with forestDist 4 counts as 1.5.
-                                        dblDist = CDbl(ndxSelect2(intRow).Item("IPdist") / ndxSelect2(intRow).Item("forestDist"))
+                                        dblDist = CDbl(dtrFound(intRow).Item("IPdist") / dtrFound(intRow).Item("forestDist"))
                                     End If
                                     dblAvg += dblDist
                                 Next intRow
@@ -386,11 +386,11 @@ Partial Module modRu
                                 If intCount > 0 Then
 
                                     dblAvg = dblAvg / intCount
-                                    For intRow = 0 To ndxSelect2.Length - 1
-                                        If ndxSelect2(intRow).Item("forestDist") = 0 Then
-                                            dblDist = CDbl(ndxSelect2(intRow).Item("IPdist"))
+                                    For intRow = 0 To dtrFound.Length - 1
+                                        If dtrFound(intRow).Item("forestDist") = 0 Then
+                                            dblDist = CDbl(dtrFound(intRow).Item("IPdist"))
                                         Else
-                                            dblDist = CDbl(ndxSelect2(intRow).Item("IPdist") / ndxSelect2(intRow).Item("forestDist"))
+                                            dblDist = CDbl(dtrFound(intRow).Item("IPdist") / dtrFound(intRow).Item("forestDist"))
                                         End If
                                         dblQuad += (dblDist - dblAvg) ^ 2
                                     Next intRow
@@ -417,7 +417,7 @@ Partial Module modRu
     Public Function RuDistriHtml() As String
         'Calculate distribution numbers and show the information as an HTML table
         Dim Reply As New StringColl
-        Dim ndxSelect2(), ndxSelect1() As DataRow
+        Dim dtrFound(), dtrPer() As DataRow
         Dim strType As String = ""
         Dim strPeriod As String = ""
         Dim intCount As Integer
@@ -432,8 +432,8 @@ Partial Module modRu
             'Check whether the necessary table is there and of the right size
             If tdlResult.Tables("Distri") Is Nothing Then Return ""
             If tdlResult.Tables("Distri").Rows.Count = 0 Then Return ""
-            ndxSelect1 = Nothing
-            ndxSelect2 = Nothing
+            dtrPer = Nothing
+            dtrFound = Nothing
             'Add a title
             Reply.Add("<h3>Distribution counting</h3>", "")
             'Treat all periods or just for those
@@ -448,10 +448,10 @@ Partial Module modRu
                     'Compile the titles for the table
                     If intPer = 0 Then
                         'The four period names
-                        ndxSelect1 = tdlResult.Tables("Period").Select("", strFromUntilPeriod)
-                        intLength = ndxSelect1.Length
+                        dtrPer = tdlResult.Tables("Period").Select("", strFromUntilPeriod)
+                        intLength = dtrPer.Length
                         For intM = 0 To intLength - 1
-                            Reply.Add("<td colspan='3' align='center'><b>" & ndxSelect1(intM).Item("Name") & "</b></td>", "")
+                            Reply.Add("<td colspan='3' align='center'><b>" & dtrPer(intM).Item("Name") & "</b></td>", "")
                         Next intM
                         Reply.Add("</tr>", "")
                     Else
@@ -476,16 +476,16 @@ Partial Module modRu
                         For intPeriod = 0 To intLength - 1
                             If intPer = 0 Then
                                 'The four period names
-                                strPeriod = ndxSelect1(intPeriod).Item("Name").ToString
+                                strPeriod = dtrPer(intPeriod).Item("Name").ToString
                             Else
                                 strPeriod = strPerAbbr(intPeriod)
                             End If
                             ' Total counts every row of this type and period whatever its Number,
                             ' so the percentages in a column can add up to less than 100.
                             intTotal = tdlResult.Tables("Distri").Select("TypeId=" & intType & " AND Period LIKE '" & strPeriod.Replace("'", "''") & "'").Length
-                            ndxSelect2 = tdlResult.Tables("Distri").Select("TypeId=" & intType & " AND Period LIKE '" & strPeriod.Replace("'", "''") _
+                            dtrFound = tdlResult.Tables("Distri").Select("TypeId=" & intType & " AND Period LIKE '" & strPeriod.Replace("'", "''") _
                                                                            & "' AND Number >= " & intLeft & " AND Number <= " & intRight)
-                            intCount = ndxSelect2.Length
+                            intCount = dtrFound.Length
                             ' The "/" works on Doubles, so a period with no rows gives 0/0 and a
                             ' NaN percentage instead of an exception.
                             Reply.Add("<td>" & intCount & "</td><td>" & intTotal & "</td><td>" & Format((100 * intCount / intTotal), "0.00") & "</td>", "")
