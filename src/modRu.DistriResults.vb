@@ -17,7 +17,7 @@ Partial Module modRu
         ' op basis van strPerDiv een periode-onderverdeling kiezen
         Dim strOut As New StringColl
         Dim strType As String = ""
-        Dim strMemberNames As String = ""
+        Dim strMemberFilter As String = ""
         Dim strMemberValues As String = ""
         Dim strMemberKey As String = ""
         Dim strFileBase As String = ""
@@ -26,7 +26,7 @@ Partial Module modRu
         Dim intTypeId As Integer
         Dim intType As Integer
         Dim intCount As Integer
-        Dim sngPerc As Double
+        Dim dblPerc As Double
         Dim intTypeTotal As Integer
         Dim i As Integer
         Dim intRow As Integer
@@ -80,24 +80,24 @@ Partial Module modRu
             For i0 = 0 To strGroupNames.Count - 1
 
                 xRowList = tdlResult.Tables("Member").Select("Parent.Name = '" & strPerDiv.Replace("'", "''") & "' AND Group = '" & strGroupNames(i0).Replace("'", "''") & "'", "Order ASC")
-                strMemberNames = ""
+                strMemberFilter = ""
                 strMemberValues = ""
                 For i = 0 To xRowList.Length - 1
 
-                    If strMemberNames <> "" Then
-                        strMemberNames &= " OR "
+                    If strMemberFilter <> "" Then
+                        strMemberFilter &= " OR "
                     End If
                     If strMemberValues <> "" Then
                         strMemberValues &= "|"
                     End If
-                    strMemberNames &= "Period = '" & xRowList(i)("Period").ToString.Replace("'", "''") & "'"
+                    strMemberFilter &= "Period = '" & xRowList(i)("Period").ToString.Replace("'", "''") & "'"
                     strMemberValues &= xRowList(i)("Period").ToString
                 Next
-                strMemberNames = "(" & strMemberNames & ")"
+                strMemberFilter = "(" & strMemberFilter & ")"
                 Debug.Print(strGroupNames(i0))
                 ' Exmp of each group holds its row filter. strGroupPeriods holds the same
                 ' periods joined by "|", which DoLike matches against.
-                strGroupNames.Exmp(i0) = strMemberNames
+                strGroupNames.Exmp(i0) = strMemberFilter
                 strGroupPeriods(i0) = strMemberValues
             Next
             ' aanroep
@@ -144,8 +144,8 @@ Partial Module modRu
                 ' counted row, so the loop can stop once every row has been placed.
                 intTypeTotal = 0
                 For i0 = 0 To strGroupNames.Count - 1
-                    strMemberNames = strGroupNames.Exmp(i0)
-                    xDistri = tdlResult.Tables("Distri").Select("TypeId=" & intTypeId & " AND " & strMemberNames)
+                    strMemberFilter = strGroupNames.Exmp(i0)
+                    xDistri = tdlResult.Tables("Distri").Select("TypeId=" & intTypeId & " AND " & strMemberFilter)
                     intRowCount = xDistri.Length
                     intGroupCount(i0) = intRowCount
                     intTypeTotal = intTypeTotal + intRowCount
@@ -160,7 +160,7 @@ Partial Module modRu
                         " AND Number <= " & intTillNr)
                     For i = 0 To intColumnCount - 1
                         strMemberKey = strGroupNames.Item(i)
-                        strMemberNames = strGroupNames.Exmp(i)
+                        strMemberFilter = strGroupNames.Exmp(i)
                         strMemberValues = strGroupPeriods(i)
                         intCount = 0
                         Dim xDistriRow As DataRow
@@ -174,13 +174,13 @@ Partial Module modRu
                         intRowCount = intGroupCount(i)
                         ' A group with no rows for this type shows 0 instead of dividing by zero.
                         If intRowCount = 0 Then
-                            sngPerc = 0
+                            dblPerc = 0
                         Else
                             ' The percentage is relative to the group's total for this type, not
                             ' to the range. For example, 5 of 40 gives 12.50.
-                            sngPerc = 100 * intCount / intRowCount
+                            dblPerc = 100 * intCount / intRowCount
                         End If
-                        strOut.Add("<td>" & intCount & "</td><td>" & intRowCount & "</td><td>" & Format(sngPerc, "0.00") & "</td>", "")
+                        strOut.Add("<td>" & intCount & "</td><td>" & intRowCount & "</td><td>" & Format(dblPerc, "0.00") & "</td>", "")
                         intTypeTotal = intTypeTotal - intCount
                     Next
                     strOut.Add("</tr>", "")
