@@ -55,7 +55,6 @@ Partial Module modMain
 
         Dim dtrOutput() As DataRow
         Dim dtrCatOut() As DataRow
-        Dim Criterium As StringColl = New StringColl()
         Dim OutputFields As StringColl = New StringColl()
 
         Dim dtrGroupPerRows() As DataRow
@@ -68,7 +67,7 @@ Partial Module modMain
             strHtml = ""
             strClauseType = ""
 
-            Criterium.Add("<h3>Corpulect numbers</h3><p></p>", "")
+            OutputFields.Add("<h3>Corpulect numbers</h3><p></p>", "")
 
             ' Get the periods to process
             strGroup = ""
@@ -76,8 +75,8 @@ Partial Module modMain
             For m = 0 To dtrDivRows.Length - 1
 
                 intDivisionId = CInt(dtrDivRows(m).Item("DivisionId").ToString())
-                Criterium.Add("<h4>Period Division: " & dtrDivRows(m).Item("Name").ToString & "</h4>", "")
-                Criterium.Add("<table><tr><td><b>Description</b></td><td><b>SubCat</b></td>", "")
+                OutputFields.Add("<h4>Period Division: " & dtrDivRows(m).Item("Name").ToString & "</h4>", "")
+                OutputFields.Add("<table><tr><td><b>Description</b></td><td><b>SubCat</b></td>", "")
                 ' DivisionId is numeric, so the filter value needs no quotes.
                 strSqlSelect = "DivisionId=" & intDivisionId & ""
                 ' Member rows are sorted by Order before DistinctRows reduces them to one row per
@@ -87,13 +86,13 @@ Partial Module modMain
 
                 For i = 0 To dtrGroupRows.Count - 1
                     strGroup = dtrGroupRows(i).Item("Group").ToString
-                    Criterium.Add("<td align='center'><b>" & strGroup & "</b></td>", "")
+                    OutputFields.Add("<td align='center'><b>" & strGroup & "</b></td>", "")
                 Next
-                Criterium.Add("<td><b>total</b></td></tr>", "")
+                OutputFields.Add("<td><b>total</b></td></tr>", "")
 
                 For j = 0 To strFldNames.Length - 1
                     intTotMain = 0
-                    Criterium.Add("<tr><td>Number of " & strCategories(j) & "</td><td></td>", "")
+                    OutputFields.Add("<tr><td>Number of " & strCategories(j) & "</td><td></td>", "")
                     For i = 0 To dtrGroupRows.Count - 1
 
                         strGroup = dtrGroupRows(i).Item("Group").ToString
@@ -101,10 +100,10 @@ Partial Module modMain
                         intMainCount = GetIpCount(dtrGroupPerRows, strFldNames(j))
                         intTotMain += intMainCount
 
-                        Criterium.Add("<td align='center'>" & CStr(intMainCount) & "</td>", "")
+                        OutputFields.Add("<td align='center'>" & CStr(intMainCount) & "</td>", "")
 
                     Next
-                    Criterium.Add("<td align='center'>" & CStr(intTotMain) & "</td></tr></tr>", "")
+                    OutputFields.Add("<td align='center'>" & CStr(intTotMain) & "</td></tr></tr>", "")
                 Next
 
                 ' Get the clause types
@@ -114,7 +113,7 @@ Partial Module modMain
                     intQCline = CInt(dtrOutput(i).Item("OutId").ToString)
                     strOutDescr = dtrOutput(i).Item("Descr").ToString
 
-                    Criterium.Add("<tr><td>" & strOutDescr & "</td><td>(all)</td>", "")
+                    OutputFields.Add("<tr><td>" & strOutDescr & "</td><td>(all)</td>", "")
                     ' iterate through the groups
                     For j = 0 To dtrGroupRows.Count - 1
                         ' This uses integer division, so three groups report 33, 66 and 100. When
@@ -126,11 +125,11 @@ Partial Module modMain
                         ' The count per group is read from Oview by description, while the
                         ' subcategories below are selected by OutId.
                         intMainCount = MainCatGroupCount(intDivisionId, strGroup, strOutDescr)
-                        Criterium.Add("<td align='center'>" & intMainCount & "</td>", "")
+                        OutputFields.Add("<td align='center'>" & intMainCount & "</td>", "")
                         intTotMain += intMainCount
                     Next
 
-                    Criterium.Add("<td align='center'>" & CStr(intTotMain) & "</td></tr>", "")
+                    OutputFields.Add("<td align='center'>" & CStr(intTotMain) & "</td></tr>", "")
 
                     ' Select the categories that belong to the clausetypes
                     dtrCatOut = tdlResult.Tables("CatOut").Select("QCline=" & intQCline, "Name ASC, CatLine ASC")
@@ -138,7 +137,7 @@ Partial Module modMain
                         intTotSubCat = 0
                         strCatDescr = dtrCatOut(j).Item("Name").ToString
 
-                        Criterium.Add("<tr><td>" & strOutDescr & "</td><td>" & strCatDescr & "</td>", "")
+                        OutputFields.Add("<tr><td>" & strOutDescr & "</td><td>" & strCatDescr & "</td>", "")
 
                         ' iterate through the groups
                         For k = 0 To dtrGroupRows.Count - 1
@@ -147,20 +146,20 @@ Partial Module modMain
 
                             strGroup = dtrGroupRows(k).Item("Group").ToString
                             intSubCatCount = SubcatGroupCount(intDivisionId, strGroup, intQCline, strCatDescr)
-                            Criterium.Add("<td align='center'>" & intSubCatCount & "</td>", "")
+                            OutputFields.Add("<td align='center'>" & intSubCatCount & "</td>", "")
                             intTotSubCat += intSubCatCount
                         Next
-                        Criterium.Add("<td align='center'>" & intTotSubCat & "</td></tr>", "")
+                        OutputFields.Add("<td align='center'>" & intTotSubCat & "</td></tr>", "")
                     Next
 
                 Next
                 ' Each division closes its own table, so one table is produced per row of
                 ' Division.
-                Criterium.Add("</table></div><div>", "")
+                OutputFields.Add("</table></div><div>", "")
             Next
             ' The HTML is assigned only after every division has been processed. If an error
             ' occurs, strHtml stays empty and False is returned.
-            strHtml = Criterium.Text
+            strHtml = OutputFields.Text
             Return True
         Catch ex As Exception
             HandleErr(THIS_PROC & " error: ", ex)
@@ -211,7 +210,6 @@ Partial Module modMain
 
         Dim dtrOutput() As DataRow
         Dim dtrCatOut() As DataRow
-        Dim Criterium As StringColl = New StringColl()
         Dim OutputFields As StringColl = New StringColl()
 
         Dim dtrGroupPerRows() As DataRow
@@ -224,7 +222,7 @@ Partial Module modMain
             strHtml = ""
             strClauseType = ""
 
-            Criterium.Add("<h3>Confusion scores</h3><p></p>", "")
+            OutputFields.Add("<h3>Confusion scores</h3><p></p>", "")
 
             ' Get the periods to process
             strGroup = ""
@@ -232,20 +230,20 @@ Partial Module modMain
             For m = 0 To dtrDivRows.Length - 1
 
                 intDivisionId = CInt(dtrDivRows(m).Item("DivisionId").ToString())
-                Criterium.Add("<h4>Period Division: " & dtrDivRows(m).Item("Name").ToString & "</h4>", "")
-                Criterium.Add("<table><tr><td><b>Description</b></td><td><b>SubCat</b></td>", "")
+                OutputFields.Add("<h4>Period Division: " & dtrDivRows(m).Item("Name").ToString & "</h4>", "")
+                OutputFields.Add("<table><tr><td><b>Description</b></td><td><b>SubCat</b></td>", "")
                 strSqlSelect = "DivisionId=" & intDivisionId & ""
                 dtrGroupRows = DistinctRows(DatasetVariables.tdlCrp.Tables("Member").Select(strSqlSelect, "Order ASC"), "Group")
 
                 For i = 0 To dtrGroupRows.Count - 1
                     strGroup = dtrGroupRows(i).Item("Group").ToString
-                    Criterium.Add("<td align='center'><b>" & strGroup & "</b></td>", "")
+                    OutputFields.Add("<td align='center'><b>" & strGroup & "</b></td>", "")
                 Next
-                Criterium.Add("<td><b>total</b></td></tr>", "")
+                OutputFields.Add("<td><b>total</b></td></tr>", "")
 
                 For j = 0 To strFldNames.Length - 1
                     intTotMain = 0
-                    Criterium.Add("<tr><td>Number of " & strCategories(j) & "</td><td></td>", "")
+                    OutputFields.Add("<tr><td>Number of " & strCategories(j) & "</td><td></td>", "")
                     For i = 0 To dtrGroupRows.Count - 1
 
                         strGroup = dtrGroupRows(i).Item("Group").ToString
@@ -253,10 +251,10 @@ Partial Module modMain
                         intMainCount = GetIpCount(dtrGroupPerRows, strFldNames(j))
                         intTotMain += intMainCount
 
-                        Criterium.Add("<td align='center'>" & CStr(intMainCount) & "</td>", "")
+                        OutputFields.Add("<td align='center'>" & CStr(intMainCount) & "</td>", "")
 
                     Next
-                    Criterium.Add("<td align='center'>" & CStr(intTotMain) & "</td></tr></tr>", "")
+                    OutputFields.Add("<td align='center'>" & CStr(intTotMain) & "</td></tr></tr>", "")
                 Next
 
                 ' Get the clause types
@@ -266,18 +264,18 @@ Partial Module modMain
                     intQCline = CInt(dtrOutput(i).Item("OutId").ToString)
                     strOutDescr = dtrOutput(i).Item("Descr").ToString
 
-                    Criterium.Add("<tr><td>" & strOutDescr & "</td><td>(all)</td>", "")
+                    OutputFields.Add("<tr><td>" & strOutDescr & "</td><td>(all)</td>", "")
                     ' iterate through the groups
                     For j = 0 To dtrGroupRows.Count - 1
                         intPercProgress = ((j + 1) * 100) \ dtrGroupRows.Count
                         Status("Period group " & j + 1, intPercProgress)
                         strGroup = dtrGroupRows(j).Item("Group").ToString
                         intMainCount = MainCatGroupCount(intDivisionId, strGroup, strOutDescr)
-                        Criterium.Add("<td align='center'>" & intMainCount & "</td>", "")
+                        OutputFields.Add("<td align='center'>" & intMainCount & "</td>", "")
                         intTotMain += intMainCount
                     Next
 
-                    Criterium.Add("<td align='center'>" & CStr(intTotMain) & "</td></tr>", "")
+                    OutputFields.Add("<td align='center'>" & CStr(intTotMain) & "</td></tr>", "")
 
                     ' Select the categories that belong to the clausetypes
                     dtrCatOut = tdlResult.Tables("CatOut").Select("QCline=" & intQCline, "Name ASC, CatLine ASC")
@@ -285,7 +283,7 @@ Partial Module modMain
                         intTotSubCat = 0
                         strCatDescr = dtrCatOut(j).Item("Name").ToString
 
-                        Criterium.Add("<tr><td>" & strOutDescr & "</td><td>" & strCatDescr & "</td>", "")
+                        OutputFields.Add("<tr><td>" & strOutDescr & "</td><td>" & strCatDescr & "</td>", "")
 
                         ' iterate through the groups
                         For k = 0 To dtrGroupRows.Count - 1
@@ -294,16 +292,16 @@ Partial Module modMain
 
                             strGroup = dtrGroupRows(k).Item("Group").ToString
                             intSubCatCount = SubcatGroupCount(intDivisionId, strGroup, intQCline, strCatDescr)
-                            Criterium.Add("<td align='center'>" & intSubCatCount & "</td>", "")
+                            OutputFields.Add("<td align='center'>" & intSubCatCount & "</td>", "")
                             intTotSubCat += intSubCatCount
                         Next
-                        Criterium.Add("<td align='center'>" & intTotSubCat & "</td></tr>", "")
+                        OutputFields.Add("<td align='center'>" & intTotSubCat & "</td></tr>", "")
                     Next
 
                 Next
-                Criterium.Add("</table></div><div>", "")
+                OutputFields.Add("</table></div><div>", "")
             Next
-            strHtml = Criterium.Text
+            strHtml = OutputFields.Text
             Return True
         Catch ex As Exception
             HandleErr(THIS_PROC & " error: ", ex)
