@@ -413,10 +413,10 @@ Partial Module modMain
         Dim PerGroupSubCatCounts() As Integer
         Dim PrevGroupSubCatCounts() As Integer
 
-        Dim intPrevGroupSubcatqCount As Integer
+        Dim intPrevGroupSubCatCount As Integer
         Dim intPrevGroupOutCount As Integer
         Dim intPrevGroupQcCount As Integer
-        Dim intPerGroupSubcatqCount As Integer
+        Dim intPerGroupSubCatCount As Integer
         Dim intPerGroupOutCount As Integer
         Dim intPerGroupQcCount As Integer
 
@@ -505,23 +505,23 @@ Partial Module modMain
                                 ' 2 and group 2 vs 3.
                                 If j > 0 Then
                                     ' define the contigency tables
-                                    intPrevGroupSubcatqCount = PerGroupSubCatCounts(j - 1)
+                                    intPrevGroupSubCatCount = PerGroupSubCatCounts(j - 1)
                                     ' A 2x2 contingency table is built for each pair of
                                     ' consecutive groups. Each row is one group, split into this
                                     ' subcategory's count and the rest of the main category. For
                                     ' example, a main count of 120 with 30 in the subcategory
                                     ' gives 30 and 90.
-                                    intPrevGroupOutCount = PerGroupQcLineCounts(j - 1) - intPrevGroupSubcatqCount
-                                    intPerGroupSubcatqCount = PerGroupSubCatCounts(j)
-                                    intPerGroupOutCount = PerGroupQcLineCounts(j) - intPerGroupSubcatqCount
+                                    intPrevGroupOutCount = PerGroupQcLineCounts(j - 1) - intPrevGroupSubCatCount
+                                    intPerGroupSubCatCount = PerGroupSubCatCounts(j)
+                                    intPerGroupOutCount = PerGroupQcLineCounts(j) - intPerGroupSubCatCount
 
                                     'write output
                                     IntermediateOutputFields.Add("<tr><td>" & strOutDescr & "</td><td>" & strCatDescr & "</td><td>" & strPrevGroup & "</td><td>" & strGroup & "</td>" &
-                                    "<td align='center'>" & intPrevGroupSubcatqCount & "</td><td align='center'>" & intPrevGroupOutCount & "</td><td align='center'>" & intPerGroupSubcatqCount & "</td><td align='center'>" & intPerGroupOutCount & "</td>", "")
+                                    "<td align='center'>" & intPrevGroupSubCatCount & "</td><td align='center'>" & intPrevGroupOutCount & "</td><td align='center'>" & intPerGroupSubCatCount & "</td><td align='center'>" & intPerGroupOutCount & "</td>", "")
 
                                     ' determine significance of prev-per difference and add to crosstable
-                                    ContTable = New FalseDiscoveryRateClasses.ContingencyTable(intPrevGroupSubcatqCount, intPrevGroupOutCount,
-                                                                                              intPerGroupSubcatqCount, intPerGroupOutCount)
+                                    ContTable = New FalseDiscoveryRateClasses.ContingencyTable(intPrevGroupSubCatCount, intPrevGroupOutCount,
+                                                                                              intPerGroupSubCatCount, intPerGroupOutCount)
                                     dblPValue = ContTable.getFisher2TailPermutationTest()
                                     ' Red marks p above 0.05 and darkgreen marks the rest. A p of
                                     ' exactly 0.05 is therefore shown darkgreen.
