@@ -47,13 +47,13 @@ Public Class XpathFunctions
             ' Any node other than eTree yields -1.
             If ndxThis.Name <> "eTree" Then Return -1
             If ndxThis.Attributes("Label") Is Nothing Then Return -1
-            Dim thisExt As String = ndxThis.Attributes("Label").Value
+            Dim thisLabel As String = ndxThis.Attributes("Label").Value
             Dim thisNum As String
             ' Only the last hyphen counts, so "NP-SBJ-2" gives 2, while "NP-SBJ" or a label ending
             ' in a hyphen gives -1.
-            Dim thisLoc As Integer = InStrRev(thisExt, "-")
+            Dim thisLoc As Integer = InStrRev(thisLabel, "-")
             If thisLoc > 0 Then
-                thisNum = Mid(thisExt, thisLoc + 1)
+                thisNum = Mid(thisLabel, thisLoc + 1)
                 If IsNumeric(thisNum) Then
                     ' A numeric string too large for Integer makes CInt throw, and the Catch then
                     ' reports it and returns -1.
