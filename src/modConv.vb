@@ -76,8 +76,8 @@ Module modConv
 
     Private Function bnf_ItemL(ByRef strBack As String) As Boolean
         Dim bLexicon As Boolean = True
-        Dim strThisDoc As String = ""
-        Dim iOpen As Integer = 0
+        Dim strValue As String = ""
+        Dim iFreq As Integer = 0
         Dim iClose As Integer = 0
         Dim strBrackets As String = ""
         Dim strXmlItem As String = ""
@@ -94,12 +94,12 @@ Module modConv
                 iClose -= 1
             End While
             ' Fetch lexical item and the starting position
-            strThisDoc = Trim(Microsoft.VisualBasic.Left(strMyLine, iClose))
+            strValue = Trim(Microsoft.VisualBasic.Left(strMyLine, iClose))
             ' Example: for "dog 7: [", intMyPos is on ":" (6) and iClose stops on the space (4),
             ' so the lexeme is Trim(Left(line,4)) = "dog" and Mid(line,4,2) = " 7" gives freq 7.
-            iOpen = CInt(Trim(Mid(strMyLine, iClose, intMyPos - iClose)))
+            iFreq = CInt(Trim(Mid(strMyLine, iClose, intMyPos - iClose)))
             ' Start composing the XML item
-            strXmlItem = "<ItemL lex=""" & modXML.XmlString(strThisDoc) & """ freq=""" & iOpen & """>" & vbCrLf
+            strXmlItem = "<ItemL lex=""" & modXML.XmlString(strValue) & """ freq=""" & iFreq & """>" & vbCrLf
             ' Model the start of each position, number+dash, withing brackets
             '   If in this line I don't find where the next lexeme starts
             While bnf_ReadUntil("[", 0, strBrackets) AndAlso InStr(strMyLine, strLexicon) > 0
@@ -108,12 +108,12 @@ Module modConv
                 If Not bnf_SkipUntil("]", bLexicon) Then Return False
                 strBrackets = Mid(strMyLine, iClose + 1, intMyPos - iClose - 1)
                 ' Extract the Id and its starting position
-                strThisDoc = Split(strBrackets, " ")(1)
+                strValue = Split(strBrackets, " ")(1)
                 ' Bracket text is "number id": "[3 T12]" yields Pos value="T12" freq="3". A
                 ' non-numeric first part throws and the lexicon item fails.
-                iOpen = Split(strBrackets, " ")(0)
+                iFreq = Split(strBrackets, " ")(0)
                 ' Add the XML
-                strXmlItem &= " <Pos value=""" & strThisDoc & """ freq=""" & iOpen & """/>" & vbCrLf
+                strXmlItem &= " <Pos value=""" & strValue & """ freq=""" & iFreq & """/>" & vbCrLf
                 ' Prepare for the next position
                 intMyPos += 1
             End While
