@@ -136,7 +136,7 @@ Module modConv
     Private Function bnf_Item(ByRef strBack As String, ByRef bLexicon As Boolean) As Boolean
         Dim strQuote As String = ""
         Dim strBrackets As String = ""
-        Dim strAttribute As String = ""
+        Dim strSyntax As String = ""
         Dim strExplanation As String = ""
         Dim strSourceId As String = ""
         Dim strSourceLoc As String = ""
@@ -159,15 +159,15 @@ Module modConv
             ' Find beginning (
             If Not bnf_ReadUntil("(", 0, strBrackets) Then Return False
             ' Find ending /
-            If Not bnf_ReadUntil("/", 1, strAttribute) Then Return False
-            strAttribute = Trim(strAttribute)
+            If Not bnf_ReadUntil("/", 1, strSyntax) Then Return False
+            strSyntax = Trim(strSyntax)
             ' Look into syntactic explanation to find: source Id + location
-            If Not bnf_Syntax(strAttribute, strSourceId, strSourceLoc) Then Return False
+            If Not bnf_Syntax(strSyntax, strSourceId, strSourceLoc) Then Return False
             ' Count number of different elements: Explanation
             iHits = bnf_NumUnique(strBrackets)
             ' Replace < > signs by the HTML equivalents
             strQuote = StringGtLt(strQuote)
-            strAttribute = StringGtLt(strBrackets) & StringGtLt(strAttribute)
+            strSyntax = StringGtLt(strBrackets) & StringGtLt(strSyntax)
             ' Make sure XML items are presented separately for each "hit"
             ' This is done by repeating the text (quote) and the explanation
             strXmlItem = ""
@@ -184,7 +184,7 @@ Module modConv
                     strXmlItem &= "<Item TextId='" & strSourceId & "' TextLoc='" & strSourceLoc & "' Hit='" & i & "'>" & vbCrLf
                 End If
                 strXmlItem &= "<Quote>" & strQuote & "</Quote>" & vbCrLf & _
-                   "<Syntax>" & strSyntaxHit & strAttribute & "</Syntax>" & vbCrLf & _
+                   "<Syntax>" & strSyntaxHit & strSyntax & "</Syntax>" & vbCrLf & _
                    "</Item>" & vbCrLf
             Next i
             ' Show the result
