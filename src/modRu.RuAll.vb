@@ -54,7 +54,7 @@ Partial Module modRu
 				Case ProjType.psdx
 					If arArg.Length = 1 Then
 						If ndxThis.Name = "eTree" Then
-							Return (DoLike((ndxThis.Attributes("Label").Value), strCond))
+							Return (DoLike(ndxThis.Attributes("Label").Value, strCond))
 						Else
 							Return (False)
 						End If
@@ -62,7 +62,7 @@ Partial Module modRu
 					For intStart = 0 To arArg.Length - 1 Step 2
 						Select Case arArg(intStart)
 							Case "Label"
-								If DoLike((ndxThis.Attributes("Label").Value), arArg(intStart + 1)) Then
+								If DoLike(ndxThis.Attributes("Label").Value, arArg(intStart + 1)) Then
 									Return (True)
 								Else
 									Continue For
@@ -98,7 +98,7 @@ Partial Module modRu
 									End If
 								End If
 							Case "edge"
-								Return (DoLike((ndxThis.Attributes("label").Value), strCond))
+								Return (DoLike(ndxThis.Attributes("label").Value, strCond))
 							Case Else
 								Return (False)
 						End Select
@@ -112,7 +112,7 @@ Partial Module modRu
 							Case "nt"
 								Select Case strAttrib
 									Case "cat"
-										If Not (DoLike((ndxThis.Attributes("cat").Value), strCond)) Then Return (False)
+										If Not (DoLike(ndxThis.Attributes("cat").Value, strCond)) Then Return (False)
 
 									Case "label"
 										If Not (CheckEdge(ndxThis, strCond)) Then Return (False)
@@ -124,13 +124,13 @@ Partial Module modRu
 							Case "t"
 								Select Case strAttrib
 									Case "word"
-										If Not (DoLike((ndxThis.Attributes("word").Value), strCond)) Then Return (False)
+										If Not (DoLike(ndxThis.Attributes("word").Value, strCond)) Then Return (False)
 									Case "morph"
-										If Not (DoLike((ndxThis.Attributes("morph").Value), strCond)) Then Return (False)
+										If Not (DoLike(ndxThis.Attributes("morph").Value, strCond)) Then Return (False)
 									Case "label"
 										If Not (CheckEdge(ndxThis, strCond)) Then Return (False)
 									Case "pos"
-										If Not (DoLike((ndxThis.Attributes("pos").Value), strCond)) Then Return (False)
+										If Not (DoLike(ndxThis.Attributes("pos").Value, strCond)) Then Return (False)
 									Case Else
 										Return (False)
 								End Select
@@ -138,7 +138,7 @@ Partial Module modRu
 							Case "edge"
 								Select Case strAttrib
 									Case "label"
-										If Not (DoLike((ndxThis.Attributes("label").Value), strCond)) Then Return (False)
+										If Not (DoLike(ndxThis.Attributes("label").Value, strCond)) Then Return (False)
 									Case Else
 										Return (False)
 								End Select
@@ -167,7 +167,7 @@ Partial Module modRu
 			If ndxThis.Name <> "nt" AndAlso ndxThis.Name <> "t" Then Return (False)
 			ndxEdge = ndxCurrentForest.SelectSingleNode(".//edge[@idref='" & ndxThis.Attributes("id").Value & "']")
 			If ndxEdge Is Nothing Then Return (False)
-			Return (DoLike((ndxEdge.Attributes("label").Value), strCond))
+			Return (DoLike(ndxEdge.Attributes("label").Value, strCond))
 
 		Catch ex As Exception
 			HandleErr("modRu/CheckEdge error: ", ex)
