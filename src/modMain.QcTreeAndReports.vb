@@ -567,7 +567,7 @@ Partial Module modMain
     Dim intDivId As Integer, intOvId As Integer, intSum As Integer, intRowSum As Integer, intGroupSum As Integer
     Dim n As Integer
     Dim blnResults As Boolean = True
-    Dim strOut As String, strOvId As String
+    Dim strOut As String, strPeriod As String
     Dim strFile As String = ""
     Dim strTmp As String = ""
     Dim strGroup As String = ""
@@ -640,7 +640,7 @@ Partial Module modMain
             For a = 0 To drOvs.Length - 1
               With drOvs(a)
                 intOvId = .Item("OviewId")
-                strOvId = .Item("Period").ToString
+                strPeriod = .Item("Period").ToString
               End With
               drResults = tdlResult.Tables("Result").Select("OviewId=" & intOvId, "File ASC, forestId ASC")
               ' Rows are sorted by File, so counting changes of File counts distinct files. intSum
