@@ -487,27 +487,27 @@ Partial Module modMain
     '     strGroup    - group name
     '     bGiveIds    - do we give period ids or period names
     ' ========================================================
-    Dim drActs As DataRow()
+    Dim drMembers As DataRow()
     Dim strBack As String = ""
     Dim i As Integer
 
     Try
       If DatasetVariables.tdlCrp Is Nothing Then Return ""
-      drActs = DatasetVariables.tdlCrp.Tables("Member").Select("DivisionId=" & _
+      drMembers = DatasetVariables.tdlCrp.Tables("Member").Select("DivisionId=" & _
               intDivId & " AND " & _
               "Group='" & strGroup.Replace("'", "''") & "'")
-      If drActs Is Nothing Then Return ""
-      If drActs.Length > 0 Then
+      If drMembers Is Nothing Then Return ""
+      If drMembers.Length > 0 Then
         If bGiveIds Then
-          strBack = "PeriodId=" & drActs(0)("PeriodId").ToString
+          strBack = "PeriodId=" & drMembers(0)("PeriodId").ToString
         Else
-          strBack = "Period='" & drActs(0)("Period").ToString.Replace("'", "''") & "'"
+          strBack = "Period='" & drMembers(0)("Period").ToString.Replace("'", "''") & "'"
         End If
-        For i = 1 To drActs.Length - 1
+        For i = 1 To drMembers.Length - 1
           If bGiveIds Then
-            strBack &= " OR PeriodId=" & drActs(i)("PeriodId").ToString
+            strBack &= " OR PeriodId=" & drMembers(i)("PeriodId").ToString
           Else
-            strBack &= " OR Period='" & drActs(i)("Period").ToString.Replace("'", "''") & "'"
+            strBack &= " OR Period='" & drMembers(i)("Period").ToString.Replace("'", "''") & "'"
           End If
         Next i
       End If
