@@ -52,15 +52,15 @@ Public Class ContingencyTableCache
         End Function
 
         Public Overloads Function GetHashCode(ByVal a() As Integer) As Integer Implements IEqualityComparer(Of Integer()).GetHashCode
-            Dim dHashCode As Integer = 0
+            Dim intHashCode As Integer = 0
             Dim i As Integer = 0
             ' Hash is a weighted sum of the cells. For example, {1, 2, 3, 4} hashes to 11 + 34 +
             ' 69 + 116 = 230.
             Dim aPrimes() As Integer = New Integer() {11, 17, 23, 29}
             For i = 0 To a.Length - 1
-                dHashCode += a(i) * aPrimes(i Mod aPrimes.Length)
+                intHashCode += a(i) * aPrimes(i Mod aPrimes.Length)
             Next i
-            Return dHashCode
+            Return intHashCode
         End Function
     End Class
 End Class
