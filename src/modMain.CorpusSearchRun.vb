@@ -44,7 +44,7 @@ Partial Module modMain
         Dim strOutFile As String
         Dim iFile As Integer    'Loop over input-files
         Dim iLoop As Integer    'Loop variable
-        Dim lTreeId As Integer
+        Dim intTreeId As Integer
         Dim intItem As Integer
         Dim intItem2 As Integer
         Dim arSource() As String
@@ -55,7 +55,6 @@ Partial Module modMain
         Dim iFileMax As Integer
         Dim iOview As Integer
         Dim iExample As Integer
-        Dim iTree As Integer
         Dim iOviewId As Integer
         Dim iProg As Integer
         Dim iFreq As Integer
@@ -346,7 +345,7 @@ Partial Module modMain
                                         ' Count lives in the shared Oview DataRow, so
                                         ' selecting arOview again for each file keeps the
                                         ' running total for the whole period.
-                                        lTreeId = ndItems.Attributes("Hit").Value
+                                        intTreeId = ndItems.Attributes("Hit").Value
                                         'Try to find the correct (mother-daughter) outline to fill a result
                                         iOview = arQuery(iQuery).OviewLine
                                         'Retrieve the correct oview for this QUERY
@@ -374,8 +373,6 @@ Partial Module modMain
                                                 End If
                                                 'Convert this to HTML
                                                 strSyn = StringToHtml(ndItems.SelectSingleNode("./Syntax").InnerText)
-                                                'Get the Hit-reference
-                                                iTree = lTreeId
                                             Else
                                                 strHead = ""
                                                 strSyn = ""
@@ -392,7 +389,7 @@ Partial Module modMain
                                                 .Item("TextID") = strFileName
                                                 .Item("Text") = ""
                                                 .Item("Psd") = ""
-                                                .Item("eTreeId") = lTreeId
+                                                .Item("eTreeId") = intTreeId
                                             End With
                                             'xx Only present the example if there are any results...
                                             If (iExample <= GlobalVariables.intMaxExamples Or GlobalVariables.intMaxExamples <= 0) AndAlso Not .NoExmp Then
