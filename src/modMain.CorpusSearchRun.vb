@@ -7,8 +7,6 @@ Imports Saxon.Api
 Partial Module modMain
     Private arQuery() As Query
     Private arQinfo() As Qinfo
-    Private strCsTmpFile As String
-    Private strCsTmpOutFile As String
     'A buffer used to collect lines before they are written to file
     Private arBuffer() As String
 
@@ -30,9 +28,6 @@ Partial Module modMain
         Dim strMsg As String = ""           'Interactive message...
         Dim strOutXml As String = ""        'The (raw) output from CS
         Dim strHead As String = ""
-        Dim strCombi As String = ""         'The resulting XML (combined results)
-        Dim strTitle As String = ""         'Title for the (hunk of) results
-        Dim strEtree As String = ""         'The etree
         Dim strTxt As String                'Text of the etree
         Dim strWord As String = ""
         Dim strPos As String = ""
@@ -58,10 +53,7 @@ Partial Module modMain
         Dim iOviewId As Integer
         Dim iProg As Integer
         Dim iFreq As Integer
-        Dim arProg() As Boolean
-        Dim arError() As Boolean
         Dim dtlPsd As New XmlDocument
-        Dim dtlResult As New XmlDataDocument
         Dim ndlItems As XmlNodeList
         Dim ndItems As XmlNode
         Dim arRows() As DataRow
@@ -71,16 +63,11 @@ Partial Module modMain
         Dim drHelp As DataRow
         Dim arrDrOut() As DataRow
         Dim myResultList As StringColl = New StringColl
-        Dim myForestList As StringColl = New StringColl
         Dim myErrorList As StringColl = New StringColl
-        Dim bDialect As Boolean = False
         Dim bShowPsd As Boolean
-        Dim myExampleList As StringColl = New StringColl
         Dim arPsd() As String
         Dim arPos() As String
         Dim arContext() As String
-        Dim strDoc As String
-        Dim strTable As String
         Dim strComplete As String
         Dim dsLex As DataSet = Nothing
         Dim bHasLexicon As Boolean = False
@@ -89,14 +76,8 @@ Partial Module modMain
 
         Try
 
-            'Prepare the output-file-names
-            strDoc = "temp_"
             'xx Initialise the interruption variable:
             bInterrupt = False
-            'Make sure the examples-list is non-existent
-            myExampleList.Clear()
-            strTable = GlobalVariables.strOutputDir & "\XqOut.xml"
-            strAnchor = GlobalVariables.strOutputDir & "\XqCmp.xml"
             strDictFile = GlobalVariables.strOutputDir & "\Dict.xml"
             ' The root is opened here and closed after the period loop. The file is written
             ' even when no dictionary query ran, and then holds only the root element.
@@ -105,10 +86,6 @@ Partial Module modMain
             ' rewritten leaves no stale lexicon behind.
             If System.IO.File.Exists(strDictFile) Then System.IO.File.Delete(strDictFile)
 
-            'xx Initialize a "progress" array for debugging purposes
-            ReDim arProg(arQuery.Length + 1)
-            ReDim arError(arQuery.Length + 1)
-
             ReDim arSource(0)
             bShowPsd = frmMain.chbShowPsd.Checked
             'yy Prepare the HTML String
@@ -116,9 +93,6 @@ Partial Module modMain
             'Prepare the name for the result file
             strCrpName = GetTableSetting(tdlCrp, "Name", "")
             strComplete = GlobalVariables.strOutputDir & "\" & strCrpName & "-results.html"
-            'Construct the CorpusSearch batch file
-            strCsTmpFile = GlobalVariables.strOutputDir & "\CsTemp.psd"
-            strCsTmpOutFile = GlobalVariables.strOutputDir & "\CsTemp.out"
             'xx Make sure we display what must currently be done...
             Status("Building queries...", -1)
 
