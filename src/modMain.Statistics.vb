@@ -20,18 +20,11 @@ Partial Module modMain
 
         Const THIS_PROC As String = "modMain/CorpulectNumbers"
 
-        Dim dtrOutRows() As DataRow
-        Dim dtrCatRows() As DataRow
         Dim dtrDivRows() As DataRow
-        Dim dtrSelectRows() As DataRow
         Dim dtrGroupRows() As DataRow
-        Dim blnLoaded As Boolean = True
 
-        Dim blnBad As Boolean = False
         Dim strOutDescr As String
-        Dim strClauseType As String = ""
         Dim strSqlSelect As String = ""
-        Dim strCriterium As String = ""
         Dim strGroup As String = ""
         Dim strCatDescr As String = ""
 
@@ -41,7 +34,6 @@ Partial Module modMain
         Dim m As Integer
         Dim intDivisionId As Integer
         Dim intQCline As Integer
-        Dim intGroupCount As Integer
         Dim intMainCount As Integer
         Dim intSubCatCount As Integer
         Dim intTotMain As Integer
@@ -65,7 +57,6 @@ Partial Module modMain
             If Not DataLoaded() Then Return False
 
             strHtml = ""
-            strClauseType = ""
 
             OutputFields.Add("<h3>Corpulect numbers</h3><p></p>", "")
 
@@ -177,18 +168,11 @@ Partial Module modMain
 
         Const THIS_PROC As String = "modMain/ConfusionNumbers"
 
-        Dim dtrOutRows() As DataRow
-        Dim dtrCatRows() As DataRow
         Dim dtrDivRows() As DataRow
-        Dim dtrSelectRows() As DataRow
         Dim dtrGroupRows() As DataRow
-        Dim blnLoaded As Boolean = True
 
-        Dim blnBad As Boolean = False
         Dim strOutDescr As String
-        Dim strClauseType As String = ""
         Dim strSqlSelect As String = ""
-        Dim strCriterium As String = ""
         Dim strGroup As String = ""
         Dim strCatDescr As String = ""
 
@@ -198,7 +182,6 @@ Partial Module modMain
         Dim m As Integer
         Dim intDivisionId As Integer
         Dim intQCline As Integer
-        Dim intGroupCount As Integer
         Dim intMainCount As Integer
         Dim intSubCatCount As Integer
         Dim intTotMain As Integer
@@ -220,7 +203,6 @@ Partial Module modMain
             If Not DataLoaded() Then Return False
 
             strHtml = ""
-            strClauseType = ""
 
             OutputFields.Add("<h3>Confusion scores</h3><p></p>", "")
 
@@ -364,21 +346,14 @@ Partial Module modMain
         Const THIS_PROC As String = "modMain/SubCatSignificance"
 
         Dim dtrOutRows() As DataRow
-        Dim dtrCatRows() As DataRow
         Dim dtrDivRows() As DataRow
-        Dim dtrSelectRows() As DataRow
         Dim dtrGroupRows() As DataRow
-        Dim blnLoaded As Boolean = True
 
-        Dim blnBad As Boolean = False
         Dim strOutDescr As String
-        Dim strClauseType As String = ""
         Dim strSqlSelect As String = ""
-        Dim strCriterium As String = ""
         Dim strGroup As String = ""
         Dim strPrevGroup As String = ""
         Dim strCatDescr As String = ""
-        Dim strPValue As String = ""
         Dim strColor As String = ""
 
         Dim i As Integer
@@ -387,38 +362,24 @@ Partial Module modMain
         Dim m As Integer
         Dim intDivisionId As Integer
         Dim intQCline As Integer
-        Dim intGroupCount As Integer
         Dim intPerGrpMainCount As Integer
-        Dim intTotMain As Integer
         Dim intPerGrpSubCount As Integer
-        Dim intTotSubCatPerGrp1 As Integer
-        Dim intTotSubCatPerGrp2 As Integer
-        Dim intTotSubCat As Integer
         Dim intPercProgress As Integer
 
-        Dim PerGroupSubcatTotals() As Integer
-        Dim PrevSubcatTotals() As Integer
         Dim dblPValue As Double = 0
         Dim ContTable As FalseDiscoveryRateClasses.ContingencyTable = Nothing
 
-        Dim dtrOutput() As DataRow
         Dim dtrCatOut() As DataRow
         Dim IntermediateOutputFields As StringColl = New StringColl()
 
-        Dim dtrGroupPerRows() As DataRow
 
-        Dim PerGroupSubcatperQcLineCounts() As Integer
-        Dim PrevGroupSubCatperQcLineCounts() As Integer
         Dim PerGroupQcLineCounts() As Integer
         Dim PerGroupSubCatCounts() As Integer
-        Dim PrevGroupSubCatCounts() As Integer
 
         Dim intPrevGroupSubCatCount As Integer
         Dim intPrevGroupOutCount As Integer
-        Dim intPrevGroupQcCount As Integer
         Dim intPerGroupSubCatCount As Integer
         Dim intPerGroupOutCount As Integer
-        Dim intPerGroupQcCount As Integer
 
         Try
 
@@ -435,7 +396,6 @@ Partial Module modMain
             End If
 
             strHtml = ""
-            strClauseType = ""
 
             IntermediateOutputFields.Add("<h3>Subcategory significance</h3><p></p>", "")
 
@@ -490,7 +450,6 @@ Partial Module modMain
                         For k = 0 To dtrCatOut.Length - 1
                             ' now, iterate again
                             strCatDescr = dtrCatOut(k).Item("Name").ToString
-                            intTotSubCat = 0
                             ' A fresh array for each subcategory keeps counts from the previous
                             ' subcategory out of the comparison. Index j matches dtrGroupRows(j).
                             PerGroupSubCatCounts = New Integer(dtrGroupRows.Count - 1) {}
@@ -565,20 +524,13 @@ Partial Module modMain
         Const THIS_PROC As String = "modMain/SubCatSignificanceORG"
 
         Dim dtrOutRows() As DataRow
-        Dim dtrCatRows() As DataRow
         Dim dtrDivRows() As DataRow
-        Dim dtrSelectRows() As DataRow
         Dim dtrGroupRows() As DataRow
-        Dim blnLoaded As Boolean = True
 
-        Dim blnBad As Boolean = False
         Dim strOutDescr As String
-        Dim strClauseType As String = ""
         Dim strSqlSelect As String = ""
-        Dim strCriterium As String = ""
         Dim strGroup As String = ""
         Dim strCatDescr As String = ""
-        Dim strPValue As String = ""
         Dim strColor As String = ""
 
         Dim i As Integer
@@ -587,11 +539,7 @@ Partial Module modMain
         Dim m As Integer
         Dim intDivisionId As Integer
         Dim intQCline As Integer
-        Dim intGroupCount As Integer
-        Dim intMainCount As Integer
         Dim intSubCatCount As Integer
-        Dim intTotMain As Integer
-        Dim intTotSubCat As Integer
         Dim intPercProgress As Integer
 
         Dim PerGroupQcLineCounts() As Integer
@@ -599,11 +547,9 @@ Partial Module modMain
         Dim dblPValue As Double = 0
         Dim ContTable As FalseDiscoveryRateClasses.ContingencyTable = Nothing
 
-        Dim dtrOutput() As DataRow
         Dim dtrCatOut() As DataRow
         Dim OutputFields As StringColl = New StringColl()
 
-        Dim dtrGroupPerRows() As DataRow
 
         Try
 
@@ -618,7 +564,6 @@ Partial Module modMain
             End If
 
             strHtml = ""
-            strClauseType = ""
 
             OutputFields.Add("<h3>Subcategory significance</h3><p></p>", "")
 
@@ -676,7 +621,6 @@ Partial Module modMain
                             OutputFields.Add("<tr><td>" & strOutDescr & "</td>", "")
                             strCatDescr = dtrCatOut(k).Item("Name").ToString
                             OutputFields.Add("<td>" & strCatDescr & "</td>", "")
-                            intTotSubCat = 0
                             PerGroupSubCatCounts = New Integer(dtrGroupRows.Count - 1) {}
                             For j = 0 To dtrGroupRows.Count - 1
                                 strGroup = dtrGroupRows(j).Item("Group").ToString
