@@ -630,7 +630,7 @@ Module modOview
     Dim arOutRows() As DataRow  'OUT
     Dim dtrPer As DataRow = Nothing
     Dim arMember() As DataRow
-    Dim dtrForp As DataRow
+    Dim dtrDivision As DataRow
     Dim strMsg As String
     Dim arInFiles() As String
     Dim strDivName As String
@@ -856,8 +856,8 @@ Module modOview
             intMemId = arMember(k).Item("MemberId")
 
             '-- get division name
-            dtrForp = arMember(k).GetParentRow("Division_Member")
-            strDivName = dtrForp.Item("Name").ToString
+            dtrDivision = arMember(k).GetParentRow("Division_Member")
+            strDivName = dtrDivision.Item("Name").ToString
 
             '-- find the associated division
             If tdlResult.Tables("Division").Select("Name='" & strDivName.Replace("'", "''") & "'").Length = 0 Then
@@ -1805,7 +1805,7 @@ Module modOview
     '           13/nov/2008
     '           02/may/2009
     '           06/jul/2009
-    Dim intCPC As Integer
+    Dim intOutId As Integer
     Dim intPeriods As Integer
     Dim ardResult(), ardCatOut() As DataRow
     Dim ardOutQC() As DataRow, intOutLine As Integer, strOut As String
@@ -1814,7 +1814,7 @@ Module modOview
     Dim slRow As New StringColl
     Dim slCatRow As New StringColl, slStatsCatRow As New StringColl
     Dim strPeriodName As String
-    Dim ardPeriod() As DataRow, strPeriodNr As String
+    Dim ardPeriod() As DataRow
     Dim intProc As Integer
     Try
       If tdlResult Is Nothing Then Return False
@@ -1860,16 +1860,16 @@ Module modOview
         slStatsCatRow.Clear()
         slStatsCatRow.Add("<tr><td align='right'> (N)</td>", "")
 
-        intCPC = ardOutQC(intOutLine).Item("OutId")
-        ardCatOut = tdlResult.Tables("CatOut").Select("QCline=" & intCPC, "Name ASC")
+        intOutId = ardOutQC(intOutLine).Item("OutId")
+        ardCatOut = tdlResult.Tables("CatOut").Select("QCline=" & intOutId, "Name ASC")
 
         For intPeriods = 0 To ardPeriod.Length - 1   'For each period
-          strPeriodNr = ardPeriod(intPeriods).Item("Name").ToString
+          strPeriodName = ardPeriod(intPeriods).Item("Name").ToString
 
           '-- Get output information
           'QC line + period -> description and subcats
           ardResult = tdlResult.Tables("Oview") _
-            .Select("Out='" & strOut.Replace("'", "''") & "' AND Period='" & strPeriodNr.Replace("'", "''") & "'")
+            .Select("Out='" & strOut.Replace("'", "''") & "' AND Period='" & strPeriodName.Replace("'", "''") & "'")
           ' Each output and period pair must have an Oview row. A missing one stops the table.
           If ardResult.Length = 0 Then
             Status("Problem in MeanSdev-1", -1)
@@ -1904,10 +1904,10 @@ Module modOview
           slStatsCatRow.Add("<tr><td align='right'> (N)</td>", "")
 
           For intPeriods = 0 To ardPeriod.Length - 1   'For each period
-            strPeriodNr = ardPeriod(intPeriods).Item("Name").ToString
+            strPeriodName = ardPeriod(intPeriods).Item("Name").ToString
             'QC line + category -> description and subcats
             ardResult = tdlResult.Tables("Cat") _
-              .Select("Name='" & strCatName.Replace("'", "''") & "' AND Period='" & strPeriodNr.Replace("'", "''") & "' AND QCline=" & intCatLine)
+              .Select("Name='" & strCatName.Replace("'", "''") & "' AND Period='" & strPeriodName.Replace("'", "''") & "' AND QCline=" & intCatLine)
             ' A subcategory without hits in a period shows 0 in all three rows.
             If ardResult.Length = 0 Then
               slText.Add("<td align='center'>0</td>", "")
