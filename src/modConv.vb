@@ -14,7 +14,6 @@ Module modConv
 
     Public Function OutToXml(strInFile As String, strOutFile As String) As Boolean
         Dim strItem As String = ""
-        Dim intFreq As Integer = 0
         Dim bDone As Boolean = False
 
         Try
@@ -137,7 +136,6 @@ Module modConv
         Dim strQuote As String = ""
         Dim strBrackets As String = ""
         Dim strSyntax As String = ""
-        Dim strExplanation As String = ""
         Dim strSourceId As String = ""
         Dim strSourceLoc As String = ""
         Dim strSyntaxHit As String = ""

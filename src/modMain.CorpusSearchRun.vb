@@ -26,7 +26,6 @@ Partial Module modMain
         Dim strDescr As String
         Dim strAnchor As String
         Dim strMsg As String = ""           'Interactive message...
-        Dim strOutXml As String = ""        'The (raw) output from CS
         Dim strHead As String = ""
         Dim strTxt As String                'Text of the etree
         Dim strWord As String = ""
@@ -684,7 +683,6 @@ Partial Module modMain
     Private Function GetExec(ByRef strQfile As String, ByRef objCompiler As XQueryCompiler, ByRef objExec As XQueryExecutable) As Boolean
         Dim xErr As StaticError
         Dim strMsg As String = ""
-        Dim strQ As String = ""
         Dim strName As String = ""
         Dim strNode As String = ""
         Dim iQc As Integer

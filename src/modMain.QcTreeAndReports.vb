@@ -31,7 +31,6 @@ Partial Module modMain
     '   Parameter:  RL =  Recursion Level
     ' ========================================================
     Dim strBack As String = ""
-    Dim strId As String = ""
     Dim strQ As String = ""
     Dim strQ1 As String = ""
     Dim strQ2 As String = ""
@@ -165,7 +164,6 @@ Partial Module modMain
     '     tvThis - TreeView object
     ' ========================================================
     Dim tndFirst As TreeNode
-    Dim strOut As String = ""
     Dim tblTmp As DataTable
 
     tndFirst = New TreeNode("Source")
@@ -569,7 +567,6 @@ Partial Module modMain
     Dim blnResults As Boolean = True
     Dim strOut As String, strPeriod As String
     Dim strFile As String = ""
-    Dim strTmp As String = ""
     Dim strGroup As String = ""
     Dim strGroupSel As String = ""
     Dim drOut() As DataRow, drOvs() As DataRow, drResults() As DataRow, drDivisions() As DataRow
