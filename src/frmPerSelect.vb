@@ -125,7 +125,6 @@ Public Class frmPerSelect
     End Sub
 
     Private Sub dgvPerList_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvPerList.SelectionChanged
-        Dim strMsg As String = ""
         Try
             ' Selection events raised while the list is filled and preselected come before bInit
             ' is True, so they must not overwrite the caller's period or set Changed.

@@ -9,11 +9,7 @@ Module modOview
   'History   :
   ' 17/nov/2008 First setup
 
-  Private Const MAX_EXAMPLES As Integer = 50      '-- Maximum number of examples taken from one file
   Private Const RESULT_XSD As String = "CrpResult.xsd.txt"
-  Private Const CS_OUTPUT As String = "CsOutToXml.cct"  '-- CS addition to use for MOOD-to-XML output
-  Private intElmSize As Integer '-- Number of Elements per set of [intPerSize] periods
-  Private intPerSize As Integer '-- Number of periods in one set
   ''' <summary>
   ''' Current indentation depth of the Negra tree rendering. It is reset to 0 by each OnePsd call
   ''' and raised and lowered around each nt node.
@@ -28,7 +24,6 @@ Module modOview
   ''' a new result set.
   ''' </summary>
   Private bChanged As Boolean = False     '-- Has the number of IP changed?
-  Private strResFile As String = ""
 
   ''' <summary>
   ''' Made case-sensitive after creation and after every load, so name filters in Select distinguish
