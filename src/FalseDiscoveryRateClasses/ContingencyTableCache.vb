@@ -9,7 +9,7 @@ Public Class ContingencyTableCache
     Public Sub New()
         ' Arrays compare by reference by default. CTComparer makes two arrays with equal cells the
         ' same key, so each lookup can build a fresh array.
-        m_slContingencyTables = New Map(Of Integer(), Double)((New CTComparer()))
+        m_slContingencyTables = New Map(Of Integer(), Double)(New CTComparer())
     End Sub
 
     Public Function getCachedValue(ByVal ct As ContingencyTable) As Double
