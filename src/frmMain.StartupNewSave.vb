@@ -17,7 +17,6 @@ Partial Public Class frmMain
         ' editors and form fields. The project is marked dirty last, so it counts as unsaved until
         ' written.
         Dim bIsXquery As Boolean = False
-        Dim slNoSynt As New StringColl    ' List of defs without syntax
         Try
             ' First save if dirty; Cancel (of the question or of the file dialog) keeps the project
             If bDirty Then
@@ -69,7 +68,6 @@ Partial Public Class frmMain
         Dim asDefFile() As String   ' For the defintion files
         Dim sDefMfile As String     ' Definition main file
         Dim slDefFiles As New StringColl
-        Dim iPrjtLang As Integer    ' Project Language
         Dim sLangName As String     ' Project Language (string name)
 
         Try
@@ -88,7 +86,6 @@ Partial Public Class frmMain
                         strMyPerFile = .PerFile                     ' Period input file
                         asDefFile = .DefFiles                       ' Definition input files
                         sDefMfile = .DefMfile                       ' Definition main file
-                        iPrjtLang = .Language
                         sLangName = .LangName
                         ' Only the language name is stored in the Setting table.
                         SetTableSetting(tdlCrp, "Language", sLangName)

@@ -3,33 +3,19 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private bDirty As Boolean
-    Private bQedDirty As Boolean
-    Private bCedDirty As Boolean
     Private bPedDirty As Boolean
-    Private bDefDirty As Boolean
     Private bInit As Boolean
     Private bCrpInit As Boolean
-    Private bCrpEdit As Boolean
     Private bQedIsInit As Boolean
     Private bCedIsInit As Boolean
     Private bDedIsInit As Boolean
     Private bPedIsInit As Boolean
-    Private intAddedRows As Integer
-    Private intQedRow As Integer
-    Private intCedRow As Integer
-    Private intDedRow As Integer
-    Private bQedIsSelecting As Boolean
     Private bCedIsSelecting As Boolean
-    Private bDedIsSelecting As Boolean
-    Private bPedIsSelecting As Boolean
-    Private intPerEditId As Integer
     Private intCurrentDefId As Integer
     Private intCurrentQryId As Integer
     Private objQCed As DgvHandle
     Private objVFed As DgvHandle
     Private objVLed As DgvHandle
-    Private loc_strQname As String
-    Private colDefPos As StringColl
     Public objQed As DgvHandle
     Public objDed As DgvHandle
     Public objPed As DgvHandle

@@ -4,11 +4,8 @@ Public Class frmSetting
   Private bInit As Boolean = False
   Private bDirty As Boolean = False
   Private bLngDirty As Boolean = False
-  Private bPrjEdBusy As Boolean = False
-  Private bPrjEdDirty As Boolean = False
   Private tblSettings As New DataTable
   Private tblProjType As New DataTable
-  Private intPrjTypeId As Integer = -1
   ''' <summary>
   ''' Fallback starting folder for the file dialogs.
   ''' </summary>
@@ -995,10 +992,7 @@ Public Class frmSetting
                         strElement As String, _
                         ParamArray arFldVal() As String)
     Dim strNam As String = ""           ' Name of the project type
-    Dim strErr As String = ""           ' Error message
     Dim arFld() As String               ' Field names to be used
-    Dim bCancel As Boolean = False      ' Cancel is required
-    Dim bSuccess As Boolean = False     ' Success flag
     Dim i As Integer                    ' Counter
 
     Try

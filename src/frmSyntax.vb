@@ -1,6 +1,4 @@
 Public Class frmSyntax
-  Dim bInit As Boolean = False  ' Form has been initialized
-
 
   Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
     ' Overrides the designer's Cancel result on this button, so the caller sees OK.
@@ -34,8 +32,6 @@ Public Class frmSyntax
         ' thread forever.
         Application.DoEvents()
       End While
-      ' Indicate that this form has been initialized
-      bInit = True
 
       ' Start with a ready state
       Status("Ready", -1)

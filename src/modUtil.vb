@@ -355,10 +355,8 @@ Module modUtil
     Dim strSetting As String = ""           ' The own internal version of the settings file
     Dim strAppPath As String = Application.StartupPath  ' PAth to the application
     Dim dlgOpenSet As New OpenFileDialog    ' The 'open file' dialog
-    Dim dlgSaveSet As New SaveFileDialog    ' The 'save file' dialog
     Dim bDebug As Boolean = False           ' Debugging
     Dim bSetChanged As Boolean = False      ' Whether the settings file itself can be (re)written
-    Dim bNewSettings As Boolean = False     ' Whether we are or are not dealing with a new cachefile now
 
     ' Try to locate the settings file
     Try
@@ -446,7 +444,7 @@ Module modUtil
             MsgBox("GetSettingsFile: strSetFileI = " & strSetFileI)
           End If
           ' Read the settings
-          bNewSettings = ReadSettings()
+          ReadSettings()
         Else
           MsgBox("Getsettingsfile" & vbCrLf & "Unable to properly read settings from " & strSetFile)
           ' Clearing strSetFile makes the function return "", just as when no file was chosen. The
@@ -897,7 +895,6 @@ Module modUtil
     Dim strLogAddress As String = "https://corpus.example/software/CorpusStudio/"   ' Address to the logging script
     Dim strUser As String = My.User.Name      ' User
     Dim strComputer As String = My.Computer.Name  ' Computer name
-    Dim strTime As String = Format(Now(), "g")    ' Time
 
     ' Try to get information on the folder
     Try
@@ -980,7 +977,6 @@ Module modUtil
     '             strDst = Local disk name of the destination file
     ' Values:     Success
     ' ==============================================================================================================
-    Dim WC As New WebClient
     Dim uriDown As Uri                                      ' Address contained within a URI Class
     Dim wrDown As WebRequest = Nothing                    '"Web Request".
     Dim wrDownResponse As WebResponse = Nothing          '"Web Response".
@@ -988,7 +984,6 @@ Module modUtil
     Dim stmServer As Stream = Nothing
     Dim buffer(0 To 1024 - 1) As Byte
     Dim BytesRead As Integer
-    Dim BytesReadSoFar As Integer = 0
 
     Try
       ' Check for validity
@@ -1026,8 +1021,6 @@ Module modUtil
           BytesRead = stmServer.Read(buffer, 0, buffer.Length)
           ' Write this content to the local file
           stmLocal.Write(buffer, 0, BytesRead)
-          ' Count how many bytes have been processed
-          BytesReadSoFar += BytesRead
         Loop While BytesRead > 0
       End If
       Return True

@@ -10,11 +10,7 @@ Module modViewer
   Private tblFiles As DataTable = Nothing       ' SCHEMA table with *.psdx files (column [Name])
   Private dtvFiles As DataView = Nothing        ' VIEW on the [tblFiles] table
   Private bsFiles As New BindingSource  ' Sources of data for [frmMain.lboViewFiles]
-  Private bsLines As New BindingSource  ' Sources of data for [tabl of choice]
   Private xmlDoc As New XmlDocument   ' XML document for loading of *.psdx files
-  Private xmlData As XmlDataDocument = Nothing  ' View on [XmlDoc]
-  Private xmlList As XmlNodeList      ' XML search result
-  Private tdlLocal As DataSet = Nothing   ' Local copy of the dataset used by the dgv-handler
   ' Input parameters
   Private loc_strInDir As String = ""         ' Input directory (*.psdx)
   Private loc_strInExt As String = ""     ' Extension of input directory (*.psdx)
@@ -152,22 +148,11 @@ Module modViewer
                                ByRef colWrdSyl As StringColl, ByRef colWrdSylH As StringColl, _
                                ByRef colWrdSyl4 As StringColl) As Boolean
     ' Purpose:    Process 
-    Dim xnoWord As XmlNode = Nothing      ' Node with vernacular elements while identifying words
-    Dim xnoMorCode As XmlNode = Nothing
-    Dim xnoChild As XmlNode = Nothing
-    Dim xnoPar As XmlNode = Nothing
-    Dim xnoGrandPar As XmlNode = Nothing
-    Dim xnoPermanent As XmlNode = Nothing
     Dim strWord As String = ""              ' Word analysed
     Dim strLabel As String = ""
-    Dim xnoForest As XmlNode = Nothing    ' This is a particular *forest*: main objective
-    
     Dim xnlWord As XmlNodeList
-    Dim xatEform As XmlAttribute = Nothing
-    Dim xatText As XmlAttribute = Nothing
     Dim intSylnum As Integer
     Dim intI As Integer
-    Dim intJ As Integer
 
     Try
       ' Check file
@@ -261,15 +246,6 @@ Module modViewer
     Dim intCount As Integer     ' Number of lines found
     Dim intPerc As Integer      ' Percentage of lines processed
     Dim strFiles() As String      ' 
-    Dim intI As Integer         ' All-purpose counter
-    Dim intArPos As Integer     ' Where an aronym or unique string is in the textfile
-    Dim intLastPos As Integer   ' Position in text
-    Dim strUnique As String     ' Unique string looked for
-    Dim intLineBeg As Integer   ' Line number of a specific aronym
-    Dim strLineLen As String    ' Length of line
-    Dim strLineNum As String    ' Line number
-    Dim strColText As String    ' Text of a column node
-    Dim strColClass As String   ' Class of a column node
     Dim htmlCode As New StringColl
 
     Try

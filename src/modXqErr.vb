@@ -67,8 +67,6 @@ Module modXqErr
                               ByRef strType As String, ByRef strName As String, _
                               ByRef intLocalPos As Integer) As String
     ' Purpose:  Try and get the [type]/[name] and line number [localpos] from an Xquery file [strFile] based on line number [intLine]
-    Dim intLastPos As Integer ' How many lines do we have in an Xquery file ultimately once it is a text??
-    Dim intFileCnt As Integer ' Counter for files
     Dim intLineCnt As Integer ' Lines so far
     Dim intI As Integer
     Dim intJ As Integer

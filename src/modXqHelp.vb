@@ -9,8 +9,6 @@ Module modXqHelp
   ' Nadere toelichtingen op REX-XQ
   ' =====================================================================================
 
-  Public tdlQstack As System.Data.DataSet = Nothing  'Query stack dataset
-  Public strXq_QCdbase As String = ""                 'Name of the database that a read set came from
 
   Private Const XQ_FUNCDEF = _
       "declare function tb:new() as xs:boolean?" & vbCrLf & _
